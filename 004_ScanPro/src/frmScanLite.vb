@@ -1,0 +1,8 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' This part adds no behaviour; the form's layout lives entirely in the designer part.
+''' </summary>
+Public Class frmScanLite
+
+End Class
