@@ -30,9 +30,10 @@ Public Class TiffProcessor
         With MultipageBitmap
             For ctr = 1 To .GetFrameCount(FrameDimension.Page)
                 Dim fMemStream As New MemoryStream
-                ' Saving to a stream writes only the active frame, so each pass yields one page.
+                ' A copy of the active frame is saved (Mono saves every frame of the bitmap itself), so
+                ' each pass yields one page.
                 MultipageBitmap.SelectActiveFrame(FrameDimension.Page, ctr - 1)
-                MultipageBitmap.Save(fMemStream, ImageFormat.Tiff)
+                MultipageBitmap.Clone(New Rectangle(Point.Empty, MultipageBitmap.Size), MultipageBitmap.PixelFormat).Save(fMemStream, ImageFormat.Tiff)
                 ' A Bitmap built from a stream needs that stream to stay open for the bitmap's
                 ' whole life, so the stream is not disposed here.
                 b = New Bitmap(fMemStream)
@@ -66,7 +67,7 @@ Public Class TiffProcessor
                 Me.SaveSinglePage(MultipageBitmap, DestinationPath)
                 ' The added files follow the collection's KeepFiles setting when the collection
                 ' deletes its files.
-                ReturnedPaths.Add(DestinationPath)
+                ReturnedPaths.AddFile(DestinationPath, ReturnedPaths.KeepFiles)
             Next
         End With
         MultipageBitmap.SelectActiveFrame(FrameDimension.Page, 0)

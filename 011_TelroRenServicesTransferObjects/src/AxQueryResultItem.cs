@@ -17,7 +17,7 @@ namespace TelroRen.Services.TransferObjects
 	/// <seealso cref="AxCheckoutDocumentResultItem"/>	
 	[Serializable]
 	[XmlRoot("QueryItem", Namespace="http://www.vendor.example/ax")]
-	public class AxQueryResultItem : XmlSerializable
+	public partial class AxQueryResultItem : AxAttributeCollection
 	{
 		/// <summary>
 		/// Row number of the record item.
@@ -77,53 +77,6 @@ namespace TelroRen.Services.TransferObjects
 		[XmlArrayItem("Field", typeof(AxFieldValue))]
 		public ArrayList Fields = new ArrayList();
 
-		/// <summary>
-		/// Retrieves an array of only the distinct field values for those fields that form the unique document index.
-		/// </summary>
-		/// <remarks>
-		/// <para>Required Privilege: None</para>
-		/// </remarks>
-		/// <seealso cref="GetFieldValue(String)"/>
-		public AxFieldValue[] GetDocKeys()
-		{
-			// Hashtable.Add throws on a duplicate key, so two entries that compare equal and are
-			// both doc index fields make this fail.
-			Hashtable ht = new Hashtable();
-			foreach (AxFieldValue val in Fields)
-				if (val.Index.IsDocIndex)
-					ht.Add(val, null);
-
-			// Hashtable key order is unspecified, so the result need not follow the order of
-			// Fields.
-			AxFieldValue[] fieldValues = new AxFieldValue[ht.Keys.Count];
-			ht.Keys.CopyTo(fieldValues, 0);
-			return fieldValues;
-		}
-
 		AxFieldValueCollection _fields = new AxFieldValueCollection();
-
-		/// <summary>
-		/// Retrieves the <see cref="AxFieldValue"/> object associated with
-		/// the specified fieldName. Returns null if there is no corresponding
-		/// field in the item.
-		/// </summary>
-		/// <param name="fieldName"> </param>
-		/// <remarks>
-		/// <para>Required Privilege: None</para>
-		/// </remarks>
-		/// <returns>The <see cref="AxFieldValue"/> object associated with the fieldName. null if not found.</returns>
-		public AxFieldValue GetFieldValue(String fieldName)
-		{
-			// The lookup ignores case, and the first match wins when names repeat; a null entry
-			// throws here.
-			for (int idx = 0; idx < Fields.Count; ++idx)
-			{
-				AxFieldValue val = (AxFieldValue) Fields[idx];
-				if (String.Compare(val.FieldName, fieldName, true) == 0)
-					return (val);
-			}
-			return null;
-		}
-
 	}
 }

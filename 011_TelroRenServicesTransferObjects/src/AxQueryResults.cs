@@ -5,21 +5,13 @@ using System.Collections;
 
 namespace TelroRen.Services.TransferObjects
 {
-    [Serializable()]
     [XmlInclude(typeof(AxSearchResultItem))]
     [XmlInclude(typeof(AxUserSessionResultItem))]
     [XmlInclude(typeof(AxDocumentIndex))]
     [XmlInclude(typeof(AxCheckoutDocumentResultItem))]
     [XmlInclude(typeof(AxLockResultItem))]
-    [XmlRoot("QueryItem", Namespace = "http://www.vendor.example/ax")]
-    public class AxQueryResultItem : AxAttributeCollection
+    public partial class AxQueryResultItem
     {
-        [XmlAttribute("id")]
-        public int        ID;
-
-        [XmlArray("Fields")]
-        [XmlArrayItem("Field", typeof(AxFieldValue))]
-        public ArrayList Fields = new ArrayList();
     }
 
     /// <summary>

@@ -4,7 +4,6 @@ using System.Xml.Serialization;
 using System.Collections;
 using System.ComponentModel;
 
-using TelroRen.AX.TransferObjects.Converters;
 
 namespace TelroRen.Services.TransferObjects
 {

@@ -9,7 +9,7 @@ namespace TelroRen.Services.TransferObjects
 	/// </summary>
 	[Serializable]
 	[XmlRootAttribute("AxStringArray", Namespace="http://www.docserver.example/ax")]
-	public class AxStringArray : XmlSerializable
+	public partial class AxStringArray : XmlSerializable
 	{
 		#region Data members
 		private string _attribute;

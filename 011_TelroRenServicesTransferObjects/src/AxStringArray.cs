@@ -10,8 +10,7 @@ namespace TelroRen.Services.TransferObjects
 	/// <remarks>
 	/// <para>Required Privilege: None</para>
 	/// </remarks>
-	[Serializable]
-	public class AxStringArray
+	public partial class AxStringArray
 	{
 		/// <summary>
 		/// An ArrayList of string values.
@@ -21,20 +20,8 @@ namespace TelroRen.Services.TransferObjects
 		/// </remarks>
 		[XmlArray("StringCollection"),
 		 XmlArrayItem("Item", typeof(String))]
-		public ArrayList item;
+		public ArrayList item = new ArrayList();
 
-        /// <summary>
-        /// AxStringArray constructor.
-        /// </summary>
-        /// <remarks>
-        /// <para>Required Privilege: None</para>
-        /// </remarks>
-        public AxStringArray()
-		{
-			// Made here so Add works right away, and so the field holds a list even when the XML
-			// has no StringCollection element.
-			item = new ArrayList();
-		}
 
 		/// <summary>
 		/// Adds a string (can be null) to the list of strings.

@@ -8,7 +8,6 @@ using System.Xml;
 using System.Xml.XPath;
 using System.Xml.Serialization;
 
-using AXLib.Utilities;
 
 namespace TelroRen.Services.TransferObjects
 {
@@ -140,8 +139,8 @@ namespace TelroRen.Services.TransferObjects
 				// name and apply to every instance of that type. A set DynamicReadOnly bit
 				// disables the property, and a set Invisible bit hides it; with only Invisible
 				// set, the property stays enabled but hidden.
-				prop.Enabled = (attrs & ((int)AxDynamicAttributes.Attributes.DynamicReadOnly)) == 0;
-				prop.IsHidden = (attrs & ((int)AxDynamicAttributes.Attributes.Invisible)) != 0;
+				prop.Enabled = (attrs & ((int)AxDynamicAttributes.DynAttribute.Disabled)) == 0;
+				prop.IsHidden = (attrs & ((int)AxDynamicAttributes.DynAttribute.Hidden)) != 0;
 				uptodateCollection.Add(prop);
 			}
 			return uptodateCollection;
@@ -161,8 +160,8 @@ namespace TelroRen.Services.TransferObjects
 			{
 				prop = new AxPropertyDescriptor(p);
 				int attrs = DynamicAttrs.GetAttributes(prop.ComponentType, prop.Name);
-				prop.Enabled = (attrs & ((int)AxDynamicAttributes.Attributes.DynamicReadOnly)) == 0;
-				prop.IsHidden = (attrs & ((int)AxDynamicAttributes.Attributes.Invisible)) != 0;
+				prop.Enabled = (attrs & ((int)AxDynamicAttributes.DynAttribute.Disabled)) == 0;
+				prop.IsHidden = (attrs & ((int)AxDynamicAttributes.DynAttribute.Hidden)) != 0;
 				uptodateCollection.Add(prop);
 			}
 			return uptodateCollection;
@@ -211,7 +210,7 @@ namespace TelroRen.Services.TransferObjects
 	/// </summary>
 	[Serializable]
     [XmlRoot("AX", Namespace="http://www.vendor.example/ax")]
-	public class XmlSerializable : AxPropertyGridHelper
+	public partial class XmlSerializable : AxPropertyGridHelper
 	{
         /// <summary>
         /// This makes the serializer write the "ax" prefix for DefaultNamespace. NonSerialized

@@ -4,7 +4,7 @@ using System.Xml.XPath;
 
 namespace TelroRen.Services.TransferObjects
 {
-	public class XmlSerializable
+	public partial class XmlSerializable
 	{
 		/// <summary>
 		/// Serializes the runtime type, so a subclass yields its own root element and fields rather
