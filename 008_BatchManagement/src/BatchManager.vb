@@ -226,7 +226,7 @@ Public Class BatchManager
             End SyncLock
 
         Catch ex As Exception
-            Return ex.Message
+            Return False
         End Try
 
         Return True
