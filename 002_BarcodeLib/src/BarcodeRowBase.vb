@@ -82,6 +82,9 @@ Public MustInherit Class BarcodeRowBase
         Dim j As Long = rowToRead
         Dim i, valueHolder, lastValue As Long
         Dim numCount As Integer
+        ' The first run takes the colour of the row's first pixel, so no empty run is stored ahead
+        ' of it.
+        valueHolder = Marshal.ReadByte(bmd.Scan0, CInt(j * bmd.Stride)) >> 7
 
         For k = 0 To bmd.Stride - 1
             ctr = CInt(j * bmd.Stride + k)

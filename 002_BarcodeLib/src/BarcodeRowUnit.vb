@@ -14,9 +14,9 @@ Public Class BarcodeRowUnit
             End If
             modesWhite.SortByValue()
 
-            ' The unit width uses the widest white mode and four times the next one, so 80 and
-            ' 40 give (80+160)/8 = 30. At least two white modes are needed.
-            Dim passWidth As Integer = CInt((modesWhite(0).number + (4 * modesWhite(1).number)) / 8)
+            ' The unit width is the narrowest white mode, the one-module space.
+            Dim passWidth As Integer = CType(modesWhite(modesWhite.Count - 1), Mode).Number
+            If passWidth = 0 Then passWidth = CType(modesWhite(modesWhite.Count - 2), Mode).Number
             Dim v As Integer
             For i = 0 To iBarcodeRead.GetUpperBound(1)
                 ' Only runs between 0.65 and 4.5 units qualify, so each one rounds to a digit

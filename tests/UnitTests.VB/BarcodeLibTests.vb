@@ -21,4 +21,14 @@ Public Class BarcodeLibTests
         c.AddResult("1934")
         Assert.Equal("1~34", c.CurrentReading)
     End Sub
+
+    <Fact>
+    Public Sub MaskedValueIsThePartTheMaskMatches()
+        Dim reader As New BarcodeReaderBase
+        Assert.Equal("INV-0042", reader.GetMaskedValue("INV-0042"))
+        reader.MaskExpression = "\d+"
+        Assert.Equal("0042", reader.GetMaskedValue("INV-0042"))
+        Assert.Equal("", reader.GetMaskedValue("INV-"))
+        Assert.False(reader.CheckMask("INV-"))
+    End Sub
 End Class
