@@ -173,6 +173,29 @@ namespace TelroRen.Web.AxServicesClient
         }
 
         /// <summary>
+        /// Reads the data source's applications from the service and keeps them, as the data
+        /// source's AxApplications, in AxWebServicesClient.
+        /// </summary>
+        public static AxApplication[] LoadList(string dataSource)
+        {
+            XmlResponse = "";
+            try
+            {
+                AxServicesUser userInfo = AxWebServicesClient.Instance.CurrentUser;
+                XmlResponse = AxWebServicesClient.Instance.AxWebServices.GetApplicationList(userInfo.SessionTicket, dataSource);
+                AxApplication[] apps = (SerializerHelper.FromXml(XmlResponse, typeof(AxApplicationArray)) as AxApplicationArray).Items.ToArray(typeof(AxApplication)) as AxApplication[];
+                AxApplications applications = new AxApplications(dataSource);
+                applications.SetList(apps);
+                AxWebServicesClient.Instance.SetDataSourceApplications(applications);
+                return apps;
+            }
+            catch (SoapException ex)
+            {
+                throw new AxServicesExceptionDelegate(ex);
+            }
+        }
+
+        /// <summary>
         /// Returns the application data of every registered entry, in Hashtable order, which is not
         /// insertion order.
         /// </summary>

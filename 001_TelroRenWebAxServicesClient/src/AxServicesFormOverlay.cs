@@ -53,7 +53,7 @@ namespace TelroRen.Web.AxServicesClient
 			AxFormOverlayItem item = null;
 
 			foreach (AxFormOverlayItem i in this.overlayItemArray.Items) 
-				if ((int) i.Type == (int) AxFormOverlayItem.FormTypes.ImageForm) 
+				if ((int) i.Type == (int) AxFormOverlayItem.FormTypes.Image) 
 				{
 					item = i;
 					break;

@@ -278,6 +278,8 @@ namespace TelroRen.Web.AxServicesClient
 			if(encryptedPassword != null && encryptedPassword.Length > 0)
 			{
 				_sessionTicket = axWebService.SecuredLogin(_sessionTicket, loginData.DataSourceName, loginData.Name, currentKey, encryptedPassword, _Features);
+				_loggedInSources[loginData.DataSourceName.ToUpper()] = loginData;
+				AxWebServicesClient.Instance.AddDataSource(loginData.DataSourceName.ToUpper());
 			}
 		}
 

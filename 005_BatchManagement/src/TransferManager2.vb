@@ -48,7 +48,7 @@ Public Class TransferManager2
 
     End Function
 
-    Public Sub TransferBatch(ByRef AquariusBatchData As DMCore.BatchData)
+    Public Sub TransferBatch(ByRef AquariusBatchData As DMCore.BatchData) Implements ITransferManager.TransferBatch
         Try
             Dim CurrentPage As DocumentPage
             Dim CurrentDocument As BatchDocument
@@ -184,7 +184,7 @@ Public Class TransferManager2
     End Function
 
     'Config Param methods
-    Public Sub SetCredentials(ByVal username As String, ByVal password As String)
+    Public Sub SetCredentials(ByVal username As String, ByVal password As String) Implements ITransferManager.SetCredentials
         TransferConnector = New DocumentServices
         TransferConnector.Timeout = 10 * 60000
         TransferConnector.Credentials = CredentialCache.DefaultCredentials
@@ -201,7 +201,7 @@ Public Class TransferManager2
         UserHasAuthenticated = loginform.UserHasAuthenticated
     End Sub
 
-    Public Function NewBatchDataSet(ByVal AppId As String) As System.Data.DataSet
+    Public Function NewBatchDataSet(ByVal AppId As String) As System.Data.DataSet Implements ITransferManager.NewBatchDataSet
         Try
             If Not Initialize() Then
 
@@ -213,6 +213,8 @@ Public Class TransferManager2
             Return Nothing
         End Try
     End Function
+    Public Property DataSource() As String Implements ITransferManager.DataSource
+
     'WebServiceURL, setable at runtime
     Public Property WebServiceURL() As String Implements ITransferManager.WebServiceURL
         Get

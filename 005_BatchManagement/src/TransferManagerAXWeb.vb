@@ -94,10 +94,10 @@ Public Class TransferManagerAXWeb
 									Dim docu As AxServicesDocument = New AxServicesDocument(axServicesDoc.ObjRef)
 									Dim pageData As New AxPageUploadData
 									pageData.Position = oPage.Ordinal - 1
-									pageData.Action = AXTypes.PageUploadAction.Insert
+									pageData.Action = AXTypes.PageUploadAction.InsertAfter
 									pageData.FilePath = oBatchData.Path & oPage.FileName
 									pageData.SubpgCount = 0
-									pageData.FileType = AXTypes.FileType.Tiff
+									pageData.FileType = AXTypes.FileType.FT_IMAGE
 									docu.UploadStreamPage(pageData, oStreamData)
 								End If
 								oPage.TransferDate = Now
@@ -182,7 +182,7 @@ Public Class TransferManagerAXWeb
 
 		Dim ofields() As AxApplicationField
 		Dim aDef As AxApplications = AxWebServicesClient.Instance.GetDataSourceApplications(AxWebServicesClient.Instance.CurrentDataSource)
-		Dim finfos As AxApplications.FieldsType = AxApplications.FieldsType.All
+		Dim finfos As AxApplications.FieldsType = AxApplications.FieldsType.APP_FIELDS
 		'Make sure we load all the fields, not just the field defs in the current set.
 		' We cannot assume the field definitions will return in the same order between two different calls.
 		For Each checkApp As AxApplication In aDef.GetList()
@@ -321,7 +321,7 @@ Public Class TransferManagerAXWeb
 
 		Dim ofields() As AxApplicationField
 		Dim aDef As AxApplications = AxWebServicesClient.Instance.GetDataSourceApplications(AxWebServicesClient.Instance.CurrentDataSource)
-		Dim finfos As AxApplications.FieldsType = AxApplications.FieldsType.All
+		Dim finfos As AxApplications.FieldsType = AxApplications.FieldsType.APP_FIELDS
 		Dim newIndex As AxDocumentIndex
 
 		For Each checkApp As AxApplication In aDef.GetList()
@@ -333,7 +333,7 @@ Public Class TransferManagerAXWeb
 		Next
 		nFieldIndex = CType(1, Short)
 		For Each oField As AxApplicationField In ofields
-			If oField.Flags And CType(64, AXTypes.FieldFlags) Then
+			If oField.Flags And CType(64, AxApplicationField.FieldFlags) Then
 				docIndex.Fields.Add(New AxFieldValue(nFieldIndex, odoc.DataField(oField.Description)))
 			End If
 			nFieldIndex += 1
@@ -342,7 +342,7 @@ Public Class TransferManagerAXWeb
 		nFieldIndex = CType(0, Short)
 		'Put the new data from the server into the batch document's field data.
 		For Each oField As AxApplicationField In ofields
-			If oField.Flags And CType(128, AXTypes.FieldFlags) Then
+			If oField.Flags And CType(128, AxApplicationField.FieldFlags) Then
 				odoc.DataField(oField.Description) = newIndex.Fields.Item(nFieldIndex).value
 			End If
 			nFieldIndex += CType(1, Short)

@@ -61,5 +61,15 @@ Namespace My
                 Return CType(Me("BatchManLib_datalink_DocumentServices"),String)
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://localhost:1519/FileManager/DocumentServices.asmx")>  _
+        Public ReadOnly Property TransferMan_AQWebServices_DocumentServices() As String
+            Get
+                Return CType(Me("TransferMan_AQWebServices_DocumentServices"),String)
+            End Get
+        End Property
     End Class
 End Namespace
