@@ -57,6 +57,8 @@ Public Class LoginForm1
             Else
                 lblMessage.Text = "Wrong user name or password."
             End If
+        Catch ex As TelroRen.Services.TransferObjects.AxServicesExceptionDelegate
+            lblMessage.Text = ex.ErrorMessage
         Catch ex As Exception
             lblMessage.Text = ex.Message
         End Try

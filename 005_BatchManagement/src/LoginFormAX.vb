@@ -29,8 +29,9 @@ Public Class LoginFormAX
 
     Protected Overrides Function LogIn() As Boolean
         Dim user As New AxServicesUser
-        user.Login(New AxLoginData With {.DataSourceName = cboDataSource.Text, .Name = txtUserName.Text, .Password = txtPassword.Text}, False)
+        ' Set first, so a refused login leaves a user who is not logged in for Initialize to read.
         AxWebServicesClient.Instance.CurrentUser = user
+        user.Login(New AxLoginData With {.DataSourceName = cboDataSource.Text, .Name = txtUserName.Text, .Password = txtPassword.Text}, False)
         AxWebServicesClient.Instance.CurrentDataSource = cboDataSource.Text
         AxApplications.LoadList(cboDataSource.Text)
         Return user.IsLoggedInAny()

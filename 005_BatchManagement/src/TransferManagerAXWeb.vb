@@ -119,9 +119,8 @@ Public Class TransferManagerAXWeb
 					End If
 				Next
 
+				oBatchData.BatchLevelDataRow("TransferDate") = Now
 			End If
-
-			oBatchData.BatchLevelDataRow("TransferDate") = Now
 		Catch ex As Exception
 			Throw
 		Finally

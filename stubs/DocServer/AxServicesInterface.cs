@@ -1,0 +1,217 @@
+// Stand-in for the document server's web services, which can't be had here. Served by Program
+// (start.sh) on 127.0.0.1, it answers the operations the program's jobs reach from its own
+// data.xml (users, data sources, applications, fields, key-reference tables) and keeps every
+// document it is sent, index and pages, under documents/<data source>/<application>/<id>/.
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Web.Services.Protocols;
+using System.Xml;
+using System.Xml.Linq;
+using TelroRen.Services.TransferObjects;
+
+namespace DocServer
+{
+	public class AxServicesInterface
+	{
+		public const string Ns = "urn:scanpro:axservices/";
+		static readonly Dictionary<string, string> Sessions = new Dictionary<string, string>();
+		static readonly object Store = new object();
+
+		/// <summary>This folder: the program runs from its bin/.</summary>
+		public static readonly string Root = Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\'));
+		static XElement Data { get { return XElement.Load(Path.Combine(Root, "data.xml")); } }
+		static string Uploads { get { return Directory.CreateDirectory(Path.Combine(Root, "documents", "uploads")).FullName; } }
+
+		public string GetDataSourceNameList()
+		{
+			return SerializerHelper.ToXml(new AxStringArray(Data.Elements("DataSource").Select(d => (string)d.Attribute("name")).ToArray()));
+		}
+
+		public string Login(string sessionTicket, string dataSourceName, string name, string password, int features)
+		{
+			if (DataSource(dataSourceName) == null || !Data.Elements("User").Any(u => (string)u.Attribute("name") == name && (string)u.Attribute("password") == password))
+				throw Fault("Login", 1001, "Wrong user name or password.");
+			string ticket = Guid.NewGuid().ToString("N");
+			lock (Sessions) Sessions[ticket] = dataSourceName.ToUpper();
+			return ticket;
+		}
+
+		public string GetApplicationList(string sessionTicket, string dataSource)
+		{
+			ArrayList apps = new ArrayList();
+			foreach (XElement app in Session(sessionTicket, dataSource).Elements("Application"))
+				apps.Add(new AxApplication((short)(int)app.Attribute("id"), (string)app.Attribute("name"), (string)app.Attribute("desc"), 0, ""));
+			return SerializerHelper.ToXml(new AxApplicationArray(apps));
+		}
+
+		public string GetApplicationFields(string sessionTicket, string dataSource, short appId)
+		{
+			ArrayList fields = new ArrayList();
+			foreach (XElement f in Application(Session(sessionTicket, dataSource), appId).Elements("Field"))
+			{
+				AxApplicationField field = new AxApplicationField((short)(int)f.Attribute("id"), (string)f.Attribute("desc"), (bool?)f.Attribute("list") ?? false,
+					(bool?)f.Attribute("required") ?? false, (bool?)f.Attribute("readonly") ?? false, (short)((int?)f.Attribute("flags") ?? 0),
+					(AXTypes.FieldType)Enum.Parse(typeof(AXTypes.FieldType), (string)f.Attribute("type")), 0, (string)f.Attribute("default") ?? "");
+				field.MaxLength = (int?)f.Attribute("maxlength") ?? 0;
+				foreach (XElement item in f.Elements("Item"))
+					field.ItemList.Items.Add(item.Value);
+				fields.Add(field);
+			}
+			return SerializerHelper.ToXml(new AxApplicationFieldArray(fields));
+		}
+
+		/// <summary>Keeps an uploaded page until a document is made from it; answers its name.</summary>
+		public string UploadImageStream(string sessionTicket, string docReference, string streamXML)
+		{
+			Session(sessionTicket, null);
+			string name = Guid.NewGuid().ToString("N");
+			File.WriteAllBytes(Path.Combine(Uploads, name), Stream(streamXML));
+			return name;
+		}
+
+		public string CreateNewDocument(string sessionTicket, string strDocData, string strDocIndex)
+		{
+			AxDocumentCreationData data = (AxDocumentCreationData)SerializerHelper.FromXml(strDocData, typeof(AxDocumentCreationData));
+			Application(Session(sessionTicket, data.DataSourceName), data.AppID);
+			string upload = Path.Combine(Uploads, Path.GetFileName(data.FilePath));
+			if (!File.Exists(upload))
+				throw Fault("CreateNewDocument", 1002, "No uploaded page " + data.FilePath);
+			lock (Store)
+			{
+				string apps = Directory.CreateDirectory(Path.Combine(Root, "documents", data.DataSourceName.ToUpper(), data.AppID.ToString())).FullName;
+				uint id = (uint)Directory.GetDirectories(apps).Length + 1;
+				string folder = Directory.CreateDirectory(Path.Combine(apps, id.ToString())).FullName;
+				File.WriteAllText(Path.Combine(folder, "index.xml"), strDocIndex);
+				File.Move(upload, Path.Combine(folder, "page1"));
+				File.WriteAllLines(Path.Combine(folder, "pages.txt"), new[] { "page1" });
+				AxDocumentCreationResult result = new AxDocumentCreationResult();
+				result.Document = Describe(data.DataSourceName.ToUpper(), data.AppID, id);
+				return SerializerHelper.ToXml(result);
+			}
+		}
+
+		public string UploadDocumentPageStreamByRef(string sessionTicket, string docReference, string strAction, string strStreamData)
+		{
+			string folder = Document(sessionTicket, docReference);
+			AxPageUploadData action = (AxPageUploadData)SerializerHelper.FromXml(strAction, typeof(AxPageUploadData));
+			lock (Store)
+			{
+				List<string> pages = File.ReadAllLines(Path.Combine(folder, "pages.txt")).ToList();
+				string name = "page" + (Directory.GetFiles(folder, "page*").Count(p => Path.GetExtension(p) == "") + 1);
+				File.WriteAllBytes(Path.Combine(folder, name), Stream(strStreamData));
+				int at = Math.Max(0, Math.Min(pages.Count, action.Action == AXTypes.PageUploadAction.InsertAfter ? action.Position : action.Position - 1));
+				if (action.Action == AXTypes.PageUploadAction.Replace)
+					pages[at] = name;
+				else
+					pages.Insert(at, name);
+				File.WriteAllLines(Path.Combine(folder, "pages.txt"), pages);
+			}
+			return DocumentXml(docReference);
+		}
+
+		public string UnlockDocumentByRef(string sessionTicket, string docReference)
+		{
+			Document(sessionTicket, docReference);
+			return DocumentXml(docReference);
+		}
+
+		public void CloseDocumentByRef(string sessionTicket, string docReference, bool checkIn, string strCheckInData)
+		{
+			Document(sessionTicket, docReference);
+		}
+
+		/// <summary>
+		/// Finds the reference row whose key fields hold the index's values and answers an index with
+		/// every field of the application, the data fields taken from that row.
+		/// </summary>
+		public string LookupKeyReferenceByAppId(string sessionTicket, string dataSource, short appId, string xmlIndex)
+		{
+			XElement app = Application(Session(sessionTicket, dataSource), appId);
+			AxDocumentIndex index = (AxDocumentIndex)SerializerHelper.FromXml(xmlIndex, typeof(AxDocumentIndex));
+			Dictionary<int, string> keys = index.Fields.Cast<AxFieldValue>().ToDictionary(v => (int)v.ID, v => v.Value);
+			XElement row = app.Elements("Reference").Elements("Row").FirstOrDefault(r => keys.All(k => r.Elements("Value").Any(v => (int)v.Attribute("field") == k.Key && v.Value == k.Value)));
+			if (keys.Count == 0 || row == null)
+				throw Fault("LookupKeyReferenceByAppId", 1003, "No key reference for the index given.");
+			AxDocumentIndex result = new AxDocumentIndex();
+			foreach (XElement field in app.Elements("Field"))
+			{
+				int id = (int)field.Attribute("id");
+				string value = row.Elements("Value").Where(v => (int)v.Attribute("field") == id).Select(v => v.Value).FirstOrDefault();
+				result.Fields.Add(new AxFieldValue((short)id, value ?? (keys.ContainsKey(id) ? keys[id] : "")));
+			}
+			return SerializerHelper.ToXml(result);
+		}
+
+		static XElement DataSource(string name)
+		{
+			return Data.Elements("DataSource").FirstOrDefault(d => string.Equals((string)d.Attribute("name"), name, StringComparison.OrdinalIgnoreCase));
+		}
+
+		/// <summary>The data source of a session, which must be the one named when one is.</summary>
+		static XElement Session(string ticket, string dataSource)
+		{
+			string loggedIn;
+			lock (Sessions)
+				if (ticket == null || !Sessions.TryGetValue(ticket, out loggedIn) || (dataSource != null && loggedIn != dataSource.ToUpper()))
+					throw Fault("Session", 1000, "Not logged in.");
+			return DataSource(loggedIn);
+		}
+
+		static XElement Application(XElement dataSource, short appId)
+		{
+			XElement app = dataSource.Elements("Application").FirstOrDefault(a => (int)a.Attribute("id") == appId);
+			if (app == null)
+				throw Fault("Application", 1004, "No application " + appId);
+			return app;
+		}
+
+		/// <summary>The folder of the document a reference "//DSN/DOC/app/id" names.</summary>
+		static string Document(string ticket, string docReference)
+		{
+			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
+			Session(ticket, parts[0]);
+			string folder = Path.Combine(Root, "documents", parts[0].ToUpper(), parts[2], parts[3]);
+			if (!Directory.Exists(folder))
+				throw Fault("Document", 1005, "No document " + docReference);
+			return folder;
+		}
+
+		static string DocumentXml(string docReference)
+		{
+			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
+			return SerializerHelper.ToXml(Describe(parts[0].ToUpper(), short.Parse(parts[2]), uint.Parse(parts[3])));
+		}
+
+		static AxDocument Describe(string dataSource, short appId, uint id)
+		{
+			AxDocument doc = new AxDocument();
+			doc.DataSourceName = dataSource;
+			doc.AppID = appId;
+			doc.ID = id;
+			doc.Type = AXTypes.DocumentType.Document;
+			doc.ObjRef = new AxDocumentPointer(dataSource, AXTypes.DocumentType.Document, appId, id).GetDocRef();
+			doc.Pages = File.ReadAllLines(Path.Combine(Root, "documents", dataSource, appId.ToString(), id.ToString(), "pages.txt")).Length;
+			return doc;
+		}
+
+		static byte[] Stream(string streamXml)
+		{
+			return ((AxStreamData)SerializerHelper.FromXml(streamXml, typeof(AxStreamData))).ImageBytes;
+		}
+
+		/// <summary>A fault whose detail AxServicesExceptionDelegate reads (module and code).</summary>
+		static SoapException Fault(string module, int code, string message)
+		{
+			XmlDocument doc = new XmlDocument();
+			XmlElement detail = doc.CreateElement(SoapException.DetailElementName.Name, SoapException.DetailElementName.Namespace);
+			XmlElement error = doc.CreateElement("ax_error");
+			error.SetAttribute("module", module);
+			error.SetAttribute("code", code.ToString());
+			detail.AppendChild(error);
+			return new SoapException(message, SoapException.ClientFaultCode, "", detail);
+		}
+	}
+}
