@@ -8,6 +8,15 @@ Public Module Definitions
         KeyReference = 64
         KeyData = 128
         TimeStamp = 4096
+        ' The names the index controls use for the same bits.
+        OPT_INDEX_REQUIRE = Required
+        AllowNulls = Required
+        OPT_INDEX_REMEMBER = AutoDuplicate
+        AllowRepeats = AutoDuplicate
+        OPT_INDEX_INCREMENT = AutoIncrement
+        OPT_INDEX_KEYREF = KeyReference
+        CSR_RT_SEARCH = KeyReference
+        Dependent = KeyData
     End Enum
 End Module
 
