@@ -38,6 +38,8 @@ Public Class IndexTextBox
     ''' </summary>
     Public Overrides Property BackColor() As System.Drawing.Color
         Get
+            ' Mono reads it in the base constructor, before the strategy is made.
+            If DataEntryStrategy Is Nothing Then Return MyBase.BackColor
             Return DataEntryStrategy.GetColor
         End Get
         Set(ByVal Value As System.Drawing.Color)

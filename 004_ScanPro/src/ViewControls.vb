@@ -353,6 +353,8 @@ Public Class DatePicker
     '
     Overrides Property BackColor() As Color
         Get
+            ' Mono reads it in the base constructor, before the strategy is made.
+            If DataEntryStrategy Is Nothing Then Return MyBase.BackColor
             ' The getter always reports the strategy colour, whatever was last assigned
             ' through the setter.
             Return Me.DataEntryStrategy.GetColor()
@@ -561,6 +563,8 @@ Public Class CustomComboBox
     '
     Overrides Property BackColor() As Color
         Get
+            ' Mono reads it in the base constructor, before the strategy is made.
+            If DataEntryStrategy Is Nothing Then Return MyBase.BackColor
             Return Me.DataEntryStrategy.GetColor()
         End Get
         Set(ByVal Value As Color)

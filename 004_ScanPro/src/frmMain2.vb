@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Threading
 Imports BatchManagement
 Imports DMCore
 Imports ExportLib
@@ -69,25 +68,22 @@ Public Class frmMain2
     End Sub
 
     ''' <summary>
-    ''' The scanner form runs its own message loop on a thread of its own; the scan window hands it
-    ''' work with Invoke and BeginInvoke.
+    ''' The scanner form the scan window hands its work to (Invoke, BeginInvoke). It runs on this
+    ''' window's thread: Mono's X11 driver loses the expose events that scrolling waits for when a
+    ''' second thread runs a message loop, and the window then hangs.
     ''' </summary>
     Private Sub StartScannerForm()
-        If gScannerForm IsNot Nothing Then Exit Sub
-        Dim ready As New ManualResetEvent(False)
-        Dim scannerThread As New Thread(Sub()
-                                            If gSettings.DriverType = "TWAIN" Then
-                                                gScannerForm = New frmScannerTwain
-                                            Else
-                                                gScannerForm = New frmScannerISIS
-                                            End If
-                                            AddHandler gScannerForm.Load, Sub() ready.Set()
-                                            Application.Run(gScannerForm)
-                                        End Sub)
-        scannerThread.SetApartmentState(ApartmentState.STA)
-        scannerThread.IsBackground = True
-        scannerThread.Start()
-        ready.WaitOne()
+        If gSettings.DriverType = "TWAIN" Then
+            gScannerForm = New frmScannerTwain
+        Else
+            gScannerForm = New frmScannerISIS
+        End If
+        gScannerForm.Show()
+    End Sub
+
+    Private Sub frmMain2_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        gScannerForm.Close()
+        gScannerForm = Nothing
     End Sub
 
     ''' <summary>Lists the batches of every stage with the image of their state.</summary>

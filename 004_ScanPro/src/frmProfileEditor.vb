@@ -56,10 +56,10 @@ Public Class frmProfileEditor
         ' the list rows of the current field.
         ListValuesBindingSource.DataSource = ApplicationDefinitionBindingSource
         ListValuesBindingSource.DataMember = "ApplicationDefinition_ListDefinition"
+        ' FieldID and ordinal are hidden because the relation and the save fill them. They are
+        ' hidden as they are added: Mono adds them only once a profile's fields are bound.
+        AddHandler dgvListItems.ColumnAdded, Sub(grid, added) added.Column.Visible = Not {"FieldID", "ordinal"}.Contains(added.Column.Name, StringComparer.OrdinalIgnoreCase)
         dgvListItems.DataSource = ListValuesBindingSource
-        ' FieldID and ordinal are hidden because the relation and the save fill them.
-        dgvListItems.Columns("FieldID").Visible = False
-        dgvListItems.Columns("ordinal").Visible = False
 
         ListFields.DataSource = ApplicationDefinitionBindingSource
         ListFields.DisplayMember = "FieldName"
@@ -72,7 +72,13 @@ Public Class frmProfileEditor
     End Sub
 
     Private Sub LoadProfile()
-        ApplicationDefinitionBindingSource.DataSource = cboProfiles.SelectedItem.AppDef
+        Try
+            ApplicationDefinitionBindingSource.DataSource = cboProfiles.SelectedItem.AppDef
+        Catch ex As IndexOutOfRangeException
+            ' Mono's chained list reads its parent's row before the parent's position is set; it is
+            ' read again once it is.
+            ListValuesBindingSource.ResetBindings(True)
+        End Try
 
         txtAppID.DataBindings.Clear()
         ' These bindings use a plain string value with an empty member, so edits do not flow back.

@@ -175,6 +175,9 @@ Public Class frmScan2
     End Sub
 
     Private Sub frmScan_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        ' Mono validates every child on close and cancels it when one fails; this form validates
+        ' only through ValidateChildren (AutoValidate is Disable), so closing goes on.
+        e.Cancel = False
         Try
             Dim fieldsIndexedSuccessfully As Boolean = True
             Dim NoReqFieldMissing As Boolean = True

@@ -13,12 +13,18 @@ namespace ScannerStandIn
 	{
 		static readonly string[] Extensions = { ".tif", ".tiff", ".jpg", ".jpeg", ".png", ".bmp", ".gif" };
 
-		/// <summary>The folder SCANPRO_SCANNER_FOLDER names, else ScanPro/ScannerFeed in the home folder.</summary>
+		/// <summary>The folder last named in the select-scanner dialog, as a driver keeps its choice.</summary>
+		public static string ChosenFolder;
+
+		/// <summary>
+		/// The chosen folder, else the one SCANPRO_SCANNER_FOLDER names, else ScanPro/ScannerFeed in
+		/// the home folder.
+		/// </summary>
 		public static string DefaultFolder
 		{
 			get
 			{
-				return Environment.GetEnvironmentVariable("SCANPRO_SCANNER_FOLDER")
+				return ChosenFolder ?? Environment.GetEnvironmentVariable("SCANPRO_SCANNER_FOLDER")
 					?? Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "ScanPro", "ScannerFeed");
 			}
 		}

@@ -351,7 +351,10 @@ namespace ZaldeRix.Dialogs
 				dialog.CancelButton = cancel;
 				DialogResult result = dialog.ShowDialog();
 				if (result == DialogResult.OK)
+				{
+					ScannerFeed.ChosenFolder = folder.Text;
 					ScanDriver = new ScanDriver(folder.Text);
+				}
 				return result;
 			}
 		}

@@ -29,22 +29,21 @@ Public Class DocServerTests
     ''' </summary>
     Public Shared Function LogIn(ByVal password As String) As TransferManagerAXWeb
         Dim manager As TransferManagerAXWeb = TransferManFactory.GetTransferManager(ServerUrl)
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim dialog As LoginFormAX = Application.OpenForms.OfType(Of LoginFormAX).FirstOrDefault
-                                   If dialog Is Nothing Then Return
-                                   timer.Stop()
+        AnswerLogin(password)
+        manager.AuthenticateUser()
+        Return manager
+    End Function
+
+    ''' <summary>Answers the next login dialog with the stand-in's user and data source.</summary>
+    Public Shared Sub AnswerLogin(ByVal password As String)
+        Answer(Of LoginFormAX)(Sub(dialog)
                                    dialog.cboDataSource.Text = "DOCS"
                                    dialog.txtUserName.Text = "clerk"
                                    dialog.txtPassword.Text = password
                                    dialog.cmdOK.PerformClick()
                                    If Not dialog.UserHasAuthenticated Then dialog.cmdCancel.PerformClick()
-                               End Sub
-        timer.Start()
-        manager.AuthenticateUser()
-        timer.Dispose()
-        Return manager
-    End Function
+                               End Sub)
+    End Sub
 
     Private Shared Function InvoiceBatch(ByVal manager As TransferManagerAXWeb) As BatchData
         Return New BatchData(manager.NewBatchDataSet("1"), NewFolder())

@@ -1,0 +1,47 @@
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' Answers the program's windows as a user would: the next window that opens and fits gets the
+''' action, run on the window's own thread once the window has settled (seen open on two ticks).
+''' A background timer watches for it, so windows of the scanner form's thread are answered too
+''' while the test thread waits; it gives up after 30 seconds.
+''' </summary>
+Public Module Dialogs
+    Public Sub Answer(Of T As Form)(ByVal action As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal typeName As String = Nothing)
+        Dim watcher As Threading.Timer = Nothing
+        Dim seen As T = Nothing
+        Dim giveUp As Date = Now.AddSeconds(30)
+        watcher = New Threading.Timer(Sub()
+                                          If Now > giveUp Then watcher.Dispose()
+                                          Dim window As T = Nothing
+                                          Try
+                                              window = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title) AndAlso (typeName Is Nothing OrElse f.GetType.Name = typeName))
+                                          Catch ex As InvalidOperationException
+                                              Return ' the list of windows changed while it was read
+                                          End Try
+                                          If window Is Nothing OrElse window IsNot seen Then
+                                              seen = window
+                                              Return
+                                          End If
+                                          watcher.Dispose()
+                                          seen = Nothing
+                                          window.BeginInvoke(action, window)
+                                      End Sub, Nothing, 150, 150)
+    End Sub
+
+    ''' <summary>Answers the next message box with the button of that text.</summary>
+    Public Sub AnswerMessage(ByVal button As String)
+        Answer(Of Form)(Sub(box) Named(Of Button)(box, button).PerformClick(), Nothing, "MessageBoxForm")
+    End Sub
+
+    ''' <summary>A control of a window by its name or its text; with no name, the first of its type.</summary>
+    Public Function Named(Of C As Control)(ByVal window As Control, Optional ByVal name As String = Nothing) As C
+        If name Is Nothing Then Return AllControls(window).OfType(Of C).First
+        Return window.Controls.Find(name, True).OfType(Of C).Concat(AllControls(window).OfType(Of C).Where(Function(b) b.Text.Replace("&", "") = name)).First
+    End Function
+
+    Private Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+End Module

@@ -1,0 +1,262 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports BatchManagement
+Imports DMCore
+Imports ExportLib
+Imports Microsoft.Win32
+Imports ScanPro
+
+''' <summary>
+''' The main window's commands, run as the program runs them, with its own settings (kept in the
+''' registry under the product name) pointing at a batch folder of the test's.
+''' </summary>
+Public Class MainWindowTests
+    Private ReadOnly batchPath As String = NewFolder()
+
+    ''' <summary>The program's settings key: its product name.</summary>
+    Private Shared ReadOnly SettingsKey As String = "Software\" & GetType(frmMain2).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute).First.Product
+
+    ''' <summary>Stores the settings the main window reads when it opens.</summary>
+    Public Shared Sub StoreSettings(ByVal batchPath As String, ByVal target As String, Optional ByVal driver As String = "ISIS")
+        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(SettingsKey)
+            key.SetValue("BatchPath", batchPath)
+            key.SetValue("BatchTransferURL", target)
+            key.SetValue("PurgeWaitDays", "5")
+            key.SetValue("DriverType", driver)
+            key.SetValue("RequireIndexes", "True")
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A stored setting. The key is left open: closing another handle of the key the program
+    ''' holds open makes Mono's registry drop the program's unsaved changes.
+    ''' </summary>
+    Public Shared Function StoredSetting(ByVal name As String) As String
+        Return Registry.CurrentUser.OpenSubKey(SettingsKey).GetValue(name)
+    End Function
+
+    ''' <summary>A local profile with the fields given, as the profile editor saves one.</summary>
+    Public Shared Function NewProfile(ParamArray fieldNames() As String) As ProfileGroup
+        ExportLib.Profile.basepath = New Settings().DoctypeDefinitionsFolder
+        Dim profile As New ProfileGroup
+        profile.AppDef = NewDefinition("0", fieldNames)
+        profile.ProfileName = "Receipts " & profile.ProfileID.ToString.Substring(0, 8)
+        profile.SaveAppDef()
+        Return profile
+    End Function
+
+    Private Function OpenMainWindow(Optional ByVal target As String = "C:\export\") As frmMain2
+        StoreSettings(batchPath, target)
+        Dim window As New frmMain2
+        window.Show()
+        Return window
+    End Function
+
+    ''' <summary>Clicks the toolbar button of the command.</summary>
+    Public Shared Sub Command(ByVal window As frmMain2, ByVal name As String)
+        window.Controls.OfType(Of ToolStrip).First.Items(name).PerformClick()
+    End Sub
+
+    Private Function Batches(ByVal window As frmMain2) As Dictionary(Of String, String)
+        Return window.lvBatches.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.Name, Function(i) i.ImageKey)
+    End Function
+
+    Private Function StoredBatch(Optional ByVal scanned As Boolean = False, Optional ByVal transferred As Date? = Nothing) As BatchData
+        Dim manager As New BatchManager(batchPath, 5)
+        manager.Load()
+        Dim batch As New BatchData(NewProfile("Receipt").GetBatchBase(), batchPath)
+        Dim doc As BatchDocument = batch.CreateNewDocument()
+        doc("Receipt") = "R-1"
+        doc.AddPageFile(PageFile(80, ".jpg"))
+        If scanned Then batch.BatchLevelDataRow("ScanDate") = Now
+        If transferred.HasValue Then batch.BatchLevelDataRow("transferdate") = transferred.Value
+        batch.Save()
+        manager.CheckIN(batch)
+        Return batch
+    End Function
+
+    <Fact>
+    Public Sub ListsTheBatchesWithTheirStateAndExits()
+        Dim fresh As BatchData = StoredBatch()
+        Dim ready As BatchData = StoredBatch(scanned:=True)
+        Dim sent As BatchData = StoredBatch(scanned:=True, transferred:=Now)
+        Dim window As frmMain2 = OpenMainWindow()
+        Assert.Equal(New Dictionary(Of String, String) From {{fresh.GUID, "Warning"}, {ready.GUID, "RWarning"}, {sent.GUID, "OK"}}, Batches(window))
+        Command(window, "Exit")
+        Assert.True(window.IsDisposed)
+    End Sub
+
+    ''' <summary>Picks an entry of the chooser dialog (frmSelectApplication, frmSelectDoctype).</summary>
+    Public Shared Sub AnswerChooser(Of T As Form)(ByVal value As String)
+        Answer(Of T)(Sub(chooser)
+                         Named(Of ListBox)(chooser, "lstApplications").SelectedValue = value
+                         Named(Of Button)(chooser, "cmdSelect").PerformClick()
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub NewBatchFromALocalProfileIsCheckedInAndOpened()
+        Dim profile As ProfileGroup = NewProfile("Receipt", "Amount")
+        Dim window As frmMain2 = OpenMainWindow()
+        Dim opened As String = Nothing
+        AnswerChooser(Of frmSelectApplication)(profile.ProfileID.ToString)
+        Answer(Of frmScan2)(Sub(scan)
+                                opened = scan.Text
+                                scan.Close()
+                            End Sub)
+        Command(window, "New batch")
+        Assert.Equal("Batch Scanner - " & profile.ProfileName, opened)
+        Dim item As ListViewItem = window.lvBatches.Items.Cast(Of ListViewItem).Single
+        Assert.Equal(profile.ProfileName, item.Text)
+        Assert.Equal("Warning", item.ImageKey)
+        Dim batch As BatchData = window.BatchManager.GetBatchData(item.Name)
+        Assert.Equal(profile.ProfileID.ToString, batch.ProfileID)
+        Assert.Equal({"Receipt", "Amount"}, batch.BatchDataset.Tables("ApplicationDefinition").Rows.Cast(Of DataRow).Select(Function(r) r("FieldName").ToString))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub NewBatchFromAServerApplicationWhenTheTargetIsTheServer()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+        DocServerTests.AnswerLogin("scan2026")
+        AnswerChooser(Of frmSelectDoctype)("1")
+        Answer(Of frmScan2)(Sub(scan) scan.Close())
+        Command(window, "New batch")
+        Dim batch As BatchData = window.BatchManager.GetBatchData(window.lvBatches.Items(0).Name)
+        Assert.Equal("1", batch.ApplicationID)
+        Assert.Equal("INVOICES", window.lvBatches.Items(0).Text)
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpenedBatchClosedAsReadyIsCheckedInForTransfer()
+        Dim stored As BatchData = StoredBatch()
+        Dim window As frmMain2 = OpenMainWindow()
+        window.lvBatches.Items(stored.GUID).Selected = True
+        Dim documents As Integer
+        Answer(Of frmScan2)(Sub(scan)
+                                documents = Named(Of TreeView)(scan, "tvDocuments").Nodes.Count
+                                AnswerMessage("Yes")
+                                scan.Close()
+                            End Sub)
+        Command(window, "Open batch")
+        Assert.Equal(1, documents)
+        Assert.Equal("RWarning", window.lvBatches.Items(stored.GUID).ImageKey)
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAsksAndRemovesTheBatch()
+        Dim stored As BatchData = StoredBatch()
+        Dim window As frmMain2 = OpenMainWindow()
+        window.lvBatches.Items(stored.GUID).Selected = True
+        AnswerMessage("Yes")
+        Command(window, "Delete batch")
+        Assert.Empty(window.lvBatches.Items)
+        Assert.False(Directory.Exists(stored.Path))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub PurgeRemovesBatchesTransferredBeforeTheWait()
+        Dim old As BatchData = StoredBatch(scanned:=True, transferred:=Now.AddDays(-9))
+        Dim recent As BatchData = StoredBatch(scanned:=True, transferred:=Now)
+        Dim window As frmMain2 = OpenMainWindow()
+        Command(window, "Purge")
+        Assert.Equal({recent.GUID}, window.lvBatches.Items.Cast(Of ListViewItem).Select(Function(i) i.Name))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TransferExportsReadyBatchesWhenTheTargetIsAFolder()
+        Dim ready As BatchData = StoredBatch(scanned:=True)
+        Dim export As String = NewFolder()
+        Dim profile As New ProfileGroup(Guid.Parse(ready.ProfileID))
+        profile.ExportDef = New ExportOptions With {.ImageDestinationPath = export, .ExportFile = "txt"}
+        profile.SaveExportOptions()
+        Dim window As frmMain2 = OpenMainWindow()
+        Command(window, "Transfer")
+        Assert.Equal({"00000001.tif", "00000001.txt"}, Directory.GetFiles(export).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal("OK", window.lvBatches.Items(ready.GUID).ImageKey)
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TransferSendsReadyBatchesToTheServerWithProgress()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+        DocServerTests.AnswerLogin("scan2026")
+        AnswerChooser(Of frmSelectDoctype)("1")
+        Answer(Of frmScan2)(Sub(scan) scan.Close())
+        Command(window, "New batch")
+        Dim batch As BatchData = window.BatchManager.GetBatchData(window.lvBatches.Items(0).Name)
+        Dim doc As BatchDocument = batch.CreateNewDocument()
+        doc("Invoice Number") = "INV-55"
+        doc.AddPageFile(PageFile(20))
+        batch.BatchLevelDataRow("ScanDate") = Now
+        batch.Save()
+        window.BatchManager.CheckIN(batch)
+        Dim before As Integer = Directory.GetDirectories(DocServerTests.Documents).Length
+        Command(window, "Transfer")
+        Assert.Equal(before + 1, Directory.GetDirectories(DocServerTests.Documents).Length)
+        Assert.Equal("OK", window.lvBatches.Items(batch.GUID).ImageKey)
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SettingsStoreTheTransferTargetTheDialogShows()
+        Dim window As frmMain2 = OpenMainWindow()
+        Answer(Of frmSettings)(Sub(settings)
+                                   Named(Of TextBox)(settings, "txtWebService").Text = DocServerTests.ServerUrl
+                                   Named(Of Button)(settings, "cmdSave").PerformClick()
+                               End Sub)
+        Command(window, "Settings")
+        Assert.Equal(DocServerTests.ServerUrl, StoredSetting("BatchTransferURL"))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AboutAndBarcodeSheetsOpenTheirScreens()
+        Dim window As frmMain2 = OpenMainWindow()
+        Dim product As String = Nothing
+        Answer(Of frmAbout)(Sub(about)
+                                product = Named(Of Label)(about, "lblProduct").Text
+                                about.Close()
+                            End Sub)
+        Command(window, "About")
+        Assert.Equal("ScanPro", product)
+
+        Dim printed As String = NewFolder()
+        Environment.SetEnvironmentVariable("SCANPRO_PRINT_FOLDER", printed)
+        Answer(Of frmBarcodeGenerator)(Sub(sheets)
+                                           Named(Of TextBox)(sheets, "txtValues").Text = "SEP1" & vbNewLine & "SEP2"
+                                           Named(Of Button)(sheets, "cmdPrint").PerformClick()
+                                           sheets.Close()
+                                       End Sub)
+        Command(window, "Barcode sheets")
+        Assert.Equal({"SEP1.png", "SEP2.png"}, Directory.GetFiles(printed).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SelectScannerAndScannerSettingsAreKeptWithTheBatchsProfile()
+        Dim stored As BatchData = StoredBatch()
+        Dim window As frmMain2 = OpenMainWindow()
+        window.lvBatches.Items(stored.GUID).Selected = True
+        Dim feed As String = NewFolder()
+        Answer(Of Form)(Sub(dialog)
+                            Named(Of TextBox)(dialog).Text = feed
+                            Named(Of Button)(dialog, "OK").PerformClick()
+                        End Sub, "Select scanner")
+        Command(window, "Select scanner")
+        Dim profile As New ProfileGroup(Guid.Parse(stored.ProfileID))
+        Assert.Equal("ZaldeRix Folder Scanner", profile.ScanningOptions.DefaultScanner)
+
+        Answer(Of Form)(Sub(dialog)
+                            Named(Of ComboBox)(dialog).SelectedItem = "gray"
+                            Named(Of Button)(dialog, "OK").PerformClick()
+                        End Sub, "Scanner settings")
+        Command(window, "Scanner settings")
+        Assert.Equal("folder=" & feed & ";mode=gray", profile("ZaldeRix Folder Scanner").Trim)
+        window.Close()
+    End Sub
+End Class
