@@ -475,6 +475,8 @@ Public Class frmProfileEditor
     End Sub
 
     Private Sub frmProfileEditor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Mono validates every field on close and cancels it when a bound one holds no number yet.
+        e.Cancel = False
 
         If cboProfiles.SelectedItem Is Nothing Then Exit Sub
 

@@ -215,6 +215,23 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub ProfilesEditsAndSavesAProfile()
+        Dim profile As ProfileGroup = NewProfile("Receipt", "Kind")
+        Dim window As frmMain2 = OpenMainWindow()
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
+                                        profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = profile.ProfileID)
+                                        Named(Of TextBox)(editor, "txtProfileName").Text = "Renamed " & profile.ProfileName
+                                        Named(Of Button)(editor, "Save").PerformClick()
+                                    End Sub)
+        Command(window, "Profiles")
+        Dim saved As New ProfileGroup(profile.ProfileID)
+        Assert.Equal("Renamed " & profile.ProfileName, saved.ProfileName)
+        Assert.Equal({"F1", "F2"}, saved.GetBatchBase().Tables("Document").Columns.Cast(Of DataColumn).Skip(5).Select(Function(c) c.ColumnName))
+        window.Close()
+    End Sub
+
+    <Fact>
     Public Sub AboutAndBarcodeSheetsOpenTheirScreens()
         Dim window As frmMain2 = OpenMainWindow()
         Dim product As String = Nothing
