@@ -16,6 +16,11 @@ Public Class DocServerTests
 
     Public Shared ReadOnly Documents As String = Path.Combine(RepositoryRoot(), "stubs", "DocServer", "documents", "DOCS", "1")
 
+    ''' <summary>How many documents of application 1 the stand-in holds.</summary>
+    Public Shared Function StoredDocuments() As Integer
+        Return If(Directory.Exists(Documents), Directory.GetDirectories(Documents).Length, 0)
+    End Function
+
     Private Shared Function RepositoryRoot() As String
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until Directory.Exists(Path.Combine(dir, "stubs"))
@@ -57,10 +62,10 @@ Public Class DocServerTests
 
         Dim batch As New BatchData(BlankBatch("1", "Invoice Number"), NewFolder())
         batch.CreateNewDocument().AddPageFile(PageFile(40))
-        Dim before As Integer = If(Directory.Exists(Documents), Directory.GetDirectories(Documents).Length, 0)
+        Dim before As Integer = StoredDocuments()
         manager.TransferBatch(batch)
         Assert.True(batch.BatchLevelDataRow.IsNull("TransferDate"))
-        Assert.Equal(before, If(Directory.Exists(Documents), Directory.GetDirectories(Documents).Length, 0))
+        Assert.Equal(before, StoredDocuments())
 
         Assert.True(LogIn("scan2026").Initialize())
         Assert.Equal("DOCS", AxWebServicesClient.Instance.CurrentDataSource)
@@ -97,7 +102,7 @@ Public Class DocServerTests
         Dim second As BatchDocument = batch.CreateNewDocument()
         second("Invoice Number") = "INV-8"
         second.AddPageFile(PageFile(70))
-        Dim before As Integer = If(Directory.Exists(Documents), Directory.GetDirectories(Documents).Length, 0)
+        Dim before As Integer = StoredDocuments()
         Dim progress As New List(Of Decimal)
         AddHandler manager.ProgressMade, Sub(p) progress.Add(p)
 

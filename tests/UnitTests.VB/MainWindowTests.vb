@@ -18,18 +18,18 @@ Public Class MainWindowTests
 
     ''' <summary>Stores the settings the main window reads when it opens.</summary>
     Public Shared Sub StoreSettings(ByVal batchPath As String, ByVal target As String, Optional ByVal driver As String = "ISIS")
-        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(SettingsKey)
-            key.SetValue("BatchPath", batchPath)
-            key.SetValue("BatchTransferURL", target)
-            key.SetValue("PurgeWaitDays", "5")
-            key.SetValue("DriverType", driver)
-            key.SetValue("RequireIndexes", "True")
-        End Using
+        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(SettingsKey)
+        key.SetValue("BatchPath", batchPath)
+        key.SetValue("BatchTransferURL", target)
+        key.SetValue("PurgeWaitDays", "5")
+        key.SetValue("DriverType", driver)
+        key.SetValue("RequireIndexes", "True")
+        key.Flush()
     End Sub
 
     ''' <summary>
-    ''' A stored setting. The key is left open: closing another handle of the key the program
-    ''' holds open makes Mono's registry drop the program's unsaved changes.
+    ''' A stored setting. Keys are left open here: closing a handle of the key the program holds
+    ''' open makes Mono's registry drop the program's unsaved changes.
     ''' </summary>
     Public Shared Function StoredSetting(ByVal name As String) As String
         Return Registry.CurrentUser.OpenSubKey(SettingsKey).GetValue(name)
@@ -195,9 +195,9 @@ Public Class MainWindowTests
         batch.BatchLevelDataRow("ScanDate") = Now
         batch.Save()
         window.BatchManager.CheckIN(batch)
-        Dim before As Integer = Directory.GetDirectories(DocServerTests.Documents).Length
+        Dim before As Integer = DocServerTests.StoredDocuments()
         Command(window, "Transfer")
-        Assert.Equal(before + 1, Directory.GetDirectories(DocServerTests.Documents).Length)
+        Assert.Equal(before + 1, DocServerTests.StoredDocuments())
         Assert.Equal("OK", window.lvBatches.Items(batch.GUID).ImageKey)
         window.Close()
     End Sub
