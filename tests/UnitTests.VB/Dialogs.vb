@@ -5,13 +5,14 @@ Imports System.Windows.Forms
 ''' Answers the program's windows as a user would: the next window that opens and fits gets the
 ''' action, run on the window's own thread once the window has settled (seen open on two ticks).
 ''' A background timer watches for it, so windows of the scanner form's thread are answered too
-''' while the test thread waits; it gives up after 30 seconds.
+''' while the test thread waits; it gives up after three minutes (the first SOAP call of a run
+''' compiles its serializers, which can take long).
 ''' </summary>
 Public Module Dialogs
     Public Sub Answer(Of T As Form)(ByVal action As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal typeName As String = Nothing)
         Dim watcher As Threading.Timer = Nothing
         Dim seen As T = Nothing
-        Dim giveUp As Date = Now.AddSeconds(30)
+        Dim giveUp As Date = Now.AddSeconds(180)
         watcher = New Threading.Timer(Sub()
                                           If Now > giveUp Then watcher.Dispose()
                                           Dim window As T = Nothing
