@@ -7,4 +7,4 @@ dotnet build ScanPro.sln
 bash stubs/DocServer/start.sh
 trap 'kill $(cat stubs/DocServer/server.pid) 2>/dev/null || true' EXIT
 # A hung window must not hold CI for its whole time.
-MONO_IOMAP=all timeout 20m xvfb-run -a dotnet test ScanPro.sln --no-build
+MONO_IOMAP=all timeout 20m xvfb-run -a dotnet test ScanPro.sln --no-build --logger "console;verbosity=normal"

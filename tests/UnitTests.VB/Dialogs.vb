@@ -9,7 +9,17 @@ Imports System.Windows.Forms
 ''' compiles its serializers, which can take long).
 ''' </summary>
 Public Module Dialogs
-    Public Sub Answer(Of T As Form)(ByVal action As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal typeName As String = Nothing)
+    Private ReadOnly watchers As New List(Of Threading.Timer)
+
+    ''' <summary>Stops every watcher still waiting, at the end of a test.</summary>
+    Public Sub StopAnswering()
+        SyncLock watchers
+            watchers.ForEach(Sub(w) w.Dispose())
+            watchers.Clear()
+        End SyncLock
+    End Sub
+
+    Public Sub Answer(Of T As Form)(ByVal action As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal typeName As String = Nothing, Optional ByVal everyOne As Boolean = False)
         Dim watcher As Threading.Timer = Nothing
         Dim seen As T = Nothing
         Dim giveUp As Date = Now.AddSeconds(180)
@@ -25,10 +35,13 @@ Public Module Dialogs
                                               seen = window
                                               Return
                                           End If
-                                          watcher.Dispose()
+                                          If Not everyOne Then watcher.Dispose()
                                           seen = Nothing
                                           window.BeginInvoke(action, window)
                                       End Sub, Nothing, 150, 150)
+        SyncLock watchers
+            watchers.Add(watcher)
+        End SyncLock
     End Sub
 
     ''' <summary>Answers the next message box with the button of that text.</summary>

@@ -40,14 +40,14 @@ Public Class DocServerTests
     End Function
 
     ''' <summary>Answers the next login dialog with the stand-in's user and data source.</summary>
-    Public Shared Sub AnswerLogin(ByVal password As String)
+    Public Shared Sub AnswerLogin(ByVal password As String, Optional ByVal everyOne As Boolean = False)
         Answer(Of LoginFormAX)(Sub(dialog)
                                    dialog.cboDataSource.Text = "DOCS"
                                    dialog.txtUserName.Text = "clerk"
                                    dialog.txtPassword.Text = password
                                    dialog.cmdOK.PerformClick()
                                    If Not dialog.UserHasAuthenticated Then dialog.cmdCancel.PerformClick()
-                               End Sub)
+                               End Sub, everyOne:=everyOne)
     End Sub
 
     Private Shared Function InvoiceBatch(ByVal manager As TransferManagerAXWeb) As BatchData

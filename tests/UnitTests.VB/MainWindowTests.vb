@@ -11,7 +11,18 @@ Imports ScanPro
 ''' registry under the product name) pointing at a batch folder of the test's.
 ''' </summary>
 Public Class MainWindowTests
+    Implements IDisposable
+
     Private ReadOnly batchPath As String = NewFolder()
+    Private ReadOnly windows As New List(Of frmMain2)
+
+    ''' <summary>Leaves no window or watcher behind, also when a test fails.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        StopAnswering()
+        For Each window As frmMain2 In windows
+            If Not window.IsDisposed Then window.Close()
+        Next
+    End Sub
 
     ''' <summary>The program's settings key: its product name.</summary>
     Private Shared ReadOnly SettingsKey As String = "Software\" & GetType(frmMain2).Assembly.GetCustomAttributes(GetType(Reflection.AssemblyProductAttribute), False).Cast(Of Reflection.AssemblyProductAttribute).First.Product
@@ -48,6 +59,7 @@ Public Class MainWindowTests
     Private Function OpenMainWindow(Optional ByVal target As String = "C:\export\") As frmMain2
         StoreSettings(batchPath, target)
         Dim window As New frmMain2
+        windows.Add(window)
         window.Show()
         Return window
     End Function
@@ -118,7 +130,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub NewBatchFromAServerApplicationWhenTheTargetIsTheServer()
         Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
-        DocServerTests.AnswerLogin("scan2026")
+        DocServerTests.AnswerLogin("scan2026", everyOne:=True)
         AnswerChooser(Of frmSelectDoctype)("1")
         Answer(Of frmScan2)(Sub(scan) scan.Close())
         Command(window, "New batch")
@@ -184,7 +196,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub TransferSendsReadyBatchesToTheServerWithProgress()
         Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
-        DocServerTests.AnswerLogin("scan2026")
+        DocServerTests.AnswerLogin("scan2026", everyOne:=True)
         AnswerChooser(Of frmSelectDoctype)("1")
         Answer(Of frmScan2)(Sub(scan) scan.Close())
         Command(window, "New batch")
