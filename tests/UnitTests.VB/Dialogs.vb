@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Answers the program's windows as a user would: the next window that opens and fits gets the
 ''' action, run on the window's own thread once the window has settled (seen open on two ticks).
-''' A background timer watches for it, so windows of the scanner form's thread are answered too
-''' while the test thread waits; it gives up after three minutes (the first SOAP call of a run
+''' A background timer watches for it, so a window is answered also while the test thread waits
+''' on another thread; it gives up after three minutes (the first SOAP call of a run
 ''' compiles its serializers, which can take long).
 ''' </summary>
 Public Module Dialogs

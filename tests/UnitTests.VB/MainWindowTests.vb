@@ -127,14 +127,22 @@ Public Class MainWindowTests
         window.Close()
     End Sub
 
-    <Fact>
-    Public Sub NewBatchFromAServerApplicationWhenTheTargetIsTheServer()
-        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+    ''' <summary>
+    ''' The New batch command when the target is the server: logs in, picks the invoices application
+    ''' and closes the scan window it opens; answers the batch made.
+    ''' </summary>
+    Private Shared Function NewServerBatch(ByVal window As frmMain2) As BatchData
         DocServerTests.AnswerLogin("scan2026", everyOne:=True)
         AnswerChooser(Of frmSelectDoctype)("1")
         Answer(Of frmScan2)(Sub(scan) scan.Close())
         Command(window, "New batch")
-        Dim batch As BatchData = window.BatchManager.GetBatchData(window.lvBatches.Items(0).Name)
+        Return window.BatchManager.GetBatchData(window.lvBatches.Items(0).Name)
+    End Function
+
+    <Fact>
+    Public Sub NewBatchFromAServerApplicationWhenTheTargetIsTheServer()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+        Dim batch As BatchData = NewServerBatch(window)
         Assert.Equal("1", batch.ApplicationID)
         Assert.Equal("INVOICES", window.lvBatches.Items(0).Text)
         window.Close()
@@ -196,11 +204,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub TransferSendsReadyBatchesToTheServerWithProgress()
         Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
-        DocServerTests.AnswerLogin("scan2026", everyOne:=True)
-        AnswerChooser(Of frmSelectDoctype)("1")
-        Answer(Of frmScan2)(Sub(scan) scan.Close())
-        Command(window, "New batch")
-        Dim batch As BatchData = window.BatchManager.GetBatchData(window.lvBatches.Items(0).Name)
+        Dim batch As BatchData = NewServerBatch(window)
         Dim doc As BatchDocument = batch.CreateNewDocument()
         doc("Invoice Number") = "INV-55"
         doc.AddPageFile(PageFile(20))
