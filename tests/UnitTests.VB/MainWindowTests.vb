@@ -30,11 +30,15 @@ Public Class MainWindowTests
     ''' <summary>Stores the settings the main window reads when it opens.</summary>
     Public Shared Sub StoreSettings(ByVal batchPath As String, ByVal target As String, Optional ByVal driver As String = "ISIS")
         Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(SettingsKey)
-        key.SetValue("BatchPath", batchPath)
-        key.SetValue("BatchTransferURL", target)
-        key.SetValue("PurgeWaitDays", "5")
-        key.SetValue("DriverType", driver)
-        key.SetValue("RequireIndexes", "True")
+        Dim values As New Dictionary(Of String, String) From {{"BatchPath", batchPath}, {"BatchTransferURL", target}, {"PurgeWaitDays", "5"}, {"DriverType", driver}, {"RequireIndexes", "True"}}
+        ' Mono's registry tells names apart by case, and the program spells some as it added them
+        ' ("BatchTransferUrl"): every spelling of a name is dropped first.
+        For Each name As String In key.GetValueNames.Where(Function(n) values.Keys.Contains(n, StringComparer.OrdinalIgnoreCase))
+            key.DeleteValue(name)
+        Next
+        For Each setting In values
+            key.SetValue(setting.Key, setting.Value)
+        Next
         key.Flush()
     End Sub
 
