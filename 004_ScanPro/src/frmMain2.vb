@@ -224,26 +224,28 @@ Public Class frmMain2
         End Using
     End Sub
 
-    ''' <summary>The ISIS scanner keeps its choice in a profile: the selected batch's.</summary>
-    Public Sub SelectScanner()
+    ''' <summary>
+    ''' The ISIS scanner keeps its choice and settings in a profile: it is given the selected
+    ''' batch's. False when there is none to give.
+    ''' </summary>
+    Private Function GiveScannerTheSelectedProfile() As Boolean
         If TypeOf gScannerForm Is frmScannerISIS Then
             If SelectedBatch Is Nothing Then
                 MessageBox.Show("Select a batch: the scanner is kept with its profile.")
-                Exit Sub
+                Return False
             End If
             DirectCast(gScannerForm, frmScannerISIS).Profile = New ProfileGroup(Guid.Parse(SelectedBatch.ProfileID))
         End If
+        Return True
+    End Function
+
+    Public Sub SelectScanner()
+        If Not GiveScannerTheSelectedProfile() Then Exit Sub
         gScannerForm.Invoke(New MethodInvoker(AddressOf gScannerForm.SelectScanner))
     End Sub
 
     Public Sub ScannerSettings()
-        If TypeOf gScannerForm Is frmScannerISIS Then
-            If SelectedBatch Is Nothing Then
-                MessageBox.Show("Select a batch: the scanner settings are kept with its profile.")
-                Exit Sub
-            End If
-            DirectCast(gScannerForm, frmScannerISIS).Profile = New ProfileGroup(Guid.Parse(SelectedBatch.ProfileID))
-        End If
+        If Not GiveScannerTheSelectedProfile() Then Exit Sub
         gScannerForm.ShowUI = TwainLib.Twain.ScannerUIOption.UIEnabled
         gScannerForm.Invoke(New MethodInvoker(AddressOf gScannerForm.Scan))
         gScannerForm.ShowUI = TwainLib.Twain.ScannerUIOption.UIDisabled

@@ -32,6 +32,24 @@ namespace ZaldeRix
 
 	public enum DialogType { Modal, Modeless }
 
+	/// <summary>The stand-in's small dialogs: the fields given, then OK and Cancel.</summary>
+	static class StandInDialog
+	{
+		internal static DialogResult Show(string title, params Control[] fields)
+		{
+			using (Form dialog = new Form { Text = title, Width = 420, Height = 160 })
+			{
+				Button ok = new Button { Text = "OK", Left = 230, Top = 80, DialogResult = DialogResult.OK };
+				Button cancel = new Button { Text = "Cancel", Left = 315, Top = 80, DialogResult = DialogResult.Cancel };
+				dialog.Controls.AddRange(fields);
+				dialog.Controls.AddRange(new Control[] { ok, cancel });
+				dialog.AcceptButton = ok;
+				dialog.CancelButton = cancel;
+				return dialog.ShowDialog();
+			}
+		}
+	}
+
 	public class ConfigurationDialogParameter
 	{
 		public ConfigurationDialogParameter(IntPtr owner, DialogType type) { }
@@ -182,22 +200,14 @@ namespace ZaldeRix.PixScan
 		/// <summary>Edits the folder and colour mode.</summary>
 		public DialogResult ShowConfigurationDialog(ConfigurationDialogParameter parameter)
 		{
-			using (Form dialog = new Form { Text = "Scanner settings", Width = 420, Height = 160 })
-			{
-				TextBox folder = new TextBox { Text = Folder, Left = 10, Top = 10, Width = 380 };
-				ComboBox mode = new ComboBox { Left = 10, Top = 40, Width = 120, DropDownStyle = ComboBoxStyle.DropDownList };
-				mode.Items.AddRange(new object[] { "color", "gray", "bw" });
-				mode.SelectedItem = Mode;
-				Button ok = new Button { Text = "OK", Left = 230, Top = 80, DialogResult = DialogResult.OK };
-				Button cancel = new Button { Text = "Cancel", Left = 315, Top = 80, DialogResult = DialogResult.Cancel };
-				dialog.Controls.AddRange(new Control[] { folder, mode, ok, cancel });
-				dialog.AcceptButton = ok;
-				dialog.CancelButton = cancel;
-				DialogResult result = dialog.ShowDialog();
-				if (result == DialogResult.OK)
-					Configuration.StateString = "folder=" + folder.Text + ";mode=" + mode.SelectedItem;
-				return result;
-			}
+			TextBox folder = new TextBox { Text = Folder, Left = 10, Top = 10, Width = 380 };
+			ComboBox mode = new ComboBox { Left = 10, Top = 40, Width = 120, DropDownStyle = ComboBoxStyle.DropDownList };
+			mode.Items.AddRange(new object[] { "color", "gray", "bw" });
+			mode.SelectedItem = Mode;
+			DialogResult result = StandInDialog.Show("Scanner settings", folder, mode);
+			if (result == DialogResult.OK)
+				Configuration.StateString = "folder=" + folder.Text + ";mode=" + mode.SelectedItem;
+			return result;
 		}
 	}
 
@@ -338,25 +348,17 @@ namespace ZaldeRix.Dialogs
 
 		public DialogResult ShowDialog()
 		{
-			using (Form dialog = new Form { Text = "Select scanner", Width = 420, Height = 160 })
+			ComboBox drivers = new ComboBox { Left = 10, Top = 10, Width = 380, DropDownStyle = ComboBoxStyle.DropDownList };
+			drivers.Items.Add(ScanDriver.FolderScannerName);
+			drivers.SelectedIndex = 0;
+			TextBox folder = new TextBox { Text = ScannerFeed.DefaultFolder, Left = 10, Top = 40, Width = 380 };
+			DialogResult result = StandInDialog.Show("Select scanner", drivers, folder);
+			if (result == DialogResult.OK)
 			{
-				ComboBox drivers = new ComboBox { Left = 10, Top = 10, Width = 380, DropDownStyle = ComboBoxStyle.DropDownList };
-				drivers.Items.Add(ScanDriver.FolderScannerName);
-				drivers.SelectedIndex = 0;
-				TextBox folder = new TextBox { Text = ScannerFeed.DefaultFolder, Left = 10, Top = 40, Width = 380 };
-				Button ok = new Button { Text = "OK", Left = 230, Top = 80, DialogResult = DialogResult.OK };
-				Button cancel = new Button { Text = "Cancel", Left = 315, Top = 80, DialogResult = DialogResult.Cancel };
-				dialog.Controls.AddRange(new Control[] { drivers, folder, ok, cancel });
-				dialog.AcceptButton = ok;
-				dialog.CancelButton = cancel;
-				DialogResult result = dialog.ShowDialog();
-				if (result == DialogResult.OK)
-				{
-					ScannerFeed.ChosenFolder = folder.Text;
-					ScanDriver = new ScanDriver(folder.Text);
-				}
-				return result;
+				ScannerFeed.ChosenFolder = folder.Text;
+				ScanDriver = new ScanDriver(folder.Text);
 			}
+			return result;
 		}
 	}
 }
