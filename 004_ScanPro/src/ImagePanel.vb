@@ -36,7 +36,8 @@ Public Class ImagePanel
             picturebox1.Image = Nothing
         End If
 
-        WebBrowser1.Url = Nothing
+        ' Mono's browser has no engine: its Url stays Nothing and setting Nothing throws.
+        If WebBrowser1.Url IsNot Nothing Then WebBrowser1.Url = Nothing
         WebBrowser1.Visible = False
 
     End Sub

@@ -160,7 +160,7 @@ namespace ZaldeRix.PixScan
 		internal string Get(string key, string otherwise)
 		{
 			foreach (string part in (StateString ?? "").Split(';'))
-				if (part.StartsWith(key + "=")) return part.Substring(key.Length + 1);
+				if (part.StartsWith(key + "=")) return part.Substring(key.Length + 1).Trim();
 			return otherwise;
 		}
 	}

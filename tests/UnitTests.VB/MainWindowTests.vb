@@ -10,7 +10,7 @@ Imports ScanPro
 ''' The main window's commands, run as the program runs them, with its own settings (kept in the
 ''' registry under the product name) pointing at a batch folder of the test's.
 ''' </summary>
-Public Class MainWindowTests
+Partial Public Class MainWindowTests
     Implements IDisposable
 
     Private ReadOnly batchPath As String = NewFolder()

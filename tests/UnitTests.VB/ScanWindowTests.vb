@@ -1,0 +1,90 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports DMCore
+Imports ScanPro
+
+''' <summary>
+''' The scan window's jobs, run in the window the main window's Open batch command opens, with the
+''' scanner stand-ins feeding pages the tests draw.
+''' </summary>
+Partial Public Class MainWindowTests
+
+    ''' <summary>A scanner feed folder holding pages of the shades given (0 black, 255 white).</summary>
+    Private Shared Function Feed(ParamArray shades() As Integer) As String
+        Dim folder As String = NewFolder()
+        For i As Integer = 0 To shades.Length - 1
+            File.Copy(PageFile(shades(i)), folder & "page" & i & ".png")
+        Next
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' Opens the stored batch's scan window with the scanner driver given feeding from the folder,
+    ''' runs the action in it and closes it, answering No to the ready question.
+    ''' </summary>
+    Private Sub InScanWindow(ByVal batch As BatchData, ByVal action As Action(Of frmScan2), Optional ByVal feedFolder As String = Nothing, Optional ByVal driver As String = "ISIS")
+        Dim profile As New ProfileGroup(Guid.Parse(batch.ProfileID))
+        profile.ScanningOptions.DefaultScanner = "ZaldeRix Folder Scanner"
+        profile.SaveScanFormOptions()
+        profile("ZaldeRix Folder Scanner") = "folder=" & feedFolder & ";mode=color"
+        Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", feedFolder)
+        StoreSettings(batchPath, "C:\export\", driver)
+        Dim window As New frmMain2
+        windows.Add(window)
+        window.Show()
+        window.lvBatches.Items(batch.GUID).Selected = True
+        Dim failure As Exception = Nothing
+        Answer(Of frmScan2)(Sub(scan)
+                                Try
+                                    action(scan)
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                                AnswerMessage("No")
+                                scan.Close()
+                            End Sub)
+        Command(window, "Open batch")
+        window.Close()
+        If failure IsNot Nothing Then Throw failure
+    End Sub
+
+    ''' <summary>Clicks a toolbar button of the scan window.</summary>
+    Private Shared Sub Click(ByVal scan As frmScan2, ByVal button As String)
+        Dim bar As ToolBar = Named(Of ToolBar)(scan)
+        Dim b As ToolBarButton = bar.Buttons.Cast(Of ToolBarButton).First(Function(x) x.Name = button)
+        If b.Style = ToolBarButtonStyle.ToggleButton Then b.Pushed = Not b.Pushed
+        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(b)})
+    End Sub
+
+    ''' <summary>
+    ''' Starts a scan with the Scan button and waits for the scanner to finish; the ISIS scanner
+    ''' asks whether to go on when its feeder is empty, and is told No.
+    ''' </summary>
+    Private Shared Sub ScanWith(ByVal window As frmScan2, ByVal mode As String, Optional ByVal isis As Boolean = True)
+        If isis Then AnswerMessage("No")
+        Named(Of RadioButton)(window, mode).Checked = True
+        Named(Of Button)(window, "cmdNewDoc").PerformClick()
+        Dim giveUp As Date = Now.AddSeconds(60)
+        Do
+            Application.DoEvents()
+        Loop Until window.Enabled Or Now > giveUp
+    End Sub
+
+    ''' <summary>The pages of each document in the window's tree, as their file names.</summary>
+    Private Shared Function Tree(ByVal scan As frmScan2) As String()()
+        Return Named(Of TreeView)(scan, "tvDocuments").Nodes.Cast(Of TreeNode).Select(Function(d) d.Nodes.Cast(Of TreeNode).Select(Function(p) CType(p.Tag, DataRow)("filename").ToString).ToArray).ToArray
+    End Function
+
+    <Fact>
+    Public Sub ScanNewDocumentAddsTheFeedsPagesAsJpegFiles()
+        Dim batch As BatchData = StoredBatch()
+        Dim pages As String()() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                ScanWith(scan, "optNewDoc")
+                                pages = Tree(scan)
+                            End Sub, Feed(200, 100))
+        Assert.Equal(2, pages.Length)
+        Assert.Equal({"00000002.jpg", "00000003.jpg"}, pages(1))
+        Assert.True(File.Exists(batch.Path.TrimEnd("\"c) & "/00000003.jpg"))
+    End Sub
+End Class
