@@ -1,5 +1,5 @@
 // Stand-in for the TWAIN scanning library, which can't be had here: its source "scans" the image
-// files of a folder (ScannerFeed; SCANPRO_SCANNER_FOLDER names it), raising ImageReady with a
+// files of a folder (ScannerFeed; SCANPRO_SCANNER_FOLDER names it; the ISIS stand-in's choice is its own), raising ImageReady with a
 // handle for each page and then ScanComplete. A handle turns back into its bitmap, once, through
 // GetBitmapFromHandle on any Twain instance.
 using System;
@@ -27,7 +27,7 @@ namespace TwainLib
 
 		public void SCAN(ScannerUIOption ui)
 		{
-			foreach (Bitmap page in ScannerFeed.Pages(ScannerFeed.DefaultFolder))
+			foreach (Bitmap page in ScannerFeed.Pages(ScannerFeed.ConfiguredFolder))
 				if (ImageReady != null) ImageReady(GCHandle.ToIntPtr(GCHandle.Alloc(page)));
 			if (ScanComplete != null) ScanComplete();
 		}

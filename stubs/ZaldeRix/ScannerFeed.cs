@@ -16,15 +16,15 @@ namespace ScannerStandIn
 		/// <summary>The folder last named in the select-scanner dialog, as a driver keeps its choice.</summary>
 		public static string ChosenFolder;
 
-		/// <summary>
-		/// The chosen folder, else the one SCANPRO_SCANNER_FOLDER names, else ScanPro/ScannerFeed in
-		/// the home folder.
-		/// </summary>
-		public static string DefaultFolder
+		/// <summary>The chosen folder, else the configured one.</summary>
+		public static string DefaultFolder { get { return ChosenFolder ?? ConfiguredFolder; } }
+
+		/// <summary>The folder SCANPRO_SCANNER_FOLDER names, else ScanPro/ScannerFeed in the home folder.</summary>
+		public static string ConfiguredFolder
 		{
 			get
 			{
-				return ChosenFolder ?? Environment.GetEnvironmentVariable("SCANPRO_SCANNER_FOLDER")
+				return Environment.GetEnvironmentVariable("SCANPRO_SCANNER_FOLDER")
 					?? Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "ScanPro", "ScannerFeed");
 			}
 		}

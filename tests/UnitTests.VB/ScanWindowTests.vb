@@ -87,4 +87,32 @@ Partial Public Class MainWindowTests
         Assert.Equal({"00000002.jpg", "00000003.jpg"}, pages(1))
         Assert.True(File.Exists(batch.Path.TrimEnd("\"c) & "/00000003.jpg"))
     End Sub
+
+    <Fact>
+    Public Sub DroppedFilesAreImportedAMultiPageTiffPageByPage()
+        Dim batch As BatchData = StoredBatch()
+        Dim tiff As String = Path.GetTempFileName() & ".tif"
+        TiffLibTests.WriteGreyTiff(tiff, 40, 30, 20, 200)
+        Dim pages As String()() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                Dim dropped As New DataObject(DataFormats.FileDrop, New String() {tiff, PageFile(90, ".jpg")})
+                                GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Named(Of TreeView)(scan, "tvDocuments"), {New DragEventArgs(dropped, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+                                pages = Tree(scan)
+                            End Sub)
+        Assert.Equal({"00000001.jpg", "00000002.jpg", "00000003.jpg"}, pages(0))
+        Assert.Equal({"00000004.jpg"}, pages(1))
+        Assert.Equal(4, Directory.GetFiles(batch.Path.TrimEnd("\"c), "*.jpg").Length)
+    End Sub
+
+    <Fact>
+    Public Sub TwainScanInsertsBeforeTheSelectedPageAndAppends()
+        Dim batch As BatchData = StoredBatch()
+        Dim pages As String()() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                ScanWith(scan, "optInsert", isis:=False)
+                                ScanWith(scan, "optAppend", isis:=False)
+                                pages = Tree(scan)
+                            End Sub, Feed(150), "TWAIN")
+        Assert.Equal({"00000002.jpg", "00000001.jpg", "00000003.jpg"}, pages.Single)
+    End Sub
 End Class
