@@ -113,6 +113,8 @@ Public Class BatchViewPage
     End Property
 
     Public Sub AddThumbnailImage(ByVal skey As String, ByVal oImage As Image)
+        ' Mono's image list copies an image only once its handle exists; the caller disposes it.
+        Dim imageListHandle As IntPtr = Me.TreeView.ImageList.Handle
         ' Replacing an existing key keeps one image per page file when thumbnails are rebuilt.
         If Me.TreeView.ImageList.Images.ContainsKey(skey) Then
             Me.TreeView.ImageList.Images(Me.TreeView.ImageList.Images.IndexOfKey(skey)) = oImage
@@ -126,17 +128,21 @@ Public Class BatchViewPage
     Public Sub ShowThumbnail(ByVal forceRefresh As Boolean)
         Dim thumbImage As Image = Nothing
         If File.Exists(ThumbnailPath) And Not forceRefresh Then
-            ' Image.FromFile keeps the file locked until the image is disposed below.
-            thumbImage = Image.FromFile(ThumbnailPath)
+            ' Files are read and written through streams: Mono's GDI+ takes a path as it is, and
+            ' the batch paths end in a backslash.
+            thumbImage = Image.FromStream(New MemoryStream(File.ReadAllBytes(ThumbnailPath)))
         ElseIf File.Exists(Filepath) Then
-            Dim pageImage As Image = Image.FromFile(Filepath)
+            Dim pageImage As Image = Image.FromStream(New MemoryStream(File.ReadAllBytes(Filepath)))
             ' Thumbnails are 80 by 110 pixels and cached as JPEG beside the page, so later
             ' calls without forceRefresh read the cache instead of the full image.
             thumbImage = pageImage.GetThumbnailImage(80, 110, New Image.GetThumbnailImageAbort(AddressOf getThumbNailCallback), IntPtr.Zero)
-            thumbImage.Save(ThumbnailPath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using thumbFile As New FileStream(ThumbnailPath, FileMode.Create)
+                thumbImage.Save(thumbFile, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
             pageImage.Dispose()
         End If
-        If thumbImage Is Nothing Then Exit Sub
+        ' Without thumbnails shown the tree has no image list; the cached file is still renewed.
+        If thumbImage Is Nothing OrElse Me.TreeView.ImageList Is Nothing Then Exit Sub
         ' Invoke runs AddThumbnailImage on the UI thread and waits for it. This lets the
         ' method run on a worker thread, and the dispose below happens only after the image
         ' list has been updated. The key is the page's file name.

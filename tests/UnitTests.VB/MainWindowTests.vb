@@ -77,13 +77,15 @@ Partial Public Class MainWindowTests
         Return window.lvBatches.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.Name, Function(i) i.ImageKey)
     End Function
 
-    Private Function StoredBatch(Optional ByVal scanned As Boolean = False, Optional ByVal transferred As Date? = Nothing) As BatchData
+    Private Function StoredBatch(Optional ByVal scanned As Boolean = False, Optional ByVal transferred As Date? = Nothing, Optional ByVal pages As Integer = 1) As BatchData
         Dim manager As New BatchManager(batchPath, 5)
         manager.Load()
         Dim batch As New BatchData(NewProfile("Receipt").GetBatchBase(), batchPath)
         Dim doc As BatchDocument = batch.CreateNewDocument()
         doc("Receipt") = "R-1"
-        doc.AddPageFile(PageFile(80, ".jpg"))
+        For i As Integer = 1 To pages
+            doc.AddPageFile(PageFile(80, ".jpg"))
+        Next
         If scanned Then batch.BatchLevelDataRow("ScanDate") = Now
         If transferred.HasValue Then batch.BatchLevelDataRow("transferdate") = transferred.Value
         batch.Save()

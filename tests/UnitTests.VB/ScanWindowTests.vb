@@ -48,6 +48,16 @@ Partial Public Class MainWindowTests
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ''' <summary>Raises a control's event (as On... raises it) as the user's mouse or keys would.</summary>
+    Private Shared Sub Raise(ByVal target As Control, ByVal raiser As String, ByVal args As EventArgs)
+        GetType(Control).GetMethod(raiser, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
+    End Sub
+
+    ''' <summary>Clicks an item of the scan window's context menus.</summary>
+    Private Shared Sub ClickMenu(ByVal scan As frmScan2, ByVal item As String)
+        CType(GetType(frmScan2).GetProperty(item, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(scan), MenuItem).PerformClick()
+    End Sub
+
     ''' <summary>Clicks a toolbar button of the scan window.</summary>
     Private Shared Sub Click(ByVal scan As frmScan2, ByVal button As String)
         Dim bar As ToolBar = Named(Of ToolBar)(scan)
@@ -96,7 +106,7 @@ Partial Public Class MainWindowTests
         Dim pages As String()() = Nothing
         InScanWindow(batch, Sub(scan)
                                 Dim dropped As New DataObject(DataFormats.FileDrop, New String() {tiff, PageFile(90, ".jpg")})
-                                GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Named(Of TreeView)(scan, "tvDocuments"), {New DragEventArgs(dropped, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+                                Raise(Named(Of TreeView)(scan, "tvDocuments"), "OnDragDrop", New DragEventArgs(dropped, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
                                 pages = Tree(scan)
                             End Sub)
         Assert.Equal({"00000001.jpg", "00000002.jpg", "00000003.jpg"}, pages(0))
@@ -114,5 +124,72 @@ Partial Public Class MainWindowTests
                                 pages = Tree(scan)
                             End Sub, Feed(150), "TWAIN")
         Assert.Equal({"00000002.jpg", "00000001.jpg", "00000003.jpg"}, pages.Single)
+    End Sub
+
+    <Fact>
+    Public Sub DocumentsAreSplitAtAPageMergedAndTheirPagesDeleted()
+        Dim batch As BatchData = StoredBatch(pages:=3)
+        Dim split, merged, deleted As String()()
+        Dim ordinals As IEnumerable(Of Integer) = Nothing
+        InScanWindow(batch, Sub(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                tv.SelectedNode = tv.Nodes(0).Nodes(1)
+                                ClickMenu(scan, "DocumentBreakMenuItem")
+                                split = Tree(scan)
+                                tv.SelectedNode = tv.Nodes(1)
+                                ClickMenu(scan, "mnuMergeDocument")
+                                merged = Tree(scan)
+                                tv.SelectedNode = tv.Nodes(0).Nodes(0)
+                                AnswerMessage("Yes")
+                                Raise(tv, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                                deleted = Tree(scan)
+                                ordinals = tv.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(p) CInt(CType(p.Tag, DataRow)("Ordinal"))).ToList
+                            End Sub)
+        Assert.Equal({({"00000001.jpg"}), ({"00000002.jpg", "00000003.jpg"})}, split)
+        Assert.Equal({({"00000001.jpg", "00000002.jpg", "00000003.jpg"})}, merged)
+        Assert.Equal({({"00000002.jpg", "00000003.jpg"})}, deleted)
+        Assert.Equal({1, 2}, ordinals)
+        Assert.False(File.Exists(batch.Path.TrimEnd("\"c) & "/00000001.jpg"))
+    End Sub
+
+    Private Shared Function PageSize(ByVal batch As BatchData, ByVal file As String) As Size
+        Return Image.FromStream(New MemoryStream(IO.File.ReadAllBytes(batch.Path.TrimEnd("\"c) & "/" & file))).Size
+    End Function
+
+    <Fact>
+    Public Sub PagesAreRotatedZoomedFittedAndShownAsThumbnails()
+        Dim batch As BatchData = StoredBatch(pages:=2)
+        Dim widths As New List(Of Integer)
+        Dim thumbnails As String() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                Dim shown As PictureBox = Named(Of ImagePanel)(scan).picturebox1
+                                tv.SelectedNode = tv.Nodes(0).Nodes(0)
+                                Click(scan, "btnRotate")
+                                widths.Add(shown.Width)
+                                Click(scan, "btnZoomIn")
+                                widths.Add(shown.Width)
+                                Click(scan, "btnFitToWidth")
+                                widths.Add(Named(Of ImagePanel)(scan).Width - 10 - shown.Width)
+                                tv.CheckBoxes = True
+                                tv.Nodes(0).Nodes(1).Checked = True
+                                Answer(Of frmRotationDialog)(Sub(dialog)
+                                                                 Named(Of RadioButton)(dialog, "RadioButton270").Checked = True
+                                                                 Named(Of Button)(dialog, "OK_Button").PerformClick()
+                                                             End Sub)
+                                Click(scan, "btnRotate")
+                                Click(scan, "btnThumbnails")
+                                Dim giveUp As Date = Now.AddSeconds(30)
+                                Do
+                                    Application.DoEvents()
+                                Loop Until tv.ImageList.Images.Count = 3 Or Now > giveUp
+                                thumbnails = tv.ImageList.Images.Keys.Cast(Of String).ToArray
+                            End Sub)
+        Assert.Equal(New Size(40, 60), PageSize(batch, "00000001.jpg"))
+        Assert.Equal(New Size(40, 60), PageSize(batch, "00000002.jpg"))
+        Assert.InRange(widths(1), widths(0) * 1.25 - 1, widths(0) * 1.25 + 1)
+        Assert.Equal(0, widths(2))
+        Assert.Equal({"ReceiptThumbnail", "00000001.jpg", "00000002.jpg"}, thumbnails)
+        Assert.True(File.Exists(batch.Path.TrimEnd("\"c) & "/00000002-tn.jpg"))
     End Sub
 End Class
