@@ -512,6 +512,8 @@ Public Class frmScan2
                     Me.Close()
                 Case "btnThumbnails"
                     toggleThumbnails()
+                Case "btnIgnoreBlankBacks"
+                    tvDocuments.Profile.DocProcOptions.IgnoreBlankBacks = btnIgnoreBlankBacks.Pushed
 
             End Select
 

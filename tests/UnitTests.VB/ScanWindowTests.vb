@@ -9,13 +9,41 @@ Imports ScanPro
 ''' </summary>
 Partial Public Class MainWindowTests
 
-    ''' <summary>A scanner feed folder holding pages of the shades given (0 black, 255 white).</summary>
-    Private Shared Function Feed(ParamArray shades() As Integer) As String
+    ''' <summary>A scanner feed folder holding the pages, in their order.</summary>
+    Private Shared Function Feed(ParamArray pages() As Bitmap) As String
         Dim folder As String = NewFolder()
-        For i As Integer = 0 To shades.Length - 1
-            File.Copy(PageFile(shades(i)), folder & "page" & i & ".png")
+        For i As Integer = 0 To pages.Length - 1
+            pages(i).Save(folder & "page" & i & ".png", ImageFormat.Png)
         Next
         Return folder
+    End Function
+
+    Private Shared Function Blank() As Bitmap
+        Dim page As New Bitmap(425, 550)
+        Graphics.FromImage(page).Clear(Color.White)
+        Return page
+    End Function
+
+    ''' <summary>A page with lines of writing.</summary>
+    Private Shared Function Written() As Bitmap
+        Dim page As Bitmap = Blank()
+        Dim random As New Random(7)
+        Using g As Graphics = Graphics.FromImage(page)
+            For line As Integer = 0 To 19
+                For x As Integer = 40 To 380 Step 12
+                    g.DrawLine(Pens.Black, x, 60 + line * 24, x + random.Next(3, 10), 50 + line * 24 + random.Next(0, 14))
+                Next
+            Next
+        End Using
+        Return page
+    End Function
+
+    ''' <summary>A page with a Code 128 barcode of the text in its top left quarter, at (40, 40).</summary>
+    Private Shared Function WithBarcode(ByVal text As String) As Bitmap
+        Dim page As Bitmap = Blank()
+        Dim writer As New ZXing.BarcodeWriter With {.Format = ZXing.BarcodeFormat.CODE_128, .Options = New ZXing.Common.EncodingOptions With {.Height = 60, .Width = 160, .PureBarcode = True}}
+        Graphics.FromImage(page).DrawImage(writer.Write(text), 40, 40)
+        Return page
     End Function
 
     ''' <summary>
@@ -92,7 +120,7 @@ Partial Public Class MainWindowTests
         InScanWindow(batch, Sub(scan)
                                 ScanWith(scan, "optNewDoc")
                                 pages = Tree(scan)
-                            End Sub, Feed(200, 100))
+                            End Sub, Feed(Written(), Written()))
         Assert.Equal(2, pages.Length)
         Assert.Equal({"00000002.jpg", "00000003.jpg"}, pages(1))
         Assert.True(File.Exists(batch.Path.TrimEnd("\"c) & "/00000003.jpg"))
@@ -122,7 +150,7 @@ Partial Public Class MainWindowTests
                                 ScanWith(scan, "optInsert", isis:=False)
                                 ScanWith(scan, "optAppend", isis:=False)
                                 pages = Tree(scan)
-                            End Sub, Feed(150), "TWAIN")
+                            End Sub, Feed(Written()), "TWAIN")
         Assert.Equal({"00000002.jpg", "00000001.jpg", "00000003.jpg"}, pages.Single)
     End Sub
 
@@ -191,5 +219,36 @@ Partial Public Class MainWindowTests
         Assert.Equal(0, widths(2))
         Assert.Equal({"ReceiptThumbnail", "00000001.jpg", "00000002.jpg"}, thumbnails)
         Assert.True(File.Exists(batch.Path.TrimEnd("\"c) & "/00000002-tn.jpg"))
+    End Sub
+
+    ''' <summary>Answers the separator settings dialog with the type, blank-page threshold and pages per document given.</summary>
+    Private Shared Sub SetSeparator(ByVal scan As frmScan2, ByVal type As String, ByVal threshold As String, ByVal pages As String, ByVal dropSeparators As Boolean)
+        Answer(Of frmSeparatorSettings)(Sub(dialog)
+                                            Named(Of CheckBox)(dialog, "chkSeparate").Checked = True
+                                            Named(Of ComboBox)(dialog, "cboSeparatorTypes").SelectedItem = type
+                                            Named(Of TextBox)(dialog, "txtBlankPageThreshold").Text = threshold
+                                            Named(Of TextBox)(dialog, "txtPagesPerDocument").Text = pages
+                                            Named(Of CheckBox)(dialog, "chkDeleteSeparators").Checked = dropSeparators
+                                            Named(Of Button)(dialog, "cmdSave").PerformClick()
+                                        End Sub)
+        Click(scan, "btnSeparatorSettings")
+    End Sub
+
+    <Fact>
+    Public Sub ScansAreSeparatedAtBlankPagesAndFixedCountsWithBlankBacksDropped()
+        Dim batch As BatchData = StoredBatch()
+        Dim atBlanks, atCounts As String()()
+        InScanWindow(batch, Sub(scan)
+                                SetSeparator(scan, "Blank Page", "10000", "0", True)
+                                ScanWith(scan, "optAppend", isis:=False)
+                                atBlanks = Tree(scan)
+                                Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(Written(), Blank(), Written(), Blank()))
+                                SetSeparator(scan, "Fixed Number of Pages", "10000", "1", False)
+                                Click(scan, "btnIgnoreBlankBacks")
+                                ScanWith(scan, "optNewDoc", isis:=False)
+                                atCounts = Tree(scan)
+                            End Sub, Feed(Written(), Blank(), Written()), "TWAIN")
+        Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg"})}, atBlanks)
+        Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg"}), ({"00000004.jpg"}), ({"00000005.jpg"})}, atCounts)
     End Sub
 End Class
