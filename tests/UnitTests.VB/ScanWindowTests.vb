@@ -251,4 +251,34 @@ Partial Public Class MainWindowTests
         Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg"})}, atBlanks)
         Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg"}), ({"00000004.jpg"}), ({"00000005.jpg"})}, atCounts)
     End Sub
+
+    <Fact>
+    Public Sub ABarcodeZoneDrawnOnAPageFillsItsFieldAndSeparatesLaterScans()
+        Dim batch As BatchData = StoredBatch()
+        Dim pages As String()() = Nothing
+        Dim values As String() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                ScanWith(scan, "optAppend", isis:=False)
+                                AnswerMessage("OK")
+                                Click(scan, "btnBarcode")
+                                Dim shown As PictureBox = Named(Of ImagePanel)(scan).picturebox1
+                                Dim scale As Double = shown.Width / 425
+                                AnswerMessage("OK")
+                                Answer(Of frmSelectField)(Sub(dialog)
+                                                              Named(Of ListBox)(dialog, "lstFields").SelectedIndex = 0
+                                                              Named(Of Button)(dialog, "cmdSelect").PerformClick()
+                                                          End Sub)
+                                Raise(shown, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(20 * scale), CInt(20 * scale), 0))
+                                Raise(shown, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, CInt(220 * scale), CInt(120 * scale), 0))
+                                Raise(shown, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(220 * scale), CInt(120 * scale), 0))
+                                Click(scan, "btnBarcode")
+                                Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(WithBarcode("INV-2"), Written(), WithBarcode("INV-3")))
+                                ScanWith(scan, "optAppend", isis:=False)
+                                pages = Tree(scan)
+                                values = Named(Of TreeView)(scan, "tvDocuments").Nodes.Cast(Of TreeNode).Select(Function(d) CType(d.Tag, DataRow)("F1").ToString).ToArray
+                            End Sub, Feed(WithBarcode("INV-1")), "TWAIN")
+        Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg", "00000004.jpg"}), ({"00000005.jpg"})}, pages)
+        Assert.Equal({"INV-1", "INV-2", "INV-3"}, values)
+        Assert.Equal("F1", CType(New ProfileGroup(Guid.Parse(batch.ProfileID)).RecognitionDefinition, Recognition.IRecognitionDefZonal).RecognitionZones(1).Name)
+    End Sub
 End Class
