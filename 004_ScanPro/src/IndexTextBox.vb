@@ -17,10 +17,14 @@ Public Class IndexTextBox
     Public Sub New(ByRef TextBoxDataBinding As Binding, ByVal FieldOptions As Integer)
         ' Attached before the binding is added so the first control update is caught.
         AddHandler TextBoxDataBinding.BindingComplete, AddressOf BindingComplete
+        ' An empty field is stored as the binding's DataSourceNullValue (DBNull), as .NET does; Mono
+        ' would store "".
+        AddHandler TextBoxDataBinding.Parse, Sub(binding, e) If "".Equals(e.Value) Then e.Value = CType(binding, Binding).DataSourceNullValue
         Me.DataBindings.Add(TextBoxDataBinding)
         AddHandler Me.Validating, AddressOf ValidateOptions
         AddHandler TypeValidationCompleted, AddressOf IndexValidationHandler
         Options = FieldOptions
+        Me.ReadOnly = (FieldOptions And IndexOptionsEnum.ReadOnly) <> 0
     End Sub
     Public Property Options() As Integer Implements IDataEntryBox.Options
 

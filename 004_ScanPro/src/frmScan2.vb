@@ -184,7 +184,7 @@ Public Class frmScan2
 
             ' This pushes any pending edit in the index controls into the current row. Without it,
             ' the required-field and date checks and the save would miss the last typed value.
-            bmIndexBinder.EndCurrentEdit()
+            EndIndexEdit()
 
             ' ScanDate is only touched for a batch that has documents and no transferdate. A set
             ' ScanDate marks the batch ready, and a null ScanDate keeps it back. The save below
@@ -1031,10 +1031,21 @@ Public Class frmScan2
         CType(Me.tvDocuments.SelectedNode, BatchViewDoc).Delete()
     End Sub
 
+    ''' <summary>
+    ''' Commits the index controls' edits to the current row. .NET's EndCurrentEdit reads the bound
+    ''' controls first; Mono's does not, so each binding writes its value before it.
+    ''' </summary>
+    Private Sub EndIndexEdit()
+        For Each fieldBinding As Binding In bmIndexBinder.Bindings
+            fieldBinding.WriteValue()
+        Next
+        bmIndexBinder.EndCurrentEdit()
+    End Sub
+
     Private Sub LookupKeyReference()
         ' The current edit is committed so the lookup gets the document row with the latest typed
         ' values.
-        bmIndexBinder.EndCurrentEdit()
+        EndIndexEdit()
         AXTransferMan.KeyRefLookup(tvDocuments.oBatchData.DocumentsSorted(Me.tvDocuments.SelectedDocumentNode.Index), tvDocuments.oBatchData.ApplicationID)
 
     End Sub

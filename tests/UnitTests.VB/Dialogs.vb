@@ -19,7 +19,7 @@ Public Module Dialogs
         End SyncLock
     End Sub
 
-    Public Sub Answer(Of T As Form)(ByVal action As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal typeName As String = Nothing, Optional ByVal everyOne As Boolean = False)
+    Public Sub Answer(Of T As Form)(ByVal action As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal typeName As String = Nothing, Optional ByVal everyOne As Boolean = False, Optional ByVal fits As Func(Of T, Boolean) = Nothing)
         Dim watcher As Threading.Timer = Nothing
         Dim seen As T = Nothing
         Dim giveUp As Date = Now.AddSeconds(180)
@@ -27,7 +27,7 @@ Public Module Dialogs
                                           If Now > giveUp Then watcher.Dispose()
                                           Dim window As T = Nothing
                                           Try
-                                              window = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title) AndAlso (typeName Is Nothing OrElse f.GetType.Name = typeName))
+                                              window = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso (title Is Nothing OrElse f.Text = title) AndAlso (typeName Is Nothing OrElse f.GetType.Name = typeName) AndAlso (fits Is Nothing OrElse fits(f)))
                                           Catch ex As InvalidOperationException
                                               Return ' the list of windows changed while it was read
                                           End Try
@@ -44,9 +44,9 @@ Public Module Dialogs
         End SyncLock
     End Sub
 
-    ''' <summary>Answers the next message box with the button of that text.</summary>
+    ''' <summary>Answers the next message box that has a button of that text with it.</summary>
     Public Sub AnswerMessage(ByVal button As String)
-        Answer(Of Form)(Sub(box) Named(Of Button)(box, button).PerformClick(), Nothing, "MessageBoxForm")
+        Answer(Of Form)(Sub(box) Named(Of Button)(box, button).PerformClick(), Nothing, "MessageBoxForm", fits:=Function(box) AllControls(box).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = button))
     End Sub
 
     ''' <summary>A control of a window by its name or its text; with no name, the first of its type.</summary>

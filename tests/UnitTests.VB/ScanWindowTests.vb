@@ -281,4 +281,40 @@ Partial Public Class MainWindowTests
         Assert.Equal({"INV-1", "INV-2", "INV-3"}, values)
         Assert.Equal("F1", CType(New ProfileGroup(Guid.Parse(batch.ProfileID)).RecognitionDefinition, Recognition.IRecognitionDefZonal).RecognitionZones(1).Name)
     End Sub
+
+    <Fact>
+    Public Sub ServerFieldsLookUpKeyReferencesAndKeepAnUnindexedBatchBack()
+        StoreSettings(batchPath, DocServerTests.ServerUrl, "TWAIN")
+        Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(Written()))
+        Dim window As New frmMain2
+        windows.Add(window)
+        window.Show()
+        Dim supplier As String = Nothing, departments As Object() = Nothing, locked As Boolean
+        Dim colours As Color() = Nothing
+        DocServerTests.AnswerLogin("scan2026", everyOne:=True)
+        AnswerChooser(Of frmSelectDoctype)("1")
+        Answer(Of frmScan2)(Sub(scan)
+                                ScanWith(scan, "optNewDoc", isis:=False)
+                                ScanWith(scan, "optNewDoc", isis:=False)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                tv.SelectedNode = tv.Nodes(0)
+                                Dim invoice As MaskedTextBox = Named(Of MaskedTextBox)(scan, "F1")
+                                invoice.Text = "INV-1001"
+                                Raise(invoice, "OnLostFocus", EventArgs.Empty)
+                                supplier = CType(tv.Nodes(0).Tag, DataRow)("F2").ToString
+                                locked = Named(Of MaskedTextBox)(scan, "F2").ReadOnly
+                                departments = Named(Of ComboBox)(scan, "F4").Items.Cast(Of Object).ToArray
+                                AnswerMessage("Yes")
+                                AnswerMessage("OK")
+                                scan.Close()
+                                colours = tv.Nodes.Cast(Of TreeNode).Select(Function(d) d.ForeColor).ToArray
+                            End Sub)
+        Command(window, "New batch")
+        Assert.Equal("Acme Corp", supplier)
+        Assert.True(locked)
+        Assert.Equal({DBNull.Value, "Sales", "Billing"}, departments)
+        Assert.Equal({Color.Black, Color.Red}, colours)
+        Assert.Equal("Warning", window.lvBatches.Items(0).ImageKey)
+        window.Close()
+    End Sub
 End Class
