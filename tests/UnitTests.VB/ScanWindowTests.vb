@@ -317,4 +317,44 @@ Partial Public Class MainWindowTests
         Assert.Equal("Warning", window.lvBatches.Items(0).ImageKey)
         window.Close()
     End Sub
+
+    ''' <summary>Answers the next file dialog with that button with the file name given.</summary>
+    Private Shared Sub AnswerFileDialog(ByVal fileName As String, ByVal button As String)
+        Answer(Of Form)(Sub(dialog)
+                            Dim boxes As ComboBox() = dialog.Controls.OfType(Of ComboBox).Where(Function(c) c.GetType Is GetType(ComboBox)).OrderBy(Function(c) c.Top).ToArray
+                            boxes(0).Text = fileName
+                            Named(Of Button)(dialog, button).PerformClick()
+                        End Sub, Nothing, "DialogForm", fits:=Function(dialog) dialog.Controls.OfType(Of Button).Any(Function(b) b.Text = button))
+    End Sub
+
+    <Fact>
+    Public Sub PagesAreImportedAndSavedAsThroughTheFileDialogs()
+        Dim batch As BatchData = StoredBatch()
+        Dim imported As String = PageFile(30, ".jpg")
+        Dim savedAs As String = NewFolder() & "copy.jpg"
+        Dim pages As String()() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                AnswerFileDialog(imported, "Open")
+                                Click(scan, "btnImportFile")
+                                pages = Tree(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                tv.SelectedNode = tv.Nodes(1).Nodes(0)
+                                AnswerFileDialog(savedAs, "Save")
+                                Click(scan, "btnSaveImageAs")
+                            End Sub)
+        Assert.Equal({({"00000001.jpg"}), ({"00000002.jpg"})}, pages)
+        Assert.Equal(File.ReadAllBytes(imported), File.ReadAllBytes(savedAs))
+    End Sub
+
+    <Fact>
+    Public Sub TheDemoLicenceStopsABatchAtTwentyImages()
+        Dim batch As BatchData = StoredBatch()
+        Dim pages As String()() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                AnswerMessage("OK")
+                                ScanWith(scan, "optAppend", isis:=False)
+                                pages = Tree(scan)
+                            End Sub, Feed(Enumerable.Range(1, 20).Select(Function(i) Blank()).ToArray), "TWAIN")
+        Assert.Equal(20, pages.Single.Length)
+    End Sub
 End Class
