@@ -4,9 +4,9 @@ Public Class ScriptEngine
     Private bScriptLoaded As Boolean
     Private oSelectionDialog As New frmSelectionDialog
     Public Sub New(ByVal BatchPath As String, ByRef DocumentTree As BatchView2)
-        ' Replace is case-sensitive, so the path is uppercased first; "C:\Data\Batches\" becomes
-        ' "C:\DATA\Scripts\".
-        sScriptPath = BatchPath.ToUpper.Replace("BATCHES", "Scripts")
+        ' The folder name is replaced whatever its case, and the rest of the path keeps its own
+        ' (file names are case-sensitive under Mono); "C:\Data\Batches\" becomes "C:\Data\Scripts\".
+        sScriptPath = Replace(BatchPath, "BATCHES", "Scripts", Compare:=CompareMethod.Text)
         ' When LegacyDocType is present, it names the script instead of ProfileID.
         If DocumentTree.BatchData.BatchDataset.ExtendedProperties.Contains("LegacyDocType") Then
             sScriptPath &= DocumentTree.BatchData.BatchDataset.ExtendedProperties("LegacyDocType")

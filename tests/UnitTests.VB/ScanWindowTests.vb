@@ -357,4 +357,37 @@ Partial Public Class MainWindowTests
                             End Sub, Feed(Enumerable.Range(1, 20).Select(Function(i) Blank()).ToArray), "TWAIN")
         Assert.Equal(20, pages.Single.Length)
     End Sub
+
+    <Fact>
+    Public Sub TheScriptEditorOpensTheProfilesNewScriptWhoseHooksTheKeysCall()
+        Dim batch As BatchData = StoredBatch()
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(root, "stubs", "notepad"))
+            root = Path.GetDirectoryName(root.TrimEnd("/"c))
+        Loop
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(root, "stubs", "notepad") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim opened As String = NewFolder() & "opened.vbs"
+        Dim editor As String = NewFolder() & "editor"
+        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$*"" " & opened & vbLf)
+        Process.Start("chmod", "+x " & editor).WaitForExit()
+        Environment.SetEnvironmentVariable("VISUAL", editor)
+        Dim missingHook As Boolean
+        InScanWindow(batch, Sub(scan)
+                                Click(scan, "btnScriptEditor")
+                                Dim giveUp As Date = Now.AddSeconds(20)
+                                Do Until File.Exists(opened) Or Now > giveUp
+                                    Threading.Thread.Sleep(100)
+                                Loop
+                                File.WriteAllText(Directory.GetFiles(batchPath, "*.vbs").Single, "Sub KeyF9()" & vbLf & "End Sub")
+                                Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.F5))
+                                Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.F9))
+                                Answer(Of Form)(Sub(box)
+                                                    missingHook = True
+                                                    Named(Of Button)(box, "OK").PerformClick()
+                                                End Sub, Nothing, "MessageBoxForm")
+                                Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.F11))
+                            End Sub)
+        Assert.StartsWith("' ScanPro profile script.", File.ReadAllText(opened))
+        Assert.True(missingHook)
+    End Sub
 End Class
