@@ -858,6 +858,7 @@ Public Class frmScan2
                 Else
                     Me.bmIndexBinder.Position = e.Node.Parent.Index
                 End If
+                CompleteIndexBinding()
             End If
         End If
     End Sub
@@ -1040,6 +1041,18 @@ Public Class frmScan2
             fieldBinding.WriteValue()
         Next
         bmIndexBinder.EndCurrentEdit()
+    End Sub
+
+    ''' <summary>
+    ''' Mono never raises Binding.BindingComplete: once the index controls show another row, each
+    ''' gets the control-update completion .NET sends (it enables the control and applies auto-entry).
+    ''' </summary>
+    Private Sub CompleteIndexBinding()
+        If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        For Each box As IDataEntryBox In IndexPanel.Controls.OfType(Of IDataEntryBox)()
+            Dim fieldBinding As Binding = CType(box, Control).DataBindings(0)
+            box.BindingComplete(fieldBinding, New BindingCompleteEventArgs(fieldBinding, BindingCompleteState.Success, BindingCompleteContext.ControlUpdate))
+        Next
     End Sub
 
     Private Sub LookupKeyReference()

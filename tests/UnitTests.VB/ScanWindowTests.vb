@@ -1,6 +1,8 @@
 Imports System.IO
 Imports System.Windows.Forms
+Imports BatchManagement
 Imports DMCore
+Imports DMCore.Definitions
 Imports ScanPro
 
 ''' <summary>
@@ -50,7 +52,7 @@ Partial Public Class MainWindowTests
     ''' Opens the stored batch's scan window with the scanner driver given feeding from the folder,
     ''' runs the action in it and closes it, answering No to the ready question.
     ''' </summary>
-    Private Sub InScanWindow(ByVal batch As BatchData, ByVal action As Action(Of frmScan2), Optional ByVal feedFolder As String = Nothing, Optional ByVal driver As String = "ISIS")
+    Private Sub InScanWindow(ByVal batch As BatchData, ByVal action As Action(Of frmScan2), Optional ByVal feedFolder As String = Nothing, Optional ByVal driver As String = "ISIS", Optional ByVal ready As String = "No")
         Dim profile As New ProfileGroup(Guid.Parse(batch.ProfileID))
         profile.ScanningOptions.DefaultScanner = "ZaldeRix Folder Scanner"
         profile.SaveScanFormOptions()
@@ -68,7 +70,7 @@ Partial Public Class MainWindowTests
                                 Catch ex As Exception
                                     failure = ex
                                 End Try
-                                AnswerMessage("No")
+                                AnswerMessage(ready)
                                 scan.Close()
                             End Sub)
         Command(window, "Open batch")
@@ -389,5 +391,42 @@ Partial Public Class MainWindowTests
                             End Sub)
         Assert.StartsWith("' ScanPro profile script.", File.ReadAllText(opened))
         Assert.True(missingHook)
+    End Sub
+
+    <Fact>
+    Public Sub EnterRepeatsAndIncrementsFieldsAndAFutureDateKeepsTheBatchBack()
+        Dim def As BatchBase = NewDefinition("0", "Count", "Clerk", "Date")
+        Dim types() As Type = {GetType(Int32), GetType(String), GetType(DateTime)}
+        For i As Integer = 0 To 2
+            Dim field As BatchBase.ApplicationDefinitionRow = def.ApplicationDefinition.Rows(i)
+            field.DataType = types(i).Name
+            field.Options = {IndexOptionsEnum.AutoIncrement, IndexOptionsEnum.AutoDuplicate, IndexOptionsEnum.NoFutureDates}(i)
+            def.Document.Columns("F" & field.FieldID).DataType = types(i)
+        Next
+        ExportLib.Profile.basepath = New Settings().DoctypeDefinitionsFolder
+        Dim profile As New ProfileGroup With {.AppDef = def, .ProfileName = "Counted"}
+        profile.SaveAppDef()
+        Dim manager As New BatchManager(batchPath, 5)
+        manager.Load()
+        Dim batch As New BatchData(profile.GetBatchBase(), batchPath)
+        batch.CreateNewDocument()
+        batch.CreateNewDocument()
+        batch.Save()
+        manager.CheckIN(batch)
+        Dim repeated As String() = Nothing
+        InScanWindow(batch, Sub(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                tv.SelectedNode = tv.Nodes(0)
+                                Named(Of MaskedTextBox)(scan, "F1").Text = "7"
+                                Named(Of MaskedTextBox)(scan, "F2").Text = "ann"
+                                Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                                repeated = {Named(Of MaskedTextBox)(scan, "F1").Text, Named(Of MaskedTextBox)(scan, "F2").Text}
+                                CType(tv.Nodes(0).Tag, DataRow)("F3") = Today.AddDays(1)
+                                AnswerMessage("OK")
+                            End Sub, ready:="Yes")
+        Assert.Equal({"8", "ann"}, repeated)
+        Dim saved As New DataSet
+        saved.ReadXml(batch.Path.TrimEnd("\"c) & "/batchdata.xml")
+        Assert.True(Not saved.Tables(0).Columns.Contains("ScanDate") OrElse saved.Tables(0).Rows(0).IsNull("ScanDate"))
     End Sub
 End Class
