@@ -1,7 +1,7 @@
 // Stand-in for the TWAIN scanning library, which can't be had here: its source "scans" the image
-// files of a folder (ScannerFeed; SCANPRO_SCANNER_FOLDER names it; the ISIS stand-in's choice is its own), raising ImageReady with a
-// handle for each page and then ScanComplete. A handle turns back into its bitmap, once, through
-// GetBitmapFromHandle on any Twain instance.
+// files of a folder (ScannerFeed; SCANPRO_SCANNER_FOLDER names it; the ISIS stand-in's choice is
+// its own), raising ImageReady with a handle for each page and then ScanComplete. A handle turns
+// back into its bitmap, once, through GetBitmapFromHandle on any Twain instance.
 using System;
 using System.Drawing;
 using System.Runtime.InteropServices;

@@ -60,8 +60,8 @@ Partial Public Class MainWindowTests
         Return profile
     End Function
 
-    Private Function OpenMainWindow(Optional ByVal target As String = "C:\export\") As frmMain2
-        StoreSettings(batchPath, target)
+    Private Function OpenMainWindow(Optional ByVal target As String = "C:\export\", Optional ByVal driver As String = "ISIS") As frmMain2
+        StoreSettings(batchPath, target, driver)
         Dim window As New frmMain2
         windows.Add(window)
         window.Show()

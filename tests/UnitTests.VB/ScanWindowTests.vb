@@ -58,10 +58,7 @@ Partial Public Class MainWindowTests
         profile.SaveScanFormOptions()
         profile("ZaldeRix Folder Scanner") = "folder=" & feedFolder & ";mode=color"
         Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", feedFolder)
-        StoreSettings(batchPath, "C:\export\", driver)
-        Dim window As New frmMain2
-        windows.Add(window)
-        window.Show()
+        Dim window As frmMain2 = OpenMainWindow(driver:=driver)
         window.lvBatches.Items(batch.GUID).Selected = True
         Dim failure As Exception = Nothing
         Answer(Of frmScan2)(Sub(scan)
@@ -286,11 +283,8 @@ Partial Public Class MainWindowTests
 
     <Fact>
     Public Sub ServerFieldsLookUpKeyReferencesAndKeepAnUnindexedBatchBack()
-        StoreSettings(batchPath, DocServerTests.ServerUrl, "TWAIN")
         Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(Written()))
-        Dim window As New frmMain2
-        windows.Add(window)
-        window.Show()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl, "TWAIN")
         Dim supplier As String = Nothing, departments As Object() = Nothing, locked As Boolean
         Dim colours As Color() = Nothing
         DocServerTests.AnswerLogin("scan2026", everyOne:=True)
