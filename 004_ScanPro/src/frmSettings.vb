@@ -16,9 +16,10 @@ Public Class frmSettings
         Catch ex As Exception
             MessageBox.Show(ex.Message)
         Finally
-            ' Hide keeps this instance and its control values for reuse; being in Finally, it also
-            ' runs after an error message.
-            Me.Hide()
+            ' Ends ShowDialog and keeps this instance and its control values for reuse; being in
+            ' Finally, it also runs after an error message. (Under Mono, Hide does not end
+            ' ShowDialog and leaves the owner disabled.)
+            Me.DialogResult = DialogResult.OK
         End Try
 
     End Sub
@@ -36,6 +37,7 @@ Public Class frmSettings
         End If
 
         txtWebService.Text = gSettings.BatchTransferURL
+        checkIndexingRequired.Checked = gSettings.RequireIndexes
 
         ' if an export definition has been loaded for this scan, disable access to the options and only
         ' allow the current scan to be viewed.

@@ -224,15 +224,30 @@ Partial Public Class MainWindowTests
         window.Close()
     End Sub
 
+    ''' <summary>Clicks a toolbar button of the main window with the mouse.</summary>
+    Public Shared Sub ClickCommand(ByVal window As frmMain2, ByVal name As String)
+        Dim bar As ToolStrip = window.Controls.OfType(Of ToolStrip).First
+        Dim bounds As Rectangle = bar.Items(name).Bounds
+        ClickOn(bar, New Point(bounds.X + bounds.Width \ 2, bounds.Y + bounds.Height \ 2))
+    End Sub
+
     <Fact>
-    Public Sub SettingsStoreTheTransferTargetTheDialogShows()
+    Public Sub SettingsStoreTheTransferTargetTheDialogShowsAndGiveTheWindowBack()
         Dim window As frmMain2 = OpenMainWindow()
         Answer(Of frmSettings)(Sub(settings)
-                                   Named(Of TextBox)(settings, "txtWebService").Text = DocServerTests.ServerUrl
-                                   Named(Of Button)(settings, "cmdSave").PerformClick()
+                                   TypeInto(Named(Of TextBox)(settings, "txtWebService"), DocServerTests.ServerUrl)
+                                   ClickOn(Named(Of Button)(settings, "cmdSave"))
                                End Sub)
         Command(window, "Settings")
         Assert.Equal(DocServerTests.ServerUrl, StoredSetting("BatchTransferURL"))
+        Assert.Equal("True", StoredSetting("RequireIndexes"))
+        Dim shown As String = Nothing
+        Answer(Of frmSettings)(Sub(settings)
+                                   shown = Named(Of TextBox)(settings, "txtWebService").Text & " " & Named(Of CheckBox)(settings, "checkIndexingRequired").Checked
+                                   ClickOn(Named(Of Button)(settings, "cmdCancel"))
+                               End Sub)
+        ClickCommand(window, "Settings")
+        Assert.Equal(DocServerTests.ServerUrl & " True", shown)
         window.Close()
     End Sub
 
