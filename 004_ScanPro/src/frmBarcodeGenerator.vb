@@ -4,7 +4,7 @@ Public Class frmBarcodeGenerator
         Dim sValues() As String
         ' A trailing newline leaves an empty last value, which is still sent to Print like the
         ' others.
-        sValues = Microsoft.VisualBasic.Split(txtValues.Text, vbNewLine)
+        sValues = txtValues.Lines ' Mono separates the lines with a line feed alone
         ' These settings are applied once and shared by every sheet printed in the loop.
         With BarCodeCtrl1
             .VertAlign = DSBarCode.BarCodeCtrl.AlignType.Center

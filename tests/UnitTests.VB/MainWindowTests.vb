@@ -282,12 +282,15 @@ Partial Public Class MainWindowTests
         Dim printed As String = NewFolder()
         Environment.SetEnvironmentVariable("SCANPRO_PRINT_FOLDER", printed)
         Answer(Of frmBarcodeGenerator)(Sub(sheets)
-                                           Named(Of TextBox)(sheets, "txtValues").Text = "SEP1" & vbNewLine & "SEP2"
-                                           Named(Of Button)(sheets, "cmdPrint").PerformClick()
+                                           TypeInto(Named(Of TextBox)(sheets, "txtValues"), "SEP1")
+                                           PressKeys("Return")
+                                           TypeText("SEP2")
+                                           ClickOn(Named(Of Button)(sheets, "cmdPrint"))
                                            sheets.Close()
                                        End Sub)
         Command(window, "Barcode sheets")
         Assert.Equal({"SEP1.png", "SEP2.png"}, Directory.GetFiles(printed).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Equal("SEP2", New ZXing.BarcodeReader().Decode(New Bitmap(printed & "SEP2.png")).Text)
         window.Close()
     End Sub
 
