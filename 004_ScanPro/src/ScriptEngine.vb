@@ -68,7 +68,8 @@ Public Class ScriptEngine
         If Not IO.File.Exists(sScriptPath) Then
             CreateNewScript()
         End If
-        Process.Start("notepad.exe", sScriptPath)
+        ' Quoted: Mono splits the arguments as a shell does, which drops unquoted backslashes.
+        Process.Start("notepad.exe", """" & sScriptPath & """")
     End Sub
     Private Sub CreateNewScript()
         IO.Directory.CreateDirectory(IO.Directory.GetParent(sScriptPath).ToString)

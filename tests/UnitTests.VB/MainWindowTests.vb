@@ -13,7 +13,7 @@ Imports ScanPro
 Partial Public Class MainWindowTests
     Implements IDisposable
 
-    Private ReadOnly batchPath As String = NewFolder()
+    Private batchPath As String = NewFolder()
     Private ReadOnly windows As New List(Of frmMain2)
 
     ''' <summary>Leaves no window or watcher behind, also when a test fails.</summary>

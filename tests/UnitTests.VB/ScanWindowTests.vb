@@ -356,25 +356,30 @@ Partial Public Class MainWindowTests
 
     <Fact>
     Public Sub TheScriptEditorOpensTheProfilesNewScriptWhoseHooksTheKeysCall()
+        Dim root As String = NewFolder()
+        batchPath = root & "Batches\" ' the Windows separators of the program's own default
         Dim batch As BatchData = StoredBatch()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until Directory.Exists(Path.Combine(root, "stubs", "notepad"))
-            root = Path.GetDirectoryName(root.TrimEnd("/"c))
+        Dim stubs As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(stubs, "stubs", "notepad"))
+            stubs = Path.GetDirectoryName(stubs.TrimEnd("/"c))
         Loop
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(root, "stubs", "notepad") & ":" & Environment.GetEnvironmentVariable("PATH"))
-        Dim opened As String = NewFolder() & "opened.vbs"
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(stubs, "stubs", "notepad") & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Dim given As String = NewFolder() & "given"
         Dim editor As String = NewFolder() & "editor"
-        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "cp ""$*"" " & opened & vbLf)
+        File.WriteAllText(editor, "#!/bin/sh" & vbLf & "echo ""$*"" > " & given & vbLf)
         Process.Start("chmod", "+x " & editor).WaitForExit()
         Environment.SetEnvironmentVariable("VISUAL", editor)
+        Dim script As String = root & "Scripts/" & batch.ProfileID & ".vbs"
+        Dim template As String = Nothing
         Dim missingHook As Boolean
         InScanWindow(batch, Sub(scan)
                                 Click(scan, "btnScriptEditor")
                                 Dim giveUp As Date = Now.AddSeconds(20)
-                                Do Until File.Exists(opened) Or Now > giveUp
+                                Do Until File.Exists(given) Or Now > giveUp
                                     Threading.Thread.Sleep(100)
                                 Loop
-                                File.WriteAllText(Directory.GetFiles(batchPath, "*.vbs").Single, "Sub KeyF9()" & vbLf & "End Sub")
+                                template = File.ReadAllText(File.ReadAllText(given).Trim)
+                                File.WriteAllText(script, "Sub KeyF9()" & vbLf & "End Sub")
                                 Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.F5))
                                 Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.F9))
                                 Answer(Of Form)(Sub(box)
@@ -383,7 +388,8 @@ Partial Public Class MainWindowTests
                                                 End Sub, Nothing, "MessageBoxForm")
                                 Raise(scan, "OnKeyDown", New KeyEventArgs(Keys.F11))
                             End Sub)
-        Assert.StartsWith("' ScanPro profile script.", File.ReadAllText(opened))
+        Assert.Equal(script, File.ReadAllText(given).Trim)
+        Assert.StartsWith("' ScanPro profile script.", template)
         Assert.True(missingHook)
     End Sub
 
