@@ -41,7 +41,8 @@ namespace ScannerStandIn
 					{
 						image.SelectActiveFrame(FrameDimension.Page, i);
 						Bitmap page = new Bitmap(image.Width, image.Height, PixelFormat.Format24bppRgb);
-						page.SetResolution(image.HorizontalResolution, image.VerticalResolution);
+						// A file without a resolution reads as 0 dpi, which GDI+ refuses: such a page comes at 200 dpi.
+						page.SetResolution(image.HorizontalResolution > 0 ? image.HorizontalResolution : 200, image.VerticalResolution > 0 ? image.VerticalResolution : 200);
 						using (Graphics g = Graphics.FromImage(page))
 							g.DrawImage(image, new Rectangle(0, 0, image.Width, image.Height));
 						yield return page;

@@ -11,11 +11,14 @@ Imports ScanPro
 ''' </summary>
 Partial Public Class MainWindowTests
 
-    ''' <summary>A scanner feed folder holding the pages, in their order.</summary>
+    ''' <summary>
+    ''' A scanner feed folder holding the pages, in their order, as BMP files, which give no
+    ''' resolution (0 dpi under Mono).
+    ''' </summary>
     Private Shared Function Feed(ParamArray pages() As Bitmap) As String
         Dim folder As String = NewFolder()
         For i As Integer = 0 To pages.Length - 1
-            pages(i).Save(folder & "page" & i & ".png", ImageFormat.Png)
+            pages(i).Save(folder & "page" & i & ".bmp", ImageFormat.Bmp)
         Next
         Return folder
     End Function
