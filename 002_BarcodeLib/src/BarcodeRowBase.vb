@@ -63,6 +63,8 @@ Public MustInherit Class BarcodeRowBase
                 strength = strength + 1
             End If
         Next
+        ' The last group, the widest width, is a mode too.
+        ml.Add(New Mode With {.Number = number, .Strength = strength})
 
         'only save the stand out modes
         ml.SortByStrength()

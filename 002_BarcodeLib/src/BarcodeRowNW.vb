@@ -24,9 +24,15 @@ Public Class BarcodeRowNW
             modesBlack.SortByValue()
 
 
-            ' SortByValue is descending, so maxWhiteStrength gets the widest white mode and
-            ' the loop below puts the narrowest nonzero one into maxWhiteWidth.
-            maxWhiteStrength = CInt(modesWhite(0).number)
+            ' SortByValue is descending, so maxWhiteStrength gets the widest white mode seen more
+            ' than once (a lone white run is the quiet zone ahead of the code) and the loop below
+            ' puts the narrowest nonzero one into maxWhiteWidth.
+            For Each m As Mode In modesWhite
+                If m.Strength > 1 Then
+                    maxWhiteStrength = m.Number
+                    Exit For
+                End If
+            Next
             If modesWhite.Count > 1 Then
                 For j As Integer = modesWhite.Count - 1 To 0 Step -1
                     If modesWhite(j).number > 0 Then

@@ -16,12 +16,15 @@ public class RecognitionTests
     static RecognitionZoneBarcode Zone(RecognitionDefBarcode def) => (RecognitionZoneBarcode)def.RecognitionZones[1];
 
     [Fact]
-    public void Code39ZoneReadsItsBarcode()
+    public void Code39ZoneReadsItsBarcodeAsZXingWritesItAndAtWideRatiosUpTo3()
     {
-        RecognitionDefBarcode def = ZoneAroundBarcode("3of9");
-        Bitmap page = Pages.WithBarcode(new Code39Writer(), "AB-12 $/+%.", 3, 6);
-        Assert.True(def.Evaluate(ref page));
-        Assert.Equal("AB-12 $/+%.", Zone(def).RecognizedValue);
+        foreach (var (narrow, wide) in new[] { (3, 0), (2, 5), (3, 9) })
+        {
+            RecognitionDefBarcode def = ZoneAroundBarcode("3of9");
+            Bitmap page = Pages.WithBarcode(new Code39Writer(), "AB-12 $/+%.", narrow, wide);
+            Assert.True(def.Evaluate(ref page), "wide " + wide);
+            Assert.Equal("AB-12 $/+%.", Zone(def).RecognizedValue);
+        }
     }
 
     [Fact]
@@ -35,12 +38,15 @@ public class RecognitionTests
     }
 
     [Fact]
-    public void Interleaved2of5ZoneReadsItsDigits()
+    public void Interleaved2of5ZoneReadsItsDigitsAsZXingWritesThemAndAtNarrowerRatios()
     {
-        RecognitionDefBarcode def = ZoneAroundBarcode("2of5");
-        Bitmap page = Pages.WithBarcode(new ITFWriter(), "0123456789", 4, 10);
-        Assert.True(def.Evaluate(ref page));
-        Assert.Equal("0123456789", Zone(def).RecognizedValue);
+        foreach (int wide in new[] { 0, 8, 10 })
+        {
+            RecognitionDefBarcode def = ZoneAroundBarcode("2of5");
+            Bitmap page = Pages.WithBarcode(new ITFWriter(), "0123456789", 4, wide);
+            Assert.True(def.Evaluate(ref page), "wide " + wide);
+            Assert.Equal("0123456789", Zone(def).RecognizedValue);
+        }
     }
 
     [Fact]
@@ -50,7 +56,7 @@ public class RecognitionTests
         Assert.False(ZoneAroundBarcode("3of9").Evaluate(ref written));
         RecognitionDefBarcode def = new RecognitionDefBarcode();
         def.AddZone("3of9", 0.5m, 0.05m, 0.7m, 0.95m);
-        Bitmap page = Pages.WithBarcode(new Code39Writer(), "AB12", 3, 6);
+        Bitmap page = Pages.WithBarcode(new Code39Writer(), "AB12", 3);
         Assert.False(def.Evaluate(ref page));
         Assert.Equal("", Zone(def).RecognizedValue);
     }
@@ -58,7 +64,7 @@ public class RecognitionTests
     [Fact]
     public void MaskAndLengthLimitsRejectValuesThatDoNotFit()
     {
-        Bitmap page = Pages.WithBarcode(new Code39Writer(), "INV-0042", 3, 6);
+        Bitmap page = Pages.WithBarcode(new Code39Writer(), "INV-0042", 3);
         foreach (var (mask, min, max, expected) in new[] { ("", 0, 0, "INV-0042"), (@"^INV-\d+$", 8, 8, "INV-0042"), (@"^\d+$", 0, 0, ""), ("", 9, 0, ""), ("", 0, 7, "") })
         {
             RecognitionDefBarcode def = ZoneAroundBarcode("3of9");
@@ -75,8 +81,8 @@ public class RecognitionTests
     {
         RecognitionDefBarcode def = ZoneAroundBarcode("3of9");
         Zone(def).Unique = true;
-        Bitmap first = Pages.WithBarcode(new Code39Writer(), "DOC1", 3, 6);
-        Bitmap second = Pages.WithBarcode(new Code39Writer(), "DOC2", 3, 6);
+        Bitmap first = Pages.WithBarcode(new Code39Writer(), "DOC1", 3);
+        Bitmap second = Pages.WithBarcode(new Code39Writer(), "DOC2", 3);
         Assert.Equal(new[] { true, false, true }, new[] { first, first, second }.Select(p => def.Evaluate(ref p)));
     }
 
@@ -113,7 +119,7 @@ public class RecognitionTests
     {
         RecognitionDefBarcode def = ZoneAroundBarcode("3of9");
         def.PagesPerDocument = 2;
-        Bitmap plain = Pages.Blank(), coded = Pages.WithBarcode(new Code39Writer(), "SEP", 3, 6);
+        Bitmap plain = Pages.Blank(), coded = Pages.WithBarcode(new Code39Writer(), "SEP", 3);
         Bitmap[] pages = { plain, coded, plain, plain, plain };
         Assert.Equal(new[] { false, true, true, false, true }, pages.Select(p => def.Evaluate(ref p)));
     }
