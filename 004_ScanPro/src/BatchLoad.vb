@@ -110,7 +110,13 @@ Public Class BatchViewDoc
             Dim pagenode As BatchViewPage = Me.Nodes(0)
             pagenode.Delete()
         Next
-        Me.Tag.Delete()
+        ' The node goes before its row, which its removal still reads; the documents left are
+        ' numbered again.
+        Dim tree As TreeView = Me.TreeView
         Me.Remove()
+        Me.Tag.Delete()
+        For Each doc As BatchViewDoc In tree.Nodes
+            doc.RefreshOrdinal()
+        Next
     End Sub
 End Class

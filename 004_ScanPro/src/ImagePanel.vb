@@ -88,6 +88,11 @@ Public Class ImagePanel
     End Sub
     Public Sub RotateClockwise(ByVal sDegrees As String)
         If WebBrowser1.Visible = False Then
+            ' A copy is turned: Mono's libgdiplus frees the image the picture box has painted twice
+            ' when that one is turned.
+            Dim shown As Bitmap = bMap
+            bMap = New Bitmap(shown)
+            bMap.Tag = shown.Tag
             Select Case sDegrees
                 Case "90"
                     bMap.RotateFlip(RotateFlipType.Rotate90FlipNone)

@@ -473,8 +473,7 @@ Public Class frmScan2
                             .DefaultExt = "tif"
                             .CheckFileExists = True
                             .Multiselect = True
-                            .ShowDialog()
-                            Me.ImportFiles(.FileNames)
+                            If .ShowDialog() = System.Windows.Forms.DialogResult.OK Then Me.ImportFiles(.FileNames)
                         End With
                     Catch ex As Exception
                         MessageBox.Show(ex.Message)

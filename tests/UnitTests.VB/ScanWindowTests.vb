@@ -96,6 +96,13 @@ Partial Public Class MainWindowTests
         GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ToolBarButtonClickEventArgs(b)})
     End Sub
 
+    ''' <summary>Clicks a toolbar button of the scan window with the mouse.</summary>
+    Private Shared Sub ClickButton(ByVal scan As frmScan2, ByVal button As String)
+        Dim bar As ToolBar = Named(Of ToolBar)(scan)
+        Dim bounds As Rectangle = bar.Buttons.Cast(Of ToolBarButton).First(Function(x) x.Name = button).Rectangle
+        ClickOn(bar, New Point(bounds.X + bounds.Width \ 2, bounds.Y + bounds.Height \ 2))
+    End Sub
+
     ''' <summary>
     ''' Starts a scan with the Scan button and waits for the scanner to finish; the ISIS scanner
     ''' asks whether to go on when its feeder is empty, and is told No.
@@ -156,29 +163,61 @@ Partial Public Class MainWindowTests
         Assert.Equal({"00000002.jpg", "00000001.jpg", "00000003.jpg"}, pages.Single)
     End Sub
 
+    ''' <summary>Clicks a node of the window's tree with the mouse, as a user selects it.</summary>
+    Private Shared Sub ClickNode(ByVal scan As frmScan2, ByVal node As TreeNode)
+        ClickOn(Named(Of TreeView)(scan, "tvDocuments"), New Point(node.Bounds.X + 8, node.Bounds.Y + node.Bounds.Height \ 2))
+    End Sub
+
+    ''' <summary>The documents of the window's tree as their ordinals and labels.</summary>
+    Private Shared Function Numbering(ByVal scan As frmScan2) As String()
+        Return Named(Of TreeView)(scan, "tvDocuments").Nodes.Cast(Of TreeNode).Select(Function(d) CType(d.Tag, DataRow)("Ordinal").ToString & " " & d.Text).ToArray
+    End Function
+
     <Fact>
-    Public Sub DocumentsAreSplitAtAPageMergedAndTheirPagesDeleted()
+    Public Sub DocumentsAreSplitMergedAndDeletedAndStayNumbered()
         Dim batch As BatchData = StoredBatch(pages:=3)
-        Dim split, merged, deleted As String()()
-        Dim ordinals As IEnumerable(Of Integer) = Nothing
+        Dim split, merged, deleted, scanned, reopened As String()()
+        Dim numbers As New List(Of String())
         InScanWindow(batch, Sub(scan)
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
-                                tv.SelectedNode = tv.Nodes(0).Nodes(1)
+                                tv.ExpandAll()
+                                ClickNode(scan, tv.Nodes(0).Nodes(1))
+                                ClickMenu(scan, "DocumentBreakMenuItem")
+                                tv.ExpandAll()
+                                ClickNode(scan, tv.Nodes(1).Nodes(1))
                                 ClickMenu(scan, "DocumentBreakMenuItem")
                                 split = Tree(scan)
-                                tv.SelectedNode = tv.Nodes(1)
+                                tv.ExpandAll()
+                                ClickNode(scan, tv.Nodes(1))
                                 ClickMenu(scan, "mnuMergeDocument")
                                 merged = Tree(scan)
-                                tv.SelectedNode = tv.Nodes(0).Nodes(0)
+                                numbers.Add(Numbering(scan))
+                                tv.ExpandAll()
+                                ClickNode(scan, tv.Nodes(0).Nodes(0))
                                 AnswerMessage("Yes")
-                                Raise(tv, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                                PressKeys("Delete")
                                 deleted = Tree(scan)
-                                ordinals = tv.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(p) CInt(CType(p.Tag, DataRow)("Ordinal"))).ToList
+                                ClickNode(scan, tv.Nodes(0))
+                                AnswerMessage("Yes")
+                                ' Without a window manager the window does not get the keyboard back
+                                ' once a message box has closed: the key goes to the tree directly.
+                                Raise(tv, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                                deleted = deleted.Concat(Tree(scan)).ToArray
+                                numbers.Add(Numbering(scan))
+                                ScanWith(scan, "optNewDoc", isis:=False)
+                                scanned = Tree(scan)
+                                numbers.Add(Numbering(scan))
+                            End Sub, Feed(Written()), "TWAIN")
+        InScanWindow(batch, Sub(scan)
+                                reopened = Tree(scan)
+                                numbers.Add(Numbering(scan))
                             End Sub)
-        Assert.Equal({({"00000001.jpg"}), ({"00000002.jpg", "00000003.jpg"})}, split)
-        Assert.Equal({({"00000001.jpg", "00000002.jpg", "00000003.jpg"})}, merged)
-        Assert.Equal({({"00000002.jpg", "00000003.jpg"})}, deleted)
-        Assert.Equal({1, 2}, ordinals)
+        Assert.Equal({({"00000001.jpg"}), ({"00000002.jpg"}), ({"00000003.jpg"})}, split)
+        Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg"})}, merged)
+        Assert.Equal({({"00000002.jpg"}), ({"00000003.jpg"}), ({"00000003.jpg"})}, deleted)
+        Assert.Equal({({"00000003.jpg"}), ({"00000004.jpg"})}, scanned)
+        Assert.Equal(scanned, reopened)
+        Assert.Equal({({"1 R-1", "2 document 2"}), ({"1 document 1"}), ({"1 document 1", "2 document 2"}), ({"1 document 1", "2 document 2"})}, numbers)
         Assert.False(File.Exists(batch.Path.TrimEnd("\"c) & "/00000001.jpg"))
     End Sub
 
@@ -191,11 +230,14 @@ Partial Public Class MainWindowTests
         Dim batch As BatchData = StoredBatch(pages:=2)
         Dim widths As New List(Of Integer)
         Dim thumbnails As String() = Nothing
+        Dim turned As Size
         InScanWindow(batch, Sub(scan)
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
                                 Dim shown As PictureBox = Named(Of ImagePanel)(scan).picturebox1
-                                tv.SelectedNode = tv.Nodes(0).Nodes(0)
-                                Click(scan, "btnRotate")
+                                tv.ExpandAll()
+                                ClickNode(scan, tv.Nodes(0).Nodes(0))
+                                ClickButton(scan, "btnRotate")
+                                turned = shown.Image.Size
                                 widths.Add(shown.Width)
                                 Click(scan, "btnZoomIn")
                                 widths.Add(shown.Width)
@@ -207,7 +249,7 @@ Partial Public Class MainWindowTests
                                                                  Named(Of RadioButton)(dialog, "RadioButton270").Checked = True
                                                                  Named(Of Button)(dialog, "OK_Button").PerformClick()
                                                              End Sub)
-                                Click(scan, "btnRotate")
+                                ClickButton(scan, "btnRotate")
                                 Click(scan, "btnThumbnails")
                                 Dim giveUp As Date = Now.AddSeconds(30)
                                 Do
@@ -215,6 +257,7 @@ Partial Public Class MainWindowTests
                                 Loop Until tv.ImageList.Images.Count = 3 Or Now > giveUp
                                 thumbnails = tv.ImageList.Images.Keys.Cast(Of String).ToArray
                             End Sub)
+        Assert.Equal(New Size(40, 60), turned)
         Assert.Equal(New Size(40, 60), PageSize(batch, "00000001.jpg"))
         Assert.Equal(New Size(40, 60), PageSize(batch, "00000002.jpg"))
         Assert.InRange(widths(1), widths(0) * 1.25 - 1, widths(0) * 1.25 + 1)
@@ -334,7 +377,9 @@ Partial Public Class MainWindowTests
         Dim pages As String()() = Nothing
         InScanWindow(batch, Sub(scan)
                                 AnswerFileDialog(imported, "Open")
-                                Click(scan, "btnImportFile")
+                                ClickButton(scan, "btnImportFile")
+                                AnswerFileDialog("", "Cancel")
+                                ClickButton(scan, "btnImportFile")
                                 pages = Tree(scan)
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
                                 tv.SelectedNode = tv.Nodes(1).Nodes(0)
