@@ -120,6 +120,8 @@ Public Class TransferManagerAXWeb
 				Next
 
 				oBatchData.BatchLevelDataRow("TransferDate") = Now
+			Else
+				Throw New Exception("Not logged in to the server: the batch was not sent.")
 			End If
 		Catch ex As Exception
 			Throw
@@ -161,8 +163,8 @@ Public Class TransferManagerAXWeb
 
 	Public Function Initialize() As Boolean Implements ITransferManager.Initialize
 
-		'Make sure logged in to aquarius
-		If AxWebServicesClient.Instance.CurrentUser Is Nothing Then
+		'Make sure logged in to aquarius (again, after a refused or cancelled login)
+		If AxWebServicesClient.Instance.CurrentUser Is Nothing OrElse Not AxWebServicesClient.Instance.CurrentUser.IsLoggedInAny() Then
 			Me.AuthenticateUser()
 		End If
 		Return AxWebServicesClient.Instance.CurrentUser.IsLoggedInAny()

@@ -56,17 +56,20 @@ Public Class DocServerTests
 
     <Fact>
     Public Sub WrongPasswordIsRefusedAndTransfersNothing()
-        Dim manager As TransferManagerAXWeb = LogIn("wrong")
+        AnswerLogin("wrong", everyOne:=True) ' each use of the server asks again
+        Dim manager As TransferManagerAXWeb = TransferManFactory.GetTransferManager(ServerUrl)
+        manager.AuthenticateUser()
         Assert.False(manager.Initialize())
         Assert.False(AxWebServicesClient.Instance.CurrentUser.IsLoggedInAny())
 
         Dim batch As New BatchData(BlankBatch("1", "Invoice Number"), NewFolder())
         batch.CreateNewDocument().AddPageFile(PageFile(40))
         Dim before As Integer = StoredDocuments()
-        manager.TransferBatch(batch)
+        Assert.Throws(Of Exception)(Sub() manager.TransferBatch(batch))
         Assert.True(batch.BatchLevelDataRow.IsNull("TransferDate"))
         Assert.Equal(before, StoredDocuments())
 
+        StopAnswering()
         Assert.True(LogIn("scan2026").Initialize())
         Assert.Equal("DOCS", AxWebServicesClient.Instance.CurrentDataSource)
     End Sub

@@ -224,6 +224,37 @@ Partial Public Class MainWindowTests
         window.Close()
     End Sub
 
+    <Fact>
+    Public Sub AfterARefusedLoginTheNextTransferAsksAgainAndSends()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+        Dim batch As BatchData = NewServerBatch(window)
+        StopAnswering()
+        Dim doc As BatchDocument = batch.CreateNewDocument()
+        doc("Invoice Number") = "INV-56"
+        doc.AddPageFile(PageFile(20))
+        batch.BatchLevelDataRow("ScanDate") = Now
+        batch.Save()
+        window.BatchManager.CheckIN(batch)
+        window.Close()
+        window = OpenMainWindow(DocServerTests.ServerUrl)
+        Dim before As Integer = DocServerTests.StoredDocuments()
+        Dim told As Boolean
+        DocServerTests.AnswerLogin("wrong", everyOne:=True)
+        Answer(Of Form)(Sub(box)
+                            told = True
+                            Named(Of Button)(box, "OK").PerformClick()
+                        End Sub, Nothing, "MessageBoxForm")
+        Command(window, "Transfer")
+        StopAnswering()
+        Assert.True(told)
+        Assert.Equal(before, DocServerTests.StoredDocuments())
+        DocServerTests.AnswerLogin("scan2026")
+        Command(window, "Transfer")
+        Assert.Equal(before + 1, DocServerTests.StoredDocuments())
+        Assert.Equal("OK", window.lvBatches.Items(batch.GUID).ImageKey)
+        window.Close()
+    End Sub
+
     ''' <summary>Clicks a toolbar button of the main window with the mouse.</summary>
     Public Shared Sub ClickCommand(ByVal window As frmMain2, ByVal name As String)
         Dim bar As ToolStrip = window.Controls.OfType(Of ToolStrip).First
