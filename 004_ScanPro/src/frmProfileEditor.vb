@@ -81,15 +81,16 @@ Public Class frmProfileEditor
         End Try
 
         txtAppID.DataBindings.Clear()
-        ' These bindings use a plain string value with an empty member, so edits do not flow back.
+        ' These bindings use a plain string value with an empty member, so edits do not flow back
+        ' (Never: Mono cannot write such a value back and would hold the focus in the box).
         ' SaveDoctypeDefinition reads txtProfileName and txtProfileDescription directly.
-        txtAppID.DataBindings.Add(New Binding("Text", cboProfiles.SelectedItem.ProfileID, ""))
+        txtAppID.DataBindings.Add(New Binding("Text", cboProfiles.SelectedItem.ProfileID, "", False, DataSourceUpdateMode.Never))
 
         txtProfileName.DataBindings.Clear()
-        txtProfileName.DataBindings.Add(New Binding("Text", cboProfiles.SelectedItem.ProfileName, ""))
+        txtProfileName.DataBindings.Add(New Binding("Text", cboProfiles.SelectedItem.ProfileName, "", False, DataSourceUpdateMode.Never))
 
         txtProfileDescription.DataBindings.Clear()
-        txtProfileDescription.DataBindings.Add(New Binding("Text", cboProfiles.SelectedItem.ProfileDescription, ""))
+        txtProfileDescription.DataBindings.Add(New Binding("Text", cboProfiles.SelectedItem.ProfileDescription, "", False, DataSourceUpdateMode.Never))
         SetCheckBoxes()
 
         LoadExportOptions()
@@ -218,6 +219,8 @@ Public Class frmProfileEditor
         ' Checking Required sets bit 1 through ToggleOption.
         txtLength.Text = "30"
         cboDataType.SelectedItem = cboDataType.Items(0)
+        ' Mono does not write an unchanged selection to the new row.
+        cboDataType.DataBindings("SelectedValue").WriteValue()
         chkRequired.Checked = True
 
         txtFieldName.Focus()

@@ -300,6 +300,26 @@ Partial Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AProfileIsAddedThroughTheScreensBoxesWithItsFields()
+        Dim window As frmMain2 = OpenMainWindow()
+        Dim folder As String = New Settings().DoctypeDefinitionsFolder
+        Dim existing As String() = Directory.GetDirectories(folder)
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        ClickOn(Named(Of Button)(editor, "AddProfile"))
+                                        TypeInto(Named(Of TextBox)(editor, "txtProfileName"), "Typed Invoices")
+                                        ClickOn(Named(Of TextBox)(editor, "txtProfileDescription"))
+                                        TypeText("Typed by a user")
+                                        ClickOn(Named(Of Button)(editor, "cmdAddField"))
+                                        ClickOn(Named(Of Button)(editor, "Save"))
+                                    End Sub)
+        Command(window, "Profiles")
+        Dim saved As New ProfileGroup(Guid.Parse(Path.GetFileName(Directory.GetDirectories(folder).Except(existing).Single)))
+        Assert.Equal("Typed Invoices Typed by a user", saved.ProfileName & " " & saved.ProfileDescription)
+        Assert.Equal({"String", "String"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.DataType))
+        window.Close()
+    End Sub
+
+    <Fact>
     Public Sub AboutAndBarcodeSheetsOpenTheirScreens()
         Dim window As frmMain2 = OpenMainWindow()
         Dim product As String = Nothing
