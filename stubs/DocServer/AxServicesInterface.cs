@@ -125,7 +125,8 @@ namespace DocServer
 
 		/// <summary>
 		/// Finds the reference row whose key fields hold the index's values and answers an index with
-		/// every field of the application, the data fields taken from that row.
+		/// every field of the application, the data fields taken from that row; with no such row (or no
+		/// key given) the data fields are left empty, as the client expects of its server.
 		/// </summary>
 		public string LookupKeyReferenceByAppId(string sessionTicket, string dataSource, short appId, string xmlIndex)
 		{
@@ -133,13 +134,11 @@ namespace DocServer
 			AxDocumentIndex index = (AxDocumentIndex)SerializerHelper.FromXml(xmlIndex, typeof(AxDocumentIndex));
 			Dictionary<int, string> keys = index.Fields.Cast<AxFieldValue>().ToDictionary(v => (int)v.ID, v => v.Value);
 			XElement row = app.Elements("Reference").Elements("Row").FirstOrDefault(r => keys.All(k => r.Elements("Value").Any(v => (int)v.Attribute("field") == k.Key && v.Value == k.Value)));
-			if (keys.Count == 0 || row == null)
-				throw Fault("LookupKeyReferenceByAppId", 1003, "No key reference for the index given.");
 			AxDocumentIndex result = new AxDocumentIndex();
 			foreach (XElement field in app.Elements("Field"))
 			{
 				int id = (int)field.Attribute("id");
-				string value = row.Elements("Value").Where(v => (int)v.Attribute("field") == id).Select(v => v.Value).FirstOrDefault();
+				string value = row?.Elements("Value").Where(v => (int)v.Attribute("field") == id).Select(v => v.Value).FirstOrDefault();
 				result.Fields.Add(new AxFieldValue((short)id, value ?? (keys.ContainsKey(id) ? keys[id] : "")));
 			}
 			return SerializerHelper.ToXml(result);

@@ -130,6 +130,7 @@ Public Class DocServerTests
         manager.KeyRefLookup(doc, "1")
         Assert.Equal("Globex Ltd", doc("Supplier"))
         doc("Invoice Number") = "INV-0000"
-        Assert.Throws(Of System.Web.Services.Protocols.SoapException)(Sub() manager.KeyRefLookup(doc, "1"))
+        manager.KeyRefLookup(doc, "1")
+        Assert.Equal("", doc("Supplier").ToString)
     End Sub
 End Class
