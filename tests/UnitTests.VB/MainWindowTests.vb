@@ -207,9 +207,8 @@ Partial Public Class MainWindowTests
         window.Close()
     End Sub
 
-    <Fact>
-    Public Sub TransferSendsReadyBatchesToTheServerWithProgress()
-        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+    ''' <summary>A server batch of one indexed document with a page, ready for transfer.</summary>
+    Private Shared Function ReadyServerBatch(ByVal window As frmMain2) As BatchData
         Dim batch As BatchData = NewServerBatch(window)
         Dim doc As BatchDocument = batch.CreateNewDocument()
         doc("Invoice Number") = "INV-55"
@@ -217,6 +216,13 @@ Partial Public Class MainWindowTests
         batch.BatchLevelDataRow("ScanDate") = Now
         batch.Save()
         window.BatchManager.CheckIN(batch)
+        Return batch
+    End Function
+
+    <Fact>
+    Public Sub TransferSendsReadyBatchesToTheServerWithProgress()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+        Dim batch As BatchData = ReadyServerBatch(window)
         Dim before As Integer = DocServerTests.StoredDocuments()
         Command(window, "Transfer")
         Assert.Equal(before + 1, DocServerTests.StoredDocuments())
@@ -227,14 +233,8 @@ Partial Public Class MainWindowTests
     <Fact>
     Public Sub AfterARefusedLoginTheNextTransferAsksAgainAndSends()
         Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
-        Dim batch As BatchData = NewServerBatch(window)
+        Dim batch As BatchData = ReadyServerBatch(window)
         StopAnswering()
-        Dim doc As BatchDocument = batch.CreateNewDocument()
-        doc("Invoice Number") = "INV-56"
-        doc.AddPageFile(PageFile(20))
-        batch.BatchLevelDataRow("ScanDate") = Now
-        batch.Save()
-        window.BatchManager.CheckIN(batch)
         window.Close()
         window = OpenMainWindow(DocServerTests.ServerUrl)
         Dim before As Integer = DocServerTests.StoredDocuments()
