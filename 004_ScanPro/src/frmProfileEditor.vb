@@ -72,13 +72,11 @@ Public Class frmProfileEditor
     End Sub
 
     Private Sub LoadProfile()
-        Try
-            ApplicationDefinitionBindingSource.DataSource = cboProfiles.SelectedItem.AppDef
-        Catch ex As IndexOutOfRangeException
-            ' Mono's chained list reads its parent's row before the parent's position is set; it is
-            ' read again once it is.
-            ListValuesBindingSource.ResetBindings(True)
-        End Try
+        ' Mono's chained list and its grid read the current field while the fields are rebuilt, before
+        ' they have a position, and throw: both are chained again once the fields are in place.
+        UnchainListValues()
+        ApplicationDefinitionBindingSource.DataSource = cboProfiles.SelectedItem.AppDef
+        ChainListValues()
 
         txtAppID.DataBindings.Clear()
         ' These bindings use a plain string value with an empty member, so edits do not flow back
@@ -99,6 +97,22 @@ Public Class frmProfileEditor
         ' clears the flag.
         bIsDirty = True
 
+    End Sub
+
+    Private Sub UnchainListValues()
+        dgvListItems.DataSource = Nothing
+        ListValuesBindingSource.DataSource = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Chains the list values to the current field. Mono takes the list's columns from the field it
+    ''' reads when chained (none in a profile without fields), and its grid keeps the cell of the
+    ''' field it showed: a new field is added unchained.
+    ''' </summary>
+    Private Sub ChainListValues()
+        ListValuesBindingSource.DataSource = ApplicationDefinitionBindingSource
+        ListValuesBindingSource.DataMember = "ApplicationDefinition_ListDefinition"
+        dgvListItems.DataSource = ListValuesBindingSource
     End Sub
 
     Private Sub SetCheckBoxes() Handles ApplicationDefinitionBindingSource.CurrentChanged
@@ -212,8 +226,10 @@ Public Class frmProfileEditor
         Dim drNewRow As BatchBase.ApplicationDefinitionRow = cboProfiles.SelectedItem.AppDef.ApplicationDefinition.NewRow()
         ' Count+1 places the new field last under the Ordinal sort.
         drNewRow.Ordinal = ListFields.Items.Count + 1
+        UnchainListValues()
         cboProfiles.SelectedItem.AppDef.ApplicationDefinition.Rows.Add(drNewRow)
         ApplicationDefinitionBindingSource.MoveLast()
+        ChainListValues()
 
         ' These defaults are set after MoveLast, so they reach the new row through the bindings.
         ' Checking Required sets bit 1 through ToggleOption.

@@ -300,7 +300,7 @@ Partial Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AProfileIsAddedThroughTheScreensBoxesWithItsFields()
+    Public Sub AProfileIsAddedThroughTheScreensBoxesAndReadBackWithItsFields()
         Dim window As frmMain2 = OpenMainWindow()
         Dim folder As String = New Settings().DoctypeDefinitionsFolder
         Dim existing As String() = Directory.GetDirectories(folder)
@@ -309,13 +309,26 @@ Partial Public Class MainWindowTests
                                         TypeInto(Named(Of TextBox)(editor, "txtProfileName"), "Typed Invoices")
                                         ClickOn(Named(Of TextBox)(editor, "txtProfileDescription"))
                                         TypeText("Typed by a user")
+                                        TypeInto(Named(Of TextBox)(editor, "txtFieldName"), "Department")
                                         ClickOn(Named(Of Button)(editor, "cmdAddField"))
                                         ClickOn(Named(Of Button)(editor, "Save"))
                                     End Sub)
         Command(window, "Profiles")
         Dim saved As New ProfileGroup(Guid.Parse(Path.GetFileName(Directory.GetDirectories(folder).Except(existing).Single)))
         Assert.Equal("Typed Invoices Typed by a user", saved.ProfileName & " " & saved.ProfileDescription)
-        Assert.Equal({"String", "String"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.DataType))
+        Assert.Equal({"Department String", "New Field String"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.FieldName & " " & f.DataType))
+        Dim shown As String() = Nothing
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
+                                        profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = saved.ProfileID)
+                                        Settle()
+                                        Dim grid As DataGridView = Named(Of DataGridView)(editor, "dgvListItems")
+                                        shown = Named(Of ListBox)(editor, "ListFields").Items.Cast(Of DataRowView).Select(Function(f) f("FieldName").ToString).Concat(grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Name)).ToArray
+                                        AnswerMessage("No")
+                                        editor.Close()
+                                    End Sub)
+        Command(window, "Profiles")
+        Assert.Equal({"Department", "New Field", "Value"}, shown)
         window.Close()
     End Sub
 
