@@ -378,6 +378,10 @@ Partial Public Class MainWindowTests
         InScanWindow(batch, Sub(scan)
                                 AnswerFileDialog(imported, "Open")
                                 ClickButton(scan, "btnImportFile")
+                                Dim giveUp As Date = Now.AddSeconds(20)
+                                Do While Application.OpenForms.OfType(Of Form).Any(Function(f) f.Visible AndAlso f.GetType.Name = "DialogForm") And Now < giveUp
+                                    Settle(100)
+                                Loop
                                 AnswerFileDialog("", "Cancel")
                                 ClickButton(scan, "btnImportFile")
                                 pages = Tree(scan)
