@@ -52,14 +52,10 @@ Public Class frmProfileEditor
         txtDefault.DataBindings.Add("Text", ApplicationDefinitionBindingSource, "DefaultValue")
         txtOrdinal.DataBindings.Add("Text", ApplicationDefinitionBindingSource, "Ordinal")
 
-        ' This is chained to the field binding through the relation name, so the grid shows only
-        ' the list rows of the current field.
-        ListValuesBindingSource.DataSource = ApplicationDefinitionBindingSource
-        ListValuesBindingSource.DataMember = "ApplicationDefinition_ListDefinition"
         ' FieldID and ordinal are hidden because the relation and the save fill them. They are
         ' hidden as they are added: Mono adds them only once a profile's fields are bound.
         AddHandler dgvListItems.ColumnAdded, Sub(grid, added) added.Column.Visible = Not {"FieldID", "ordinal"}.Contains(added.Column.Name, StringComparer.OrdinalIgnoreCase)
-        dgvListItems.DataSource = ListValuesBindingSource
+        ChainListValues()
 
         ListFields.DataSource = ApplicationDefinitionBindingSource
         ListFields.DisplayMember = "FieldName"
@@ -105,7 +101,8 @@ Public Class frmProfileEditor
     End Sub
 
     ''' <summary>
-    ''' Chains the list values to the current field. Mono takes the list's columns from the field it
+    ''' Chains the list values to the field binding through the relation name, so the grid shows only
+    ''' the list rows of the current field. Mono takes the list's columns from the field it
     ''' reads when chained (none in a profile without fields), and its grid keeps the cell of the
     ''' field it showed: a new field is added unchained.
     ''' </summary>
