@@ -100,7 +100,7 @@ Public Class TransferManager2
                     AquariusBatchData.Save()
                 Else
                     'Remove transfer date from file pages so user sees not transferred docs
-                    PageView.Table = AquariusBatchData.dsBatchDataset.Tables("Page" & AquariusBatchData.ApplicationID)
+                    PageView.Table = AquariusBatchData.dsBatchDataset.Tables("Page")
                     For Each sTransfer In sTransferList
                         If sTransfer <> "" Then
                             PageView.RowFilter = "filename = '" & sTransfer.Replace("'", "''") & "'"

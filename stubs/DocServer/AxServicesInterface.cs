@@ -22,7 +22,7 @@ namespace DocServer
 
 		/// <summary>This folder: the program runs from its bin/.</summary>
 		public static readonly string Root = Path.GetDirectoryName(AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/', '\\'));
-		static XElement Data { get { return XElement.Load(Path.Combine(Root, "data.xml")); } }
+		internal static XElement Data { get { return XElement.Load(Path.Combine(Root, "data.xml")); } }
 		static string Uploads { get { return Directory.CreateDirectory(Path.Combine(Root, "documents", "uploads")).FullName; } }
 
 		public string GetDataSourceNameList()

@@ -1,7 +1,10 @@
-// Stand-in for the document server (see AxServicesInterface.cs): a SOAP 1.1 endpoint
-// (document/literal, wrapped) on http://127.0.0.1:<port>/AxServicesInterface.asmx that calls the
-// AxServicesInterface method the request's body names, with the parameters read by name.
+// Stand-in for the document server (see AxServicesInterface.cs) and its DocumentServices (see
+// DocumentServices.cs): a SOAP 1.1 endpoint (document/literal, wrapped) on
+// http://127.0.0.1:<port>/AxServicesInterface.asmx, and on any address ending in
+// DocumentServices.asmx, that calls the method the request's body names, with the parameters read
+// by name.
 using System;
+using System.Data;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -11,13 +14,13 @@ using System.Text;
 using System.Web.Services.Protocols;
 using System.Xml;
 using System.Xml.Linq;
+using System.Xml.Serialization;
 
 namespace DocServer
 {
 	static class Program
 	{
 		static readonly XNamespace Soap = "http://schemas.xmlsoap.org/soap/envelope/";
-		static readonly XNamespace Ns = AxServicesInterface.Ns;
 
 		static void Main(string[] args)
 		{
@@ -40,22 +43,26 @@ namespace DocServer
 				Write(context.Response, 200, "text/plain", "document-server stand-in");
 				return;
 			}
-			XElement call = XDocument.Load(context.Request.InputStream).Root.Element(Soap + "Body").Elements().First();
+			XElement request = XDocument.Load(context.Request.InputStream).Root;
+			XElement call = request.Element(Soap + "Body").Elements().First();
+			bool documentServices = context.Request.Url.AbsolutePath.EndsWith("DocumentServices.asmx", StringComparison.OrdinalIgnoreCase);
+			object service = documentServices ? (object)new DocumentServices(request.Element(Soap + "Header")) : new AxServicesInterface();
+			XNamespace ns = documentServices ? DocumentServices.Ns : AxServicesInterface.Ns;
 			string name = call.Name.LocalName;
-			XElement reply = new XElement(Ns + (name + "Response"));
+			XElement reply = new XElement(ns + (name + "Response"));
 			int status = 200;
 			try
 			{
-				MethodInfo method = typeof(AxServicesInterface).GetMethod(name);
+				MethodInfo method = service.GetType().GetMethod(name);
 				if (method == null)
 					throw new SoapException("The stand-in does not offer " + name, SoapException.ClientFaultCode);
 				ParameterInfo[] parameters = method.GetParameters();
-				object[] values = parameters.Select(p => Read(call.Element(Ns + p.Name), p.ParameterType)).ToArray();
+				object[] values = parameters.Select(p => Read(call.Element(ns + p.Name), p.ParameterType)).ToArray();
 				object result;
-				try { result = method.Invoke(new AxServicesInterface(), values); }
+				try { result = method.Invoke(service, values); }
 				catch (TargetInvocationException ex) { throw ex.InnerException; }
-				if (method.ReturnType != typeof(void))
-					reply.Add(new XElement(Ns + (name + "Result"), result));
+				if (result != null)
+					reply.Add(new XElement(ns + (name + "Result"), Content(result, ns)));
 			}
 			catch (SoapException ex)
 			{
@@ -73,6 +80,19 @@ namespace DocServer
 			if (type == typeof(bool)) return XmlConvert.ToBoolean(value.Value);
 			if (type == typeof(byte[])) return Convert.FromBase64String(value.Value);
 			return Convert.ChangeType(value.Value, type);
+		}
+
+		/// <summary>A result as the proxies read it: a DataSet as its schema and diffgram, an array as items.</summary>
+		static object Content(object result, XNamespace ns)
+		{
+			if (result is string[])
+				return ((string[])result).Select(item => new XElement(ns + "string", item));
+			if (!(result is DataSet))
+				return result;
+			XDocument serialized = new XDocument();
+			using (XmlWriter writer = serialized.CreateWriter())
+				new XmlSerializer(typeof(DataSet)).Serialize(writer, result);
+			return serialized.Root.Elements();
 		}
 
 		static void Write(HttpListenerResponse response, int status, string contentType, string body)

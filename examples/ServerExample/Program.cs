@@ -1,0 +1,42 @@
+// A caller's part against the running server stand-ins (bash stubs/DocServer/start.sh): sends a
+// batch of two documents through TransferManager2 to the DocumentServices address given as the
+// first argument (the stand-in's by default), verifies it and reads the server's copy back.
+using System;
+using System.Data;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
+using BatchManagement;
+using DMCore;
+
+static class Program
+{
+	static void Main(string[] args)
+	{
+		TransferManager2 manager = new TransferManager2();
+		manager.WebServiceURL = args.Length > 0 ? args[0] : "http://127.0.0.1:8089/FileManager/DocumentServices.asmx";
+		manager.SetCredentials("clerk", "scan2026");
+		foreach (DataRow app in manager.GetApplications().Tables["Application"].Rows)
+			Console.WriteLine("application {0}: {1}", app["ApplicationID"], app["name"]);
+
+		string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "scanpro-example-" + Guid.NewGuid().ToString("N"))).FullName + "/";
+		DataSet blank = manager.NewBatchDataSet("1");
+		BatchData batch = new BatchData(ref blank, folder);
+		for (int i = 1; i <= 2; i++)
+		{
+			BatchDocument document = batch.CreateNewDocument();
+			document["Invoice Number"] = "INV-" + i;
+			string page = folder + "page" + i + ".png";
+			using (Bitmap bitmap = new Bitmap(60, 40))
+				bitmap.Save(page, ImageFormat.Png);
+			document.AddPageFile(page);
+		}
+		batch.Save();
+		manager.TransferBatch(ref batch);
+		Console.WriteLine("batch {0} sent; verified: {1}", batch.GUID, manager.VerifyBatch(ref batch));
+
+		BatchData copy = new BatchData(folder, batch.GUID);
+		manager.GetUpdatedBatch(ref copy);
+		Console.WriteLine("the server's copy: {0} documents, transferred {1}", copy.dsBatchDataset.Tables["Document"].Rows.Count, copy.dsBatchDataset.Tables[0].Rows[0]["transferdate"]);
+	}
+}
