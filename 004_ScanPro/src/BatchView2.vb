@@ -549,10 +549,11 @@ Public Class BatchView2
     Public Function AddDocument(ByVal Position As Long) As BatchViewDoc
         Dim DR As DataRow = oBatchData.dsBatchDataset.Tables(1).NewRow
         ' Position 0 means append, not insert at the top. The ordinal is read before the node is
-        ' added, so with 3 documents the new one gets 4.
+        ' added, so with 3 documents the new one gets 4. It is set before the row is added, so the
+        ' row joins the index binder's ordinal-sorted view at its end and the current row stays.
         If Position = 0 Then
-            oBatchData.dsBatchDataset.Tables(1).Rows.Add(DR)
             DR.Item("Ordinal") = Me.Nodes.Count + 1
+            oBatchData.dsBatchDataset.Tables(1).Rows.Add(DR)
 
         Else
             oBatchData.dsBatchDataset.Tables(1).Rows.InsertAt(DR, Position)

@@ -19,7 +19,7 @@ Public Class IndexTextBox
         AddHandler TextBoxDataBinding.BindingComplete, AddressOf BindingComplete
         ' An empty field is stored as the binding's DataSourceNullValue (DBNull), as .NET does; Mono
         ' would store "".
-        AddHandler TextBoxDataBinding.Parse, Sub(binding, e) If "".Equals(e.Value) Then e.Value = CType(binding, Binding).DataSourceNullValue
+        AddHandler TextBoxDataBinding.Parse, Sub(binding, e) If Typed = "" Then e.Value = CType(binding, Binding).DataSourceNullValue
         Me.DataBindings.Add(TextBoxDataBinding)
         AddHandler Me.Validating, AddressOf ValidateOptions
         AddHandler TypeValidationCompleted, AddressOf IndexValidationHandler
@@ -56,7 +56,7 @@ Public Class IndexTextBox
 
             ' An empty field gets the remembered or incremented value once, in royal blue to mark
             ' it as suggested; auto-entry is then switched off.
-            If Me.Text = "" And DataEntryStrategy.AutoEntryEnabled Then
+            If Typed = "" And DataEntryStrategy.AutoEntryEnabled Then
                 Me.Text = sInitialvalue
                 If Not sInitialvalue = "" Then Me.ForeColor = Color.RoyalBlue
             Else
@@ -69,12 +69,12 @@ Public Class IndexTextBox
     End Sub
     Private Sub ValidateOptions(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Implements IDataEntryBox.ValidateOptions
         If (DataEntryStrategy.Options And IndexOptionsEnum.OPT_INDEX_REQUIRE) Then
-            If sender.Text = "" Then e.Cancel = True
+            If Typed = "" Then e.Cancel = True
         End If
         ' REMEMBER wins over INCREMENT. The default is computed even when validation is cancelled;
         ' with INCREMENT, "41" gives "42", and text with no leading number gives "1".
         If (DataEntryStrategy.Options And IndexOptionsEnum.OPT_INDEX_REMEMBER) Then
-            sInitialvalue = sender.text
+            sInitialvalue = Typed
 
         ElseIf (DataEntryStrategy.Options And IndexOptionsEnum.OPT_INDEX_INCREMENT) Then
             sInitialvalue = Val(sender.text) + 1
@@ -84,7 +84,7 @@ Public Class IndexTextBox
 
     Private Sub IndexValidationHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.TypeValidationEventArgs)
         ' Empty text is left to ValidateOptions, which enforces REQUIRE.
-        If sender.text = "" Then Exit Sub
+        If Typed = "" Then Exit Sub
         If Not e.IsValidInput Then
             If ValidatingType Is GetType(System.Single) Then
                 MessageBox.Show(Me, "The data you entered is not a valid number. Please enter a valid number.", "Type validation failed.")
@@ -97,6 +97,17 @@ Public Class IndexTextBox
             e.Cancel = True
         End If
     End Sub
+    ''' <summary>
+    ''' The typed text, "" when nothing is typed: under Mono an empty masked box's Text is the
+    ''' mask's literals (LL-000 gives "  -").
+    ''' </summary>
+    Private ReadOnly Property Typed() As String
+        Get
+            If MaskedTextProvider IsNot Nothing AndAlso MaskedTextProvider.AssignedEditPositionCount = 0 Then Return ""
+            Return Text
+        End Get
+    End Property
+
     Private Sub FieldLostFocus() Handles Me.LostFocus
         If DataEntryStrategy.Options And IndexOptionsEnum.OPT_INDEX_KEYREF Then
             ' Raised on every focus loss, even when the text is empty.

@@ -209,6 +209,8 @@ Public Class DatePicker
         ' compares against this same literal, so they must change together.
         dateBoxDataBinding.NullValue = #1/1/1753#
         dateBoxDataBinding.DataSourceNullValue = DBNull.Value
+        ' Mono writes the NullValue itself, not DataSourceNullValue.
+        AddHandler dateBoxDataBinding.Parse, Sub(binding, e) If #1/1/1753#.Equals(e.Value) Then e.Value = DBNull.Value
         AddHandler Me.Validating, AddressOf ValidateOptions
         '(we set binding event first here because 
         'adding to the DataBindings list automatically creates

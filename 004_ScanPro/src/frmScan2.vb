@@ -165,6 +165,9 @@ Public Class frmScan2
             ctrlnew.Name = "F" & drv.Item("FieldID")
             oScriptEngine.AddObject(ctrlnew, True)
             IndexPanel.Controls.Add(ctrlnew)
+            ' Mono raises Validating on every focus change although AutoValidate is Disable; a box
+            ' may hold the focus only while ValidateAndUpdateTitle validates the children.
+            AddHandler ctrlnew.Validating, Sub(box, ev) If Not validatingIndex Then ev.Cancel = False
             intPosition += 24
         Next
         ' This is the form's CurrencyManager for the same DefaultView all the field bindings use,
@@ -842,11 +845,11 @@ Public Class frmScan2
         Panel1.ClearImage()
     End Sub
     Private Sub SelectedDocChanging(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles tvDocuments.BeforeSelect
-        ' Validation only runs when the selection moves to a different document. Moving between
-        ' pages of the current document, or back to its own node, skips validation and keeps the
-        ' binder position.
-        If Not e.Node.Parent Is tvDocuments.SelectedDocumentNode And Not e.Node Is tvDocuments.SelectedDocumentNode Then
-            ValidateAndUpdateTitle(e)
+        ' Validation only runs when the selection moves to a different document; the first one
+        ' selected (on opening, after an import) is bound without it. Moving between pages of the
+        ' current document, or back to its own node, skips validation and keeps the binder position.
+        If tvDocuments.SelectedDocumentNode Is Nothing OrElse (Not e.Node.Parent Is tvDocuments.SelectedDocumentNode And Not e.Node Is tvDocuments.SelectedDocumentNode) Then
+            If tvDocuments.SelectedDocumentNode IsNot Nothing Then ValidateAndUpdateTitle(e)
             If e.Cancel = False Then
                 If TypeOf (e.Node) Is BatchViewDoc Then
                     ' The binder position is taken from the tree node index, so the order of
@@ -862,8 +865,13 @@ Public Class frmScan2
         End If
     End Sub
 
+    Private validatingIndex As Boolean
+
     Private Sub ValidateAndUpdateTitle(ByRef e As System.Windows.Forms.TreeViewCancelEventArgs)
-        If ValidateChildren() = False Then
+        validatingIndex = True
+        Dim valid As Boolean = ValidateChildren()
+        validatingIndex = False
+        If valid = False Then
             If Not tvDocuments.SelectedNode Is Nothing Then
                 tvDocuments.SelectedNode.ForeColor = Color.Red
             End If
@@ -974,6 +982,7 @@ Public Class frmScan2
 
             Refresh()
             tvDocuments.insert(img)
+            ReadIndexValues() ' a barcode zone may have filled a field
 
             If Not img.Tag Is Nothing Then
                 Panel1.SaveImage()
@@ -1001,6 +1010,7 @@ Public Class frmScan2
 
             Refresh()
             tvDocuments.insert(img)
+            ReadIndexValues() ' a barcode zone may have filled a field
 
             If Not img.Tag Is Nothing Then
                 Panel1.SaveImage()
@@ -1048,9 +1058,21 @@ Public Class frmScan2
     ''' </summary>
     Private Sub CompleteIndexBinding()
         If Type.GetType("Mono.Runtime") Is Nothing Then Exit Sub
+        ReadIndexValues()
         For Each box As IDataEntryBox In IndexPanel.Controls.OfType(Of IDataEntryBox)()
             Dim fieldBinding As Binding = CType(box, Control).DataBindings(0)
             box.BindingComplete(fieldBinding, New BindingCompleteEventArgs(fieldBinding, BindingCompleteState.Success, BindingCompleteContext.ControlUpdate))
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The index controls show the current row again: Mono's bound controls don't follow values the
+    ''' program writes into it (a new document, a barcode zone, a key-reference lookup), and would
+    ''' write their stale text back.
+    ''' </summary>
+    Private Sub ReadIndexValues()
+        For Each fieldBinding As Binding In bmIndexBinder.Bindings
+            fieldBinding.ReadValue()
         Next
     End Sub
 
@@ -1059,6 +1081,7 @@ Public Class frmScan2
         ' values.
         EndIndexEdit()
         AXTransferMan.KeyRefLookup(tvDocuments.oBatchData.DocumentsSorted(Me.tvDocuments.SelectedDocumentNode.Index), tvDocuments.oBatchData.ApplicationID)
+        ReadIndexValues()
 
     End Sub
 

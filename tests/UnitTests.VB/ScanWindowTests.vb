@@ -324,6 +324,14 @@ Partial Public Class MainWindowTests
                             End Sub, Feed(WithBarcode("INV-1")), "TWAIN")
         Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg", "00000004.jpg"}), ({"00000005.jpg"})}, pages)
         Assert.Equal({"INV-1", "INV-2", "INV-3"}, values)
+        ' Opened again, a scan of three barcode sheets as new documents: every value is saved as read.
+        InScanWindow(batch, Sub(scan)
+                                ClickOn(Named(Of Control)(scan, "optNewDoc"))
+                                ScanWith(scan, "optNewDoc")
+                            End Sub, Feed(WithBarcode("INV-4"), WithBarcode("INV-5"), WithBarcode("INV-6")))
+        Dim saved As New DataSet
+        saved.ReadXml(batch.Path.TrimEnd("\"c) & "/batchdata.xml")
+        Assert.Equal({"INV-1", "INV-2", "INV-3", "INV-4", "INV-5", "INV-6"}, saved.Tables("Document").Rows.Cast(Of DataRow).Select(Function(r) r("F1").ToString))
         Assert.Equal("F1", CType(New ProfileGroup(Guid.Parse(batch.ProfileID)).RecognitionDefinition, Recognition.IRecognitionDefZonal).RecognitionZones(1).Name)
     End Sub
 
@@ -331,7 +339,7 @@ Partial Public Class MainWindowTests
     Public Sub ServerFieldsLookUpKeyReferencesAndKeepAnUnindexedBatchBack()
         Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(Written()))
         Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl, "TWAIN")
-        Dim supplier As String = Nothing, departments As Object() = Nothing, locked As Boolean
+        Dim supplier As String = Nothing, unknown As String = Nothing, departments As Object() = Nothing, locked As Boolean
         Dim colours As Color() = Nothing
         DocServerTests.AnswerLogin("scan2026", everyOne:=True)
         AnswerChooser(Of frmSelectDoctype)("1")
@@ -339,11 +347,16 @@ Partial Public Class MainWindowTests
                                 ScanWith(scan, "optNewDoc", isis:=False)
                                 ScanWith(scan, "optNewDoc", isis:=False)
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
-                                tv.SelectedNode = tv.Nodes(0)
-                                Dim invoice As MaskedTextBox = Named(Of MaskedTextBox)(scan, "F1")
-                                invoice.Text = "INV-1001"
-                                Raise(invoice, "OnLostFocus", EventArgs.Empty)
-                                supplier = CType(tv.Nodes(0).Tag, DataRow)("F2").ToString
+                                ClickNode(scan, tv.Nodes(0))
+                                ' A key not in the server's table leaves the data field empty (the
+                                ' lookup runs as the focus leaves the key box).
+                                Dim supplierBox As MaskedTextBox = Named(Of MaskedTextBox)(scan, "F2")
+                                TypeInto(Named(Of MaskedTextBox)(scan, "F1"), "INV-9999")
+                                ClickOn(supplierBox)
+                                unknown = supplierBox.Text
+                                TypeInto(Named(Of MaskedTextBox)(scan, "F1"), "INV-1001")
+                                ClickOn(supplierBox)
+                                supplier = supplierBox.Text
                                 locked = Named(Of MaskedTextBox)(scan, "F2").ReadOnly
                                 departments = Named(Of ComboBox)(scan, "F4").Items.Cast(Of Object).ToArray
                                 AnswerMessage("Yes")
@@ -352,7 +365,11 @@ Partial Public Class MainWindowTests
                                 colours = tv.Nodes.Cast(Of TreeNode).Select(Function(d) d.ForeColor).ToArray
                             End Sub)
         Command(window, "New batch")
+        Assert.Equal("", unknown)
         Assert.Equal("Acme Corp", supplier)
+        Dim saved As New DataSet
+        saved.ReadXml(batchPath & window.lvBatches.Items(0).Name & "/batchdata.xml")
+        Assert.Equal("Acme Corp", saved.Tables("Document").Rows(0)("F2"))
         Assert.True(locked)
         Assert.Equal({DBNull.Value, "Sales", "Billing"}, departments)
         Assert.Equal({Color.Black, Color.Red}, colours)
@@ -480,5 +497,63 @@ Partial Public Class MainWindowTests
         Dim saved As New DataSet
         saved.ReadXml(batch.Path.TrimEnd("\"c) & "/batchdata.xml")
         Assert.True(Not saved.Tables(0).Columns.Contains("ScanDate") OrElse saved.Tables(0).Rows(0).IsNull("ScanDate"))
+    End Sub
+
+    ''' <summary>Each document's field values (F1..F4), NULL for DBNull.</summary>
+    Private Shared Function Values(ByVal documents As DataTable) As String()
+        Return documents.Rows.Cast(Of DataRow).Select(Function(r) String.Join(",", {"F1", "F2", "F3", "F4"}.Select(Function(c) If(r.IsNull(c), "NULL", r(c).ToString)))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub IndexValuesAreTypedIntoEveryDocumentAndEmptyFieldsStayEmpty()
+        Dim def As BatchBase = NewDefinition("0", "Count", "Clerk", "Code", "Date")
+        Dim types() As Type = {GetType(Int32), GetType(String), GetType(String), GetType(DateTime)}
+        For i As Integer = 0 To 3
+            Dim field As BatchBase.ApplicationDefinitionRow = def.ApplicationDefinition.Rows(i)
+            field.DataType = types(i).Name
+            field.Options = {IndexOptionsEnum.AutoIncrement, IndexOptionsEnum.AutoDuplicate, IndexOptionsEnum.Required Or IndexOptionsEnum.AutoDuplicate, 0}(i)
+            def.Document.Columns("F" & field.FieldID).DataType = types(i)
+        Next
+        def.ApplicationDefinition.Rows(2)("Mask") = "LL-000"
+        ExportLib.Profile.basepath = New Settings().DoctypeDefinitionsFolder
+        Dim profile As New ProfileGroup With {.AppDef = def, .ProfileName = "Typed"}
+        profile.SaveAppDef()
+        Dim manager As New BatchManager(batchPath, 5)
+        manager.Load()
+        Dim batch As New BatchData(profile.GetBatchBase(), batchPath)
+        For d As Integer = 1 To 2
+            batch.CreateNewDocument().AddPageFile(PageFile(80, ".jpg"))
+        Next
+        batch.Save()
+        manager.CheckIN(batch)
+        Dim repeated As String() = Nothing, shown As String() = Nothing
+        Dim moved As Boolean
+        InScanWindow(batch, Sub(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                Dim box = Function(name As String) Named(Of Control)(scan, name)
+                                ' The document selected on opening takes typing.
+                                TypeInto(box("F2"), "ann")
+                                TypeInto(box("F1"), "7")
+                                TypeInto(box("F3"), "AB123")
+                                PressKeys("Return")
+                                Settle()
+                                repeated = {box("F1").Text, box("F2").Text, box("F3").Text}
+                                ' A required field left empty does not hold the user.
+                                ClickOn(box("F3"))
+                                PressKeys("End shift+Home BackSpace")
+                                ClickNode(scan, tv.Nodes(0))
+                                Settle()
+                                moved = tv.SelectedNode Is tv.Nodes(0)
+                                ScanWith(scan, "optNewDoc")
+                                shown = {box("F1").Text, box("F2").Text}
+                                AnswerMessage("OK")
+                            End Sub, Feed(Written()), ready:="Yes")
+        Assert.Equal({"8", "ann", "AB-123"}, repeated)
+        Assert.True(moved)
+        Assert.Equal({"", ""}, shown)
+        Dim saved As New DataSet
+        saved.ReadXml(batch.Path.TrimEnd("\"c) & "/batchdata.xml")
+        Assert.Equal({"7,ann,AB-123,NULL", "8,ann,NULL,NULL", "NULL,NULL,NULL,NULL"}, Values(saved.Tables("Document")))
+        Assert.True(saved.Tables(0).Rows(0).IsNull("ScanDate"))
     End Sub
 End Class

@@ -25,7 +25,8 @@ Public Module User
     ''' <summary>Clicks a control, in its middle or at the point given in it.</summary>
     Public Sub ClickOn(ByVal target As Control, Optional ByVal at As Point? = Nothing)
         Dim p As Point = target.PointToScreen(If(at, New Point(target.Width \ 2, target.Height \ 2)))
-        Xdotool("mousemove --sync " & p.X & " " & p.Y & " click 1")
+        ' Not --sync: it waits for the pointer to move, which never happens when it is there already.
+        Xdotool("mousemove " & p.X & " " & p.Y & " click 1")
     End Sub
 
     ''' <summary>Clicks a box and types text in place of what it held.</summary>
