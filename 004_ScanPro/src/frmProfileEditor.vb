@@ -118,8 +118,10 @@ Public Class frmProfileEditor
         bDisableOptions = True
         ' Options is a bit mask: 1 Required, 2 Read Only, 4 Auto Duplicate, 8 past dates only, 16
         ' Auto Increment. For example, 13 (1+4+8) checks Required, Auto Duplicate and past dates
-        ' only. Empty text gives 0.
-        Dim iNum As Integer = Val(txtOptions.Text)
+        ' only. Empty text gives 0. Read from the current field: Mono shows it in txtOptions only
+        ' after CurrentChanged.
+        Dim field As DataRowView = TryCast(ApplicationDefinitionBindingSource.Current, DataRowView)
+        Dim iNum As Integer = If(field Is Nothing, 0, Val(field("Options").ToString))
         chkRequired.Checked = (iNum And 1) <> 0
         chkAutoDuplicate.Checked = (iNum And 4) <> 0
         chkAutoIncrement.Checked = (iNum And 16) <> 0
@@ -149,6 +151,9 @@ Public Class frmProfileEditor
 
     Private Sub SaveDoctypeDefinition()
 
+        ' Mono's grid keeps a list value being typed in its cell when the focus leaves it.
+        dgvListItems.EndEdit()
+        ListValuesBindingSource.EndEdit()
         ApplicationDefinitionBindingSource.EndEdit()
 
         ' Remove Columns
@@ -280,6 +285,8 @@ Public Class frmProfileEditor
         Else
             txtOptions.Text = Val(txtOptions.Text) + iOption
         End If
+        ' The box is never focused, so Mono would never validate it and write the value.
+        txtOptions.DataBindings("Text").WriteValue()
     End Sub
 
     Private Sub LoadExportOptions()

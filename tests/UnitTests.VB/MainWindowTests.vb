@@ -310,25 +310,34 @@ Partial Public Class MainWindowTests
                                         ClickOn(Named(Of TextBox)(editor, "txtProfileDescription"))
                                         TypeText("Typed by a user")
                                         TypeInto(Named(Of TextBox)(editor, "txtFieldName"), "Department")
+                                        ClickOn(Named(Of CheckBox)(editor, "chkAutoDuplicate"))
                                         ClickOn(Named(Of Button)(editor, "cmdAddField"))
+                                        ClickOn(Named(Of CheckBox)(editor, "chkReadOnly"))
                                         ClickOn(Named(Of Button)(editor, "Save"))
                                     End Sub)
         Command(window, "Profiles")
         Dim saved As New ProfileGroup(Guid.Parse(Path.GetFileName(Directory.GetDirectories(folder).Except(existing).Single)))
         Assert.Equal("Typed Invoices Typed by a user", saved.ProfileName & " " & saved.ProfileDescription)
-        Assert.Equal({"Department String", "New Field String"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.FieldName & " " & f.DataType))
-        Dim shown As String() = Nothing
+        Assert.Equal({"Department String 5", "New Field String 3"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.FieldName & " " & f.DataType & " " & f.Options))
+        Dim shown As String() = Nothing, options As New List(Of String)
         Answer(Of frmProfileEditor)(Sub(editor)
                                         Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
                                         profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = saved.ProfileID)
                                         Settle()
                                         Dim grid As DataGridView = Named(Of DataGridView)(editor, "dgvListItems")
-                                        shown = Named(Of ListBox)(editor, "ListFields").Items.Cast(Of DataRowView).Select(Function(f) f("FieldName").ToString).Concat(grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Name)).ToArray
+                                        Dim fields As ListBox = Named(Of ListBox)(editor, "ListFields")
+                                        shown = fields.Items.Cast(Of DataRowView).Select(Function(f) f("FieldName").ToString).Concat(grid.Columns.Cast(Of DataGridViewColumn).Where(Function(c) c.Visible).Select(Function(c) c.Name)).ToArray
+                                        ' The option boxes show each field's options as it is chosen.
+                                        For Each field As Integer In {1, 0}
+                                            ClickOn(fields, fields.GetItemRectangle(field).Location + New Size(5, 5))
+                                            options.Add(String.Join(" ", {"chkRequired", "chkReadOnly", "chkAutoDuplicate"}.Select(Function(n) Named(Of CheckBox)(editor, n).Checked)))
+                                        Next
                                         AnswerMessage("No")
                                         editor.Close()
                                     End Sub)
         Command(window, "Profiles")
         Assert.Equal({"Department", "New Field", "Value"}, shown)
+        Assert.Equal({"True True False", "True False True"}, options)
         window.Close()
     End Sub
 
