@@ -112,16 +112,15 @@ Public Class frmProfileEditor
         dgvListItems.DataSource = ListValuesBindingSource
     End Sub
 
-    Private Sub SetCheckBoxes() Handles ApplicationDefinitionBindingSource.CurrentChanged
+    ''' <summary>Also run as txtOptions changes: Mono shows the chosen field's options there only after CurrentChanged.</summary>
+    Private Sub SetCheckBoxes() Handles ApplicationDefinitionBindingSource.CurrentChanged, txtOptions.TextChanged
         ' Setting Checked below raises CheckedChanged. Without this flag, ToggleOption would flip
         ' each bit a second time and corrupt Options.
         bDisableOptions = True
         ' Options is a bit mask: 1 Required, 2 Read Only, 4 Auto Duplicate, 8 past dates only, 16
         ' Auto Increment. For example, 13 (1+4+8) checks Required, Auto Duplicate and past dates
-        ' only. Empty text gives 0. Read from the current field: Mono shows it in txtOptions only
-        ' after CurrentChanged.
-        Dim field As DataRowView = TryCast(ApplicationDefinitionBindingSource.Current, DataRowView)
-        Dim iNum As Integer = If(field Is Nothing, 0, Val(field("Options").ToString))
+        ' only. Empty text gives 0.
+        Dim iNum As Integer = Val(txtOptions.Text)
         chkRequired.Checked = (iNum And 1) <> 0
         chkAutoDuplicate.Checked = (iNum And 4) <> 0
         chkAutoIncrement.Checked = (iNum And 16) <> 0
