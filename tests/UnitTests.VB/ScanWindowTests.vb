@@ -462,26 +462,36 @@ Partial Public Class MainWindowTests
         Assert.True(missingHook)
     End Sub
 
-    <Fact>
-    Public Sub EnterRepeatsAndIncrementsFieldsAndAFutureDateKeepsTheBatchBack()
-        Dim def As BatchBase = NewDefinition("0", "Count", "Clerk", "Date")
-        Dim types() As Type = {GetType(Int32), GetType(String), GetType(DateTime)}
-        For i As Integer = 0 To 2
+    ''' <summary>
+    ''' A stored batch of two documents, a page each, of a profile whose fields have the names, types,
+    ''' options and masks given.
+    ''' </summary>
+    Private Function TwoDocumentBatch(ByVal names As String(), ByVal types As Type(), ByVal options As IndexOptionsEnum(), Optional ByVal masks As String() = Nothing) As BatchData
+        Dim def As BatchBase = NewDefinition("0", names)
+        For i As Integer = 0 To names.Length - 1
             Dim field As BatchBase.ApplicationDefinitionRow = def.ApplicationDefinition.Rows(i)
             field.DataType = types(i).Name
-            field.Options = {IndexOptionsEnum.AutoIncrement, IndexOptionsEnum.AutoDuplicate, IndexOptionsEnum.NoFutureDates}(i)
+            field.Options = options(i)
+            If masks IsNot Nothing Then field("Mask") = masks(i)
             def.Document.Columns("F" & field.FieldID).DataType = types(i)
         Next
         ExportLib.Profile.basepath = New Settings().DoctypeDefinitionsFolder
-        Dim profile As New ProfileGroup With {.AppDef = def, .ProfileName = "Counted"}
+        Dim profile As New ProfileGroup With {.AppDef = def, .ProfileName = "Indexed"}
         profile.SaveAppDef()
         Dim manager As New BatchManager(batchPath, 5)
         manager.Load()
         Dim batch As New BatchData(profile.GetBatchBase(), batchPath)
-        batch.CreateNewDocument()
-        batch.CreateNewDocument()
+        For d As Integer = 1 To 2
+            batch.CreateNewDocument().AddPageFile(PageFile(80, ".jpg"))
+        Next
         batch.Save()
         manager.CheckIN(batch)
+        Return batch
+    End Function
+
+    <Fact>
+    Public Sub EnterRepeatsAndIncrementsFieldsAndAFutureDateKeepsTheBatchBack()
+        Dim batch As BatchData = TwoDocumentBatch({"Count", "Clerk", "Date"}, {GetType(Int32), GetType(String), GetType(DateTime)}, {IndexOptionsEnum.AutoIncrement, IndexOptionsEnum.AutoDuplicate, IndexOptionsEnum.NoFutureDates})
         Dim repeated As String() = Nothing
         InScanWindow(batch, Sub(scan)
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
@@ -506,26 +516,7 @@ Partial Public Class MainWindowTests
 
     <Fact>
     Public Sub IndexValuesAreTypedIntoEveryDocumentAndEmptyFieldsStayEmpty()
-        Dim def As BatchBase = NewDefinition("0", "Count", "Clerk", "Code", "Date")
-        Dim types() As Type = {GetType(Int32), GetType(String), GetType(String), GetType(DateTime)}
-        For i As Integer = 0 To 3
-            Dim field As BatchBase.ApplicationDefinitionRow = def.ApplicationDefinition.Rows(i)
-            field.DataType = types(i).Name
-            field.Options = {IndexOptionsEnum.AutoIncrement, IndexOptionsEnum.AutoDuplicate, IndexOptionsEnum.Required Or IndexOptionsEnum.AutoDuplicate, 0}(i)
-            def.Document.Columns("F" & field.FieldID).DataType = types(i)
-        Next
-        def.ApplicationDefinition.Rows(2)("Mask") = "LL-000"
-        ExportLib.Profile.basepath = New Settings().DoctypeDefinitionsFolder
-        Dim profile As New ProfileGroup With {.AppDef = def, .ProfileName = "Typed"}
-        profile.SaveAppDef()
-        Dim manager As New BatchManager(batchPath, 5)
-        manager.Load()
-        Dim batch As New BatchData(profile.GetBatchBase(), batchPath)
-        For d As Integer = 1 To 2
-            batch.CreateNewDocument().AddPageFile(PageFile(80, ".jpg"))
-        Next
-        batch.Save()
-        manager.CheckIN(batch)
+        Dim batch As BatchData = TwoDocumentBatch({"Count", "Clerk", "Code", "Date"}, {GetType(Int32), GetType(String), GetType(String), GetType(DateTime)}, {IndexOptionsEnum.AutoIncrement, IndexOptionsEnum.AutoDuplicate, IndexOptionsEnum.Required Or IndexOptionsEnum.AutoDuplicate, 0}, {Nothing, Nothing, "LL-000", Nothing})
         Dim repeated As String() = Nothing, shown As String() = Nothing
         Dim moved As Boolean
         InScanWindow(batch, Sub(scan)
