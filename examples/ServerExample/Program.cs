@@ -1,6 +1,7 @@
-// A caller's part against the running server stand-ins (bash stubs/DocServer/start.sh): sends a
-// batch of two documents through TransferManager2 to the DocumentServices address given as the
-// first argument (the stand-in's by default), verifies it and reads the server's copy back.
+// A caller's part against the running server stand-ins (bash stubs/DocServer/start.sh): logs on to
+// the document server (its address the second argument, the stand-in's by default) through 001's
+// classes, then sends a batch of two documents through TransferManager2 to the DocumentServices
+// address given as the first argument, verifies it and reads the server's copy back.
 using System;
 using System.Data;
 using System.Drawing;
@@ -8,11 +9,27 @@ using System.Drawing.Imaging;
 using System.IO;
 using BatchManagement;
 using DMCore;
+using TelroRen.Services.TransferObjects;
+using TelroRen.Web.AxServicesClient;
 
 static class Program
 {
 	static void Main(string[] args)
 	{
+		// Sessions: two data sources in one session, then a secured login with the server's key.
+		AxWebServicesClient client = AxWebServicesClient.Instance;
+		client.Url = args.Length > 1 ? args[1] : "http://127.0.0.1:8089/AxServicesInterface.asmx";
+		AxServicesUser user = new AxServicesUser();
+		user["ARCHIVE"] = new AxLoginData { DataSourceName = "ARCHIVE", Name = "clerk", Password = "scan2026" };
+		user.Login(new AxLoginData { DataSourceName = "DOCS", Name = "clerk", Password = "scan2026" }, true);
+		client.CurrentUser = user;
+		Console.WriteLine("logged on to {0}", string.Join(", ", client.GetUserLoggedOnDataSourceList()));
+		user.Logout();
+		user = new AxServicesUser { IsSecuredLogin = true, IsKeyRequest = true, IsEncryption = true };
+		user.Login(new AxLoginData { DataSourceName = "DOCS", Name = "clerk", Password = "scan2026" }, false);
+		client.CurrentUser = user;
+		Console.WriteLine("secured login: logged on to {0}", string.Join(", ", client.GetUserLoggedOnDataSourceList()));
+
 		TransferManager2 manager = new TransferManager2();
 		manager.WebServiceURL = args.Length > 0 ? args[0] : "http://127.0.0.1:8089/FileManager/DocumentServices.asmx";
 		manager.SetCredentials("clerk", "scan2026");

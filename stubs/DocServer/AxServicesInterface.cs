@@ -7,6 +7,8 @@ using System.Collections;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Security.Cryptography;
+using System.Text;
 using System.Web.Services.Protocols;
 using System.Xml;
 using System.Xml.Linq;
@@ -17,7 +19,10 @@ namespace DocServer
 	public class AxServicesInterface
 	{
 		public const string Ns = "urn:scanpro:axservices/";
-		static readonly Dictionary<string, string> Sessions = new Dictionary<string, string>();
+		/// <summary>Each session's ticket and the data sources it is logged on to.</summary>
+		static readonly Dictionary<string, HashSet<string>> Sessions = new Dictionary<string, HashSet<string>>();
+		/// <summary>The RSA keys handed out for secured logins, by key id.</summary>
+		static readonly Dictionary<string, RSACryptoServiceProvider> Keys = new Dictionary<string, RSACryptoServiceProvider>();
 		static readonly object Store = new object();
 
 		/// <summary>This folder: the program runs from its bin/.</summary>
@@ -30,13 +35,57 @@ namespace DocServer
 			return SerializerHelper.ToXml(new AxStringArray(Data.Elements("DataSource").Select(d => (string)d.Attribute("name")).ToArray()));
 		}
 
+		/// <summary>Logs on to one more data source: in the session given when it is open, else a new one.</summary>
 		public string Login(string sessionTicket, string dataSourceName, string name, string password, int features)
 		{
 			if (DataSource(dataSourceName) == null || !Data.Elements("User").Any(u => (string)u.Attribute("name") == name && (string)u.Attribute("password") == password))
 				throw Fault("Login", 1001, "Wrong user name or password.");
-			string ticket = Guid.NewGuid().ToString("N");
-			lock (Sessions) Sessions[ticket] = dataSourceName.ToUpper();
-			return ticket;
+			lock (Sessions)
+			{
+				string ticket = sessionTicket != null && Sessions.ContainsKey(sessionTicket) ? sessionTicket : Guid.NewGuid().ToString("N");
+				if (!Sessions.ContainsKey(ticket))
+					Sessions[ticket] = new HashSet<string>();
+				Sessions[ticket].Add(dataSourceName.ToUpper());
+				return ticket;
+			}
+		}
+
+		public string LoginSet(string sessionTicket, string loginSetXml, int features)
+		{
+			foreach (AxLoginData login in (AxLoginData[])SerializerHelper.FromXml(loginSetXml, typeof(AxLoginData[])))
+				sessionTicket = Login(sessionTicket, login.DataSourceName, login.Name, login.Password, features);
+			return sessionTicket;
+		}
+
+		/// <summary>A new RSA key for a secured login: its id, and its public part as XML.</summary>
+		public string GetEncryptionKey(string clientId, out string encryptionKey)
+		{
+			RSACryptoServiceProvider key = new RSACryptoServiceProvider();
+			string id = Guid.NewGuid().ToString("B");
+			lock (Keys) Keys[id] = key;
+			encryptionKey = key.ToXmlString(false);
+			return id;
+		}
+
+		/// <summary>The password comes encrypted with a key of GetEncryptionKey, or else as plain UTF-16.</summary>
+		public string SecuredLogin(string sessionTicket, string dataSourceName, string name, string currentKey, byte[] encryptedPassword, int features)
+		{
+			RSACryptoServiceProvider key;
+			lock (Keys) Keys.TryGetValue(currentKey ?? "", out key);
+			byte[] password = key == null ? encryptedPassword : key.Decrypt(encryptedPassword, false);
+			return Login(sessionTicket, dataSourceName, name, Encoding.Unicode.GetString(password), features);
+		}
+
+		public void Logout(string sessionTicket)
+		{
+			lock (Sessions) Sessions.Remove(sessionTicket ?? "");
+		}
+
+		public string GetLoggedOnDataSourceNameList(string sessionTicket)
+		{
+			HashSet<string> loggedOn;
+			lock (Sessions) Sessions.TryGetValue(sessionTicket ?? "", out loggedOn);
+			return SerializerHelper.ToXml(new AxStringArray(loggedOn == null ? new string[0] : loggedOn.OrderBy(d => d).ToArray()));
 		}
 
 		public string GetApplicationList(string sessionTicket, string dataSource)
@@ -149,14 +198,14 @@ namespace DocServer
 			return Data.Elements("DataSource").FirstOrDefault(d => string.Equals((string)d.Attribute("name"), name, StringComparison.OrdinalIgnoreCase));
 		}
 
-		/// <summary>The data source of a session, which must be the one named when one is.</summary>
+		/// <summary>The data source named, which the session must be logged on to; with none named, its first.</summary>
 		static XElement Session(string ticket, string dataSource)
 		{
-			string loggedIn;
+			HashSet<string> loggedIn;
 			lock (Sessions)
-				if (ticket == null || !Sessions.TryGetValue(ticket, out loggedIn) || (dataSource != null && loggedIn != dataSource.ToUpper()))
+				if (ticket == null || !Sessions.TryGetValue(ticket, out loggedIn) || (dataSource != null && !loggedIn.Contains(dataSource.ToUpper())))
 					throw Fault("Session", 1000, "Not logged in.");
-			return DataSource(loggedIn);
+			return DataSource(dataSource ?? loggedIn.First());
 		}
 
 		static XElement Application(XElement dataSource, short appId)

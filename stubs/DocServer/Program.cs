@@ -57,12 +57,15 @@ namespace DocServer
 				if (method == null)
 					throw new SoapException("The stand-in does not offer " + name, SoapException.ClientFaultCode);
 				ParameterInfo[] parameters = method.GetParameters();
-				object[] values = parameters.Select(p => Read(call.Element(ns + p.Name), p.ParameterType)).ToArray();
+				object[] values = parameters.Select(p => p.IsOut ? null : Read(call.Element(ns + p.Name), p.ParameterType)).ToArray();
 				object result;
 				try { result = method.Invoke(service, values); }
 				catch (TargetInvocationException ex) { throw ex.InnerException; }
 				if (result != null)
 					reply.Add(new XElement(ns + (name + "Result"), Content(result, ns)));
+				for (int i = 0; i < parameters.Length; i++)
+					if (parameters[i].IsOut)
+						reply.Add(new XElement(ns + parameters[i].Name, Content(values[i], ns)));
 			}
 			catch (SoapException ex)
 			{
