@@ -7,6 +7,7 @@ using System.Data;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
+using System.Linq;
 using BatchManagement;
 using DMCore;
 using TelroRen.Services.TransferObjects;
@@ -29,6 +30,13 @@ static class Program
 		user.Login(new AxLoginData { DataSourceName = "DOCS", Name = "clerk", Password = "scan2026" }, false);
 		client.CurrentUser = user;
 		Console.WriteLine("secured login: logged on to {0}", string.Join(", ", client.GetUserLoggedOnDataSourceList()));
+		// Applications: ODMA and report fields, stored queries, business processes.
+		AxApplications.LoadList("DOCS");
+		AxApplications apps = client.GetDataSourceApplications("DOCS");
+		Console.WriteLine("ODMA fields: {0}", string.Join(", ", apps.LoadFields(1, AxApplications.FieldsType.ODMA_FIELDS).Select(f => f.Description)));
+		Console.WriteLine("report fields: {0}", string.Join(", ", apps.LoadFields(1, AxApplications.FieldsType.REPORT_FIELDS).Select(f => f.Description)));
+		Console.WriteLine("queries: {0}", string.Join(", ", apps.LoadQueries(1).Select(q => q.Name)));
+		Console.WriteLine("business processes: {0}", string.Join(", ", apps.LoadBusinessProcesses(1)));
 
 		TransferManager2 manager = new TransferManager2();
 		manager.WebServiceURL = args.Length > 0 ? args[0] : "http://127.0.0.1:8089/FileManager/DocumentServices.asmx";

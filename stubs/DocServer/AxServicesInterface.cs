@@ -98,8 +98,39 @@ namespace DocServer
 
 		public string GetApplicationFields(string sessionTicket, string dataSource, short appId)
 		{
+			return Fields(sessionTicket, dataSource, appId, null);
+		}
+
+		/// <summary>The fields data.xml marks odma="true".</summary>
+		public string GetODMAFields(string sessionTicket, string dataSource, short appId)
+		{
+			return Fields(sessionTicket, dataSource, appId, "odma");
+		}
+
+		/// <summary>The fields data.xml marks report="true".</summary>
+		public string GetReportFields(string sessionTicket, string dataSource, short appId)
+		{
+			return Fields(sessionTicket, dataSource, appId, "report");
+		}
+
+		public string GetApplicationQueries(string sessionTicket, string dataSource, short appId)
+		{
+			ArrayList queries = new ArrayList();
+			foreach (XElement q in Application(Session(sessionTicket, dataSource), appId).Elements("Query"))
+				queries.Add(new AxApplicationQuery((int)q.Attribute("id"), (string)q.Attribute("name"), 0, 0, appId, (bool?)q.Attribute("public") ?? true, AXTypes.QueryType.Normal));
+			return SerializerHelper.ToXml(new AxApplicationQueryArray(queries));
+		}
+
+		public string GetApplicationBusinessProcessList(string sessionTicket, string dataSource, short appId)
+		{
+			return SerializerHelper.ToXml(new AxStringArray(Application(Session(sessionTicket, dataSource), appId).Elements("BusinessProcess").Select(b => b.Value).ToArray()));
+		}
+
+		/// <summary>The application's fields, or those data.xml marks with the attribute named.</summary>
+		static string Fields(string sessionTicket, string dataSource, short appId, string kind)
+		{
 			ArrayList fields = new ArrayList();
-			foreach (XElement f in Application(Session(sessionTicket, dataSource), appId).Elements("Field"))
+			foreach (XElement f in Application(Session(sessionTicket, dataSource), appId).Elements("Field").Where(f => kind == null || (bool?)f.Attribute(kind) == true))
 			{
 				AxApplicationField field = new AxApplicationField((short)(int)f.Attribute("id"), (string)f.Attribute("desc"), (bool?)f.Attribute("list") ?? false,
 					(bool?)f.Attribute("required") ?? false, (bool?)f.Attribute("readonly") ?? false, (short)((int?)f.Attribute("flags") ?? 0),

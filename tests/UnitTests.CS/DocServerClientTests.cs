@@ -38,4 +38,28 @@ public class DocServerClientTests
         Assert.Throws<AxServicesExceptionDelegate>(() => refused.Login(Clerk("DOCS", "wrong"), false));
         Assert.False(refused.IsLoggedInAny());
     }
+
+    /// <summary>Logs the clerk on to DOCS as the client's current user.</summary>
+    static AxWebServicesClient LogOn()
+    {
+        AxWebServicesClient client = AxWebServicesClient.Instance;
+        client.Url = ServerUrl;
+        AxServicesUser user = new AxServicesUser();
+        user.Login(Clerk("DOCS"), false);
+        client.CurrentUser = user;
+        return client;
+    }
+
+    [Fact]
+    public void ApplicationsGiveTheirOdmaAndReportFieldsQueriesAndBusinessProcesses()
+    {
+        LogOn();
+        AxApplications.LoadList("DOCS");
+        AxApplications apps = AxWebServicesClient.Instance.GetDataSourceApplications("DOCS");
+        Assert.Equal(new[] { "Invoice Number", "Supplier" }, apps.LoadFields(1, AxApplications.FieldsType.ODMA_FIELDS).Select(f => f.Description));
+        Assert.Equal(new[] { "Invoice Number", "Invoice Date" }, apps.LoadFields(1, AxApplications.FieldsType.REPORT_FIELDS).Select(f => f.Description));
+        Assert.Equal(new[] { "Open invoices" }, apps.LoadQueries(1).Select(q => q.Name));
+        Assert.Equal(new[] { "Approval", "Payment" }, apps.LoadBusinessProcesses(1));
+        Assert.Empty(apps.LoadQueries(2));
+    }
 }
