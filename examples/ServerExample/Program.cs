@@ -38,6 +38,27 @@ static class Program
 		Console.WriteLine("queries: {0}", string.Join(", ", apps.LoadQueries(1).Select(q => q.Name)));
 		Console.WriteLine("business processes: {0}", string.Join(", ", apps.LoadBusinessProcesses(1)));
 
+		// Documents: a contract of two pages, checked out and in, locked and released, a page moved,
+		// one deleted, one made into a batch, the document deleted.
+		AxServicesDocument doc = new AxServicesDocument(new AxDocumentPointer("DOCS", 2));
+		AxDocumentIndex index = new AxDocumentIndex();
+		index.Fields.Add(new AxFieldValue(1, "C-1"));
+		doc.Create(index, client.UploadStream("", new AxStreamData { ImageBytes = new byte[] { 1 } }), true, false);
+		doc.UploadPage(new AxPageUploadData { FilePath = client.UploadStream(doc.DocReference, new AxStreamData { ImageBytes = new byte[] { 2 } }), Action = AXTypes.PageUploadAction.InsertAfter, Position = 1 });
+		Console.WriteLine("document {0}: {1} pages", doc.DocReference, doc.GetPages(1, 0).Length);
+		Console.WriteLine("checked out, read only: {0}; checked in, read only: {1}", doc.CheckOut("example").IsReadonly, doc.CheckIn(new AxCheckInData()).IsReadonly);
+		doc.Lock();
+		AxLockDocumentResults locked = client.QueryLockedDocuments("DOCS", 0, 0, 0);
+		Console.WriteLine("locked documents: {0}", locked.Results.Count);
+		client.ReleaseLockedDocument("DOCS", locked);
+		doc.MovePage(2, 1);
+		Console.WriteLine("pages after the move: {0}", string.Join(", ", doc.GetPages(1, 0).Select(p => p.PageReference)));
+		doc.CreateBatchFromDocumentPages(1, false, false, "1", "example-" + doc.AxDocument.ID);
+		doc.DeletePage(doc.GetPages(1, 1)[0].PageReference);
+		doc.Close(false, null);
+		Console.WriteLine("deleted {0}", doc.DeleteDocument());
+
+
 		TransferManager2 manager = new TransferManager2();
 		manager.WebServiceURL = args.Length > 0 ? args[0] : "http://127.0.0.1:8089/FileManager/DocumentServices.asmx";
 		manager.SetCredentials("clerk", "scan2026");

@@ -162,7 +162,7 @@ namespace DocServer
 			lock (Store)
 			{
 				string apps = Directory.CreateDirectory(Path.Combine(Root, "documents", data.DataSourceName.ToUpper(), data.AppID.ToString())).FullName;
-				uint id = (uint)Directory.GetDirectories(apps).Length + 1;
+				uint id = Directory.GetDirectories(apps).Select(d => uint.Parse(Path.GetFileName(d))).DefaultIfEmpty(0u).Max() + 1;
 				string folder = Directory.CreateDirectory(Path.Combine(apps, id.ToString())).FullName;
 				File.WriteAllText(Path.Combine(folder, "index.xml"), strDocIndex);
 				File.Move(upload, Path.Combine(folder, "page1"));
@@ -175,13 +175,35 @@ namespace DocServer
 
 		public string UploadDocumentPageStreamByRef(string sessionTicket, string docReference, string strAction, string strStreamData)
 		{
+			return AddPage(sessionTicket, docReference, strAction, Stream(strStreamData));
+		}
+
+		/// <summary>Adds a page uploaded before (UploadImageStream), named by the action's file path.</summary>
+		public string UploadDocumentPageByRef(string sessionTicket, string docReference, string strAction)
+		{
+			AxPageUploadData action = (AxPageUploadData)SerializerHelper.FromXml(strAction, typeof(AxPageUploadData));
+			string upload = Path.Combine(Uploads, Path.GetFileName(action.FilePath));
+			if (!File.Exists(upload))
+				throw Fault("UploadDocumentPage", 1002, "No uploaded page " + action.FilePath);
+			string document = AddPage(sessionTicket, docReference, strAction, File.ReadAllBytes(upload));
+			File.Delete(upload);
+			return document;
+		}
+
+		public string UploadDocumentPage(string sessionTicket, string strDoc, string strAction)
+		{
+			return UploadDocumentPageByRef(sessionTicket, Reference(strDoc), strAction);
+		}
+
+		static string AddPage(string sessionTicket, string docReference, string strAction, byte[] page)
+		{
 			string folder = Document(sessionTicket, docReference);
 			AxPageUploadData action = (AxPageUploadData)SerializerHelper.FromXml(strAction, typeof(AxPageUploadData));
 			lock (Store)
 			{
-				List<string> pages = File.ReadAllLines(Path.Combine(folder, "pages.txt")).ToList();
+				List<string> pages = Pages(folder);
 				string name = "page" + (Directory.GetFiles(folder, "page*").Count(p => Path.GetExtension(p) == "") + 1);
-				File.WriteAllBytes(Path.Combine(folder, name), Stream(strStreamData));
+				File.WriteAllBytes(Path.Combine(folder, name), page);
 				int at = Math.Max(0, Math.Min(pages.Count, action.Action == AXTypes.PageUploadAction.InsertAfter ? action.Position : action.Position - 1));
 				if (action.Action == AXTypes.PageUploadAction.Replace)
 					pages[at] = name;
@@ -192,15 +214,194 @@ namespace DocServer
 			return DocumentXml(docReference);
 		}
 
+		public string OpenDocumentByRef(string sessionTicket, string docReference, bool openReadonly, bool checkOut, string checkoutComments)
+		{
+			return checkOut ? CheckOutDocumentByRef(sessionTicket, docReference, checkoutComments) : DocumentXml(Document(sessionTicket, docReference), docReference);
+		}
+
+		public string OpenDocument(string sessionTicket, string strDoc, bool openReadonly, bool checkOut, string checkoutComments)
+		{
+			return OpenDocumentByRef(sessionTicket, Reference(strDoc), openReadonly, checkOut, checkoutComments);
+		}
+
+		/// <summary>Checks the document out to the session (its file "checkout" holds the comment); one checked out elsewhere is refused.</summary>
+		public string CheckOutDocumentByRef(string sessionTicket, string docReference, string comment)
+		{
+			string folder = Held(sessionTicket, docReference);
+			File.WriteAllLines(Path.Combine(folder, "checkout"), new[] { sessionTicket, comment ?? "" });
+			return DocumentXml(folder, docReference);
+		}
+
+		public string CheckOutDocument(string sessionTicket, string strDoc, string comment)
+		{
+			return CheckOutDocumentByRef(sessionTicket, Reference(strDoc), comment);
+		}
+
+		public string CheckInDocumentByRef(string sessionTicket, string docReference, string strCheckInData)
+		{
+			string folder = Held(sessionTicket, docReference);
+			File.Delete(Path.Combine(folder, "checkout"));
+			return DocumentXml(folder, docReference);
+		}
+
+		public string CheckInDocument(string sessionTicket, string strDoc, string strCheckInData)
+		{
+			return CheckInDocumentByRef(sessionTicket, Reference(strDoc), strCheckInData);
+		}
+
+		/// <summary>Locks the document for the session (its file "lock" holds the session); one locked elsewhere is refused.</summary>
+		public string LockDocumentByRef(string sessionTicket, string docReference)
+		{
+			string folder = Held(sessionTicket, docReference);
+			File.WriteAllText(Path.Combine(folder, "lock"), sessionTicket);
+			return DocumentXml(folder, docReference);
+		}
+
+		public string LockDocument(string sessionTicket, string strDoc)
+		{
+			return LockDocumentByRef(sessionTicket, Reference(strDoc));
+		}
+
 		public string UnlockDocumentByRef(string sessionTicket, string docReference)
 		{
-			Document(sessionTicket, docReference);
-			return DocumentXml(docReference);
+			string folder = Held(sessionTicket, docReference);
+			File.Delete(Path.Combine(folder, "lock"));
+			return DocumentXml(folder, docReference);
+		}
+
+		public string UnlockDocument(string sessionTicket, string strDoc)
+		{
+			return UnlockDocumentByRef(sessionTicket, Reference(strDoc));
 		}
 
 		public void CloseDocumentByRef(string sessionTicket, string docReference, bool checkIn, string strCheckInData)
 		{
-			Document(sessionTicket, docReference);
+			if (checkIn)
+				CheckInDocumentByRef(sessionTicket, docReference, strCheckInData);
+			else
+				Document(sessionTicket, docReference);
+		}
+
+		public void CloseDocument(string sessionTicket, string strDoc, bool checkIn, string strCheckInData)
+		{
+			CloseDocumentByRef(sessionTicket, Reference(strDoc), checkIn, strCheckInData);
+		}
+
+		/// <summary>The locked documents of the data source, a row each (application, document, time).</summary>
+		public string QueryLockedDocuments(string sessionTicket, string dataSource, int startPosition, int pageSize, int maxHits)
+		{
+			Session(sessionTicket, dataSource);
+			ArrayList rows = new ArrayList();
+			foreach (string lockFile in Directory.GetFiles(Path.Combine(Root, "documents", dataSource.ToUpper()), "lock", SearchOption.AllDirectories).OrderBy(f => f))
+			{
+				string folder = Path.GetDirectoryName(lockFile);
+				AxLockResultItem row = new AxLockResultItem();
+				row.AppId = int.Parse(Path.GetFileName(Path.GetDirectoryName(folder)));
+				row.ObjId = int.Parse(Path.GetFileName(folder));
+				row.TimeStamp = File.GetLastWriteTime(lockFile).ToString("s");
+				rows.Add(row);
+			}
+			AxLockDocumentResults results = new AxLockDocumentResults();
+			results.Results = new ArrayList(rows.Cast<object>().Skip(Math.Max(0, startPosition)).Take(pageSize > 0 ? pageSize : rows.Count).ToArray());
+			results.Count = results.Results.Count;
+			results.Total = results.TotalInRepository = rows.Count;
+			results.StartPosition = startPosition;
+			results.DataSource = dataSource;
+			return SerializerHelper.ToXml(results);
+		}
+
+		public void ReleaseDocumentsLock(string sessionTicket, string dataSource, string lockedDocuments)
+		{
+			Session(sessionTicket, dataSource);
+			foreach (AxLockResultItem row in ((AxLockDocumentResults)SerializerHelper.FromXml(lockedDocuments, typeof(AxLockDocumentResults))).Results)
+				File.Delete(Path.Combine(Root, "documents", dataSource.ToUpper(), row.AppId.ToString(), row.ObjId.ToString(), "lock"));
+		}
+
+		public string DeleteDocumentByRef(string sessionTicket, string docReference)
+		{
+			Directory.Delete(Held(sessionTicket, docReference), true);
+			return docReference;
+		}
+
+		public string DeleteDocument(string sessionTicket, string strDocPtr)
+		{
+			return DeleteDocumentByRef(sessionTicket, Reference(strDocPtr));
+		}
+
+		/// <summary>Deletes the documents an AxStringArray of references names; answers those deleted.</summary>
+		public string DeleteDocumentsByRef(string sessionTicket, string xml)
+		{
+			string[] references = ((AxStringArray)SerializerHelper.FromXml(xml, typeof(AxStringArray))).Items.Cast<string>().ToArray();
+			return SerializerHelper.ToXml(new AxStringArray(references.Select(r => DeleteDocumentByRef(sessionTicket, r)).ToArray()));
+		}
+
+		/// <summary>The document's pages from the 1-based start page (all of them for an amount of 0 or less).</summary>
+		public string GetDocumentPageListByRef(string sessionTicket, string docReference, int startPage, int pagAmount)
+		{
+			string folder = Document(sessionTicket, docReference);
+			List<string> pages = Pages(folder);
+			ArrayList items = new ArrayList();
+			for (int i = Math.Max(1, startPage); i <= pages.Count && (pagAmount <= 0 || i < Math.Max(1, startPage) + pagAmount); i++)
+				items.Add(new AxPage(i, uint.Parse(Path.GetFileName(folder)), docReference.TrimEnd('/') + "/" + pages[i - 1], 1));
+			AxPageArray array = new AxPageArray();
+			array.Items = items;
+			return SerializerHelper.ToXml(array);
+		}
+
+		public string GetDocumentPageList(string sessionTicket, string strDoc, int startPage, int pagAmount)
+		{
+			return GetDocumentPageListByRef(sessionTicket, Reference(strDoc), startPage, pagAmount);
+		}
+
+		/// <summary>Takes a page (its reference: the document's and the page's name) out of its document.</summary>
+		public string DeleteDocumentPageByRef(string sessionTicket, string pageRef)
+		{
+			string docReference = pageRef.Substring(0, pageRef.LastIndexOf('/'));
+			string folder = Document(sessionTicket, docReference);
+			lock (Store)
+				File.WriteAllLines(Path.Combine(folder, "pages.txt"), Pages(folder).Where(p => p != pageRef.Substring(pageRef.LastIndexOf('/') + 1)));
+			return DocumentXml(folder, docReference);
+		}
+
+		public string DeleteDocumentPage(string sessionTicket, string dataSource, short appId, string strPage)
+		{
+			return DeleteDocumentPageByRef(sessionTicket, ((AxPage)SerializerHelper.FromXml(strPage, typeof(AxPage))).PageReference);
+		}
+
+		public void MoveDocumentPage(string sessionTicket, string docReference, int pageNum, int newPageNum)
+		{
+			string folder = Document(sessionTicket, docReference);
+			lock (Store)
+			{
+				List<string> pages = Pages(folder);
+				string page = pages[pageNum - 1];
+				pages.RemoveAt(pageNum - 1);
+				pages.Insert(Math.Min(pages.Count, newPageNum - 1), page);
+				File.WriteAllLines(Path.Combine(folder, "pages.txt"), pages);
+			}
+		}
+
+		/// <summary>
+		/// Copies (or, with bMove, moves) the pages a comma list of page numbers names into a new
+		/// batch under documents/&lt;data source&gt;/batches/&lt;batch name&gt;/ for the destination
+		/// application; answers the batch's name.
+		/// </summary>
+		public string CreateBatchFromDocumentPages(string sessionTicket, string docReference, short destAppId, bool bMove, bool bIncludePageVersions, string pageList, string batchName)
+		{
+			string folder = Document(sessionTicket, docReference);
+			Application(Session(sessionTicket, docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries)[0]), destAppId);
+			lock (Store)
+			{
+				List<string> pages = Pages(folder);
+				string[] chosen = pageList.Split(',').Select(n => pages[int.Parse(n.Trim()) - 1]).ToArray();
+				string batch = Directory.CreateDirectory(Path.Combine(folder, "..", "..", "batches", batchName)).FullName;
+				File.WriteAllText(Path.Combine(batch, "application"), destAppId.ToString());
+				foreach (string page in chosen)
+					File.Copy(Path.Combine(folder, page), Path.Combine(batch, Path.GetFileName(folder) + "-" + page));
+				if (bMove)
+					File.WriteAllLines(Path.Combine(folder, "pages.txt"), pages.Except(chosen));
+				return batchName;
+			}
 		}
 
 		/// <summary>
@@ -256,6 +457,34 @@ namespace DocServer
 			if (!Directory.Exists(folder))
 				throw Fault("Document", 1005, "No document " + docReference);
 			return folder;
+		}
+
+		/// <summary>The document's folder, when no other session has it locked or checked out.</summary>
+		static string Held(string ticket, string docReference)
+		{
+			string folder = Document(ticket, docReference);
+			if (new[] { "lock", "checkout" }.Select(f => Path.Combine(folder, f)).Any(f => File.Exists(f) && File.ReadAllLines(f)[0] != ticket))
+				throw Fault("Document", 1006, "The document is held by another session: " + docReference);
+			return folder;
+		}
+
+		static List<string> Pages(string folder)
+		{
+			return File.ReadAllLines(Path.Combine(folder, "pages.txt")).ToList();
+		}
+
+		/// <summary>The reference of a document a serialized pointer names.</summary>
+		static string Reference(string strDoc)
+		{
+			return ((AxDocumentPointer)SerializerHelper.FromXml(strDoc, typeof(AxDocumentPointer))).GetDocRef();
+		}
+
+		/// <summary>The document, marked read only while it is checked out or locked.</summary>
+		static string DocumentXml(string folder, string docReference)
+		{
+			AxDocument doc = (AxDocument)SerializerHelper.FromXml(DocumentXml(docReference), typeof(AxDocument));
+			doc.IsReadonly = File.Exists(Path.Combine(folder, "checkout")) || File.Exists(Path.Combine(folder, "lock"));
+			return SerializerHelper.ToXml(doc);
 		}
 
 		static string DocumentXml(string docReference)

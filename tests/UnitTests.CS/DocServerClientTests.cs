@@ -62,4 +62,70 @@ public class DocServerClientTests
         Assert.Equal(new[] { "Approval", "Payment" }, apps.LoadBusinessProcesses(1));
         Assert.Empty(apps.LoadQueries(2));
     }
+
+    /// <summary>A page stream as 001 uploads it: bytes standing for the page's file.</summary>
+    static AxStreamData Page(string content)
+    {
+        return new AxStreamData { ImageBytes = System.Text.Encoding.ASCII.GetBytes(content) };
+    }
+
+    /// <summary>
+    /// A new contract (application 2: the Visual Basic tests count application 1's documents)
+    /// with one page a name, made and filled through 001's own calls.
+    /// </summary>
+    static AxServicesDocument NewContract(AxWebServicesClient client, params string[] pages)
+    {
+        AxServicesDocument doc = new AxServicesDocument(new AxDocumentPointer("DOCS", 2));
+        AxDocumentIndex index = new AxDocumentIndex();
+        index.Fields.Add(new AxFieldValue(1, "C-" + pages[0]));
+        doc.Create(index, client.UploadStream("", Page(pages[0])), true, false);
+        for (int i = 1; i < pages.Length; i++)
+            doc.UploadPage(new AxPageUploadData { FilePath = client.UploadStream(doc.DocReference, Page(pages[i])), Action = AXTypes.PageUploadAction.InsertAfter, Position = i });
+        return doc;
+    }
+
+    static string[] PageNames(AxServicesDocument doc)
+    {
+        return doc.GetPages(1, 0).Select(p => p.PageReference.Substring(p.PageReference.LastIndexOf('/') + 1)).ToArray();
+    }
+
+    [Fact]
+    public void DocumentsAreOpenedCheckedOutLockedAndTheirPagesMovedDeletedAndBatched()
+    {
+        AxWebServicesClient client = LogOn();
+        AxServicesDocument doc = NewContract(client, "a", "b", "c");
+        Assert.Equal(new[] { "page1", "page2", "page3" }, PageNames(doc));
+
+        // By pointer: a second client object for the same document.
+        AxServicesDocument byPointer = new AxServicesDocument(new AxDocumentPointer("DOCS", 2, doc.AxDocument.ID));
+        Assert.True(byPointer.Open(false, true, "editing").IsReadonly);
+        Assert.False(byPointer.CheckIn(new AxCheckInData()).IsReadonly);
+        Assert.True(doc.Lock().IsReadonly);
+        AxLockDocumentResults locked = client.QueryLockedDocuments("DOCS", 0, 0, 0);
+        Assert.Contains(locked.Results.Cast<AxLockResultItem>(), row => row.AppId == 2 && row.ObjId == doc.AxDocument.ID);
+
+        // Another session: refused while the lock holds, then it releases the lock and checks out.
+        AxServicesUser first = client.CurrentUser;
+        LogOn();
+        AxServicesUser second = client.CurrentUser;
+        Assert.Throws<AxServicesExceptionDelegate>(() => new AxServicesDocument(doc.DocReference).CheckOut("mine"));
+        client.ReleaseLockedDocument("DOCS", locked);
+        Assert.DoesNotContain(client.QueryLockedDocuments("DOCS", 0, 0, 0).Results.Cast<AxLockResultItem>(), row => row.ObjId == doc.AxDocument.ID);
+        AxServicesDocument secondCopy = new AxServicesDocument(doc.DocReference);
+        Assert.True(secondCopy.CheckOut("mine").IsReadonly);
+        client.CurrentUser = first;
+        Assert.Throws<AxServicesExceptionDelegate>(() => doc.Lock());
+        client.CurrentUser = second;
+        secondCopy.Close(true, new AxCheckInData());
+        Assert.False(doc.Unlock().IsReadonly);
+
+        doc.MovePage(3, 1);
+        Assert.Equal(new[] { "page3", "page1", "page2" }, PageNames(doc));
+        doc.DeletePage(doc.GetPages(2, 1)[0].PageReference);
+        Assert.Equal(new[] { "page3", "page2" }, PageNames(doc));
+        doc.CreateBatchFromDocumentPages(1, true, false, "1", "moved-" + doc.AxDocument.ID);
+        Assert.Equal(new[] { "page2" }, PageNames(doc));
+        Assert.Equal(doc.DocReference, doc.DeleteDocument());
+        Assert.Throws<AxServicesExceptionDelegate>(() => new AxServicesDocument(doc.DocReference).Open(true, false, ""));
+    }
 }
