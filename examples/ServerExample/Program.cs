@@ -51,9 +51,16 @@ static class Program
 		AxLockDocumentResults locked = client.QueryLockedDocuments("DOCS", 0, 0, 0);
 		Console.WriteLine("locked documents: {0}", locked.Results.Count);
 		client.ReleaseLockedDocument("DOCS", locked);
+		// Pages: a page's file, its stream, its file info, the document's display address.
+		AxPage first = doc.GetPages(1, 1)[0];
+		AxImageFileData file = new AxImageFileData { VersionReference = first.PageReference };
+		AxServicesPage firstPage = new AxServicesPage(first);
+		Console.WriteLine("page file {0}, stream of {1} bytes", firstPage.GetPageImageFile(file).FilePath, firstPage.GetPageImageStream(file, new AxImageStreamData()).Size);
+		Console.WriteLine("file info: {0}", client.GetPageInfo(first.PageReference, 1));
+		Console.WriteLine("display address: {0}", doc.GetDisplayUrl());
 		doc.MovePage(2, 1);
 		Console.WriteLine("pages after the move: {0}", string.Join(", ", doc.GetPages(1, 0).Select(p => p.PageReference)));
-		doc.CreateBatchFromDocumentPages(1, false, false, "1", "example-" + doc.AxDocument.ID);
+		doc.CreateBatchFromDocumentPages(1, false, false, "1", "example-" + Guid.NewGuid().ToString("N"));
 		doc.DeletePage(doc.GetPages(1, 1)[0].PageReference);
 		doc.Close(false, null);
 		Console.WriteLine("deleted {0}", doc.DeleteDocument());

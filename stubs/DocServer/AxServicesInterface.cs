@@ -404,6 +404,78 @@ namespace DocServer
 			}
 		}
 
+		/// <summary>The stored file of a page the file data's version reference names (the page's reference).</summary>
+		public string GetImageFile(string sessionTicket, string imageFileDataXml)
+		{
+			AxImageFileResult result = new AxImageFileResult();
+			result.FilePath = PageFile(sessionTicket, ((AxImageFileData)SerializerHelper.FromXml(imageFileDataXml, typeof(AxImageFileData))).VersionReference);
+			result.FileType = AXTypes.FileType.FT_IMAGE;
+			result.SubpageCount = 1;
+			return SerializerHelper.ToXml(result);
+		}
+
+		/// <summary>The page's bytes from the start byte asked for, at most its maximum; the rest is asked for next.</summary>
+		public string GetImageStream(string sessionTicket, string imageFileDataXml, string imageStreamDataXml)
+		{
+			byte[] page = File.ReadAllBytes(PageFile(sessionTicket, ((AxImageFileData)SerializerHelper.FromXml(imageFileDataXml, typeof(AxImageFileData))).VersionReference));
+			AxImageStreamData asked = (AxImageStreamData)SerializerHelper.FromXml(imageStreamDataXml, typeof(AxImageStreamData));
+			AxImageStreamResult result = new AxImageStreamResult();
+			result.FileType = AXTypes.FileType.FT_IMAGE;
+			result.SubpageCount = 1;
+			result.Size = page.Length;
+			result.StartByte = asked.StartByte;
+			result.ImageBytes = page.Skip((int)asked.StartByte).Take(asked.MaxByte).ToArray();
+			result.ByteAmount = result.ImageBytes.Length;
+			result.IsContinue = asked.StartByte + result.ByteAmount < page.Length;
+			if (result.IsContinue)
+				result.NextStreamDataRequest = new AxImageStreamData { StartByte = asked.StartByte + result.ByteAmount, MaxByte = asked.MaxByte };
+			return SerializerHelper.ToXml(result);
+		}
+
+		public string GetFileInfo(string sessionTicket, string pageRef, short version)
+		{
+			AxFileInfo info = new AxFileInfo();
+			info.ObjRef = pageRef;
+			info.FileType = AXTypes.FileType.FT_IMAGE;
+			info.FileSize = new FileInfo(PageFile(sessionTicket, pageRef)).Length;
+			info.SubpageCount = 1;
+			return SerializerHelper.ToXml(info);
+		}
+
+		/// <summary>The stand-in's address that lists the document's page references (Program answers it).</summary>
+		public string GetDocumentDisplayUrlByRef(string sessionTicket, string docReference)
+		{
+			Document(sessionTicket, docReference);
+			return BaseUrl + "AxServicesInterface.asmx?docref=" + Uri.EscapeDataString(docReference);
+		}
+
+		public string GetDocumentDisplayUrl(string sessionTicket, string strDocPtr)
+		{
+			return GetDocumentDisplayUrlByRef(sessionTicket, Reference(strDocPtr));
+		}
+
+		/// <summary>The page references of a document, for its display address.</summary>
+		public static string Display(string docReference)
+		{
+			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
+			string folder = Path.Combine(Root, "documents", parts[0].ToUpper(), parts[2], parts[3]);
+			return string.Join("\n", Pages(folder).Select(p => docReference.TrimEnd('/') + "/" + p));
+		}
+
+		/// <summary>This stand-in's address as the request reached it, set by Program.</summary>
+		[ThreadStatic]
+		public static string BaseUrl;
+
+		/// <summary>The stored file of a page reference (the document's reference and the page's name).</summary>
+		static string PageFile(string ticket, string pageRef)
+		{
+			string folder = Document(ticket, pageRef.Substring(0, pageRef.LastIndexOf('/')));
+			string page = pageRef.Substring(pageRef.LastIndexOf('/') + 1);
+			if (!Pages(folder).Contains(page))
+				throw Fault("Page", 1007, "No page " + pageRef);
+			return Path.Combine(folder, page);
+		}
+
 		/// <summary>
 		/// Finds the reference row whose key fields hold the index's values and answers an index with
 		/// every field of the application, the data fields taken from that row; with no such row (or no

@@ -38,9 +38,11 @@ namespace DocServer
 
 		static void Answer(HttpListenerContext context)
 		{
+			AxServicesInterface.BaseUrl = context.Request.Url.GetLeftPart(UriPartial.Authority) + "/";
 			if (context.Request.HttpMethod != "POST")
 			{
-				Write(context.Response, 200, "text/plain", "document-server stand-in");
+				string docref = context.Request.QueryString["docref"];
+				Write(context.Response, 200, "text/plain", docref == null ? "document-server stand-in" : AxServicesInterface.Display(docref));
 				return;
 			}
 			XElement request = XDocument.Load(context.Request.InputStream).Root;

@@ -123,9 +123,39 @@ public class DocServerClientTests
         Assert.Equal(new[] { "page3", "page1", "page2" }, PageNames(doc));
         doc.DeletePage(doc.GetPages(2, 1)[0].PageReference);
         Assert.Equal(new[] { "page3", "page2" }, PageNames(doc));
-        doc.CreateBatchFromDocumentPages(1, true, false, "1", "moved-" + doc.AxDocument.ID);
+        doc.CreateBatchFromDocumentPages(1, true, false, "1", "moved-" + System.Guid.NewGuid().ToString("N"));
         Assert.Equal(new[] { "page2" }, PageNames(doc));
         Assert.Equal(doc.DocReference, doc.DeleteDocument());
         Assert.Throws<AxServicesExceptionDelegate>(() => new AxServicesDocument(doc.DocReference).Open(true, false, ""));
+    }
+
+    [Fact]
+    public void PagesGiveTheirFileTheirStreamInChunksTheirInfoAndTheDocumentsDisplayAddress()
+    {
+        AxWebServicesClient client = LogOn();
+        AxServicesDocument doc = NewContract(client, "first page", "second page, longer");
+        AxPage second = doc.GetPages(2, 1).Single();
+        AxServicesPage page = new AxServicesPage(second);
+        AxImageFileData file = new AxImageFileData { VersionReference = second.PageReference };
+        Assert.Equal("second page, longer", System.IO.File.ReadAllText(page.GetPageImageFile(file).FilePath));
+
+        // The stream comes in chunks of at most the size asked for, each asking for the next.
+        var bytes = new System.Collections.Generic.List<byte>();
+        AxImageStreamData ask = new AxImageStreamData { MaxByte = 8 };
+        AxImageStreamResult chunk;
+        do
+        {
+            chunk = page.GetPageImageStream(file, ask);
+            Assert.True(chunk.ByteAmount <= 8);
+            bytes.AddRange(chunk.ImageBytes);
+            ask = chunk.NextStreamDataRequest;
+        } while (chunk.IsContinue);
+        Assert.Equal("second page, longer", System.Text.Encoding.ASCII.GetString(bytes.ToArray()));
+
+        AxFileInfo info = (AxFileInfo)SerializerHelper.FromXml(client.GetPageInfo(second.PageReference, 1), typeof(AxFileInfo));
+        Assert.Equal(19, info.FileSize);
+        string listed = new System.Net.WebClient().DownloadString(doc.GetDisplayUrl());
+        Assert.Equal(doc.GetPages(1, 0).Select(p => p.PageReference), listed.Split('\n'));
+        Assert.Throws<AxServicesExceptionDelegate>(() => page.GetPageImageFile(new AxImageFileData { VersionReference = doc.DocReference + "/page9" }));
     }
 }
