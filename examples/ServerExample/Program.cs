@@ -58,6 +58,14 @@ static class Program
 		Console.WriteLine("page file {0}, stream of {1} bytes", firstPage.GetPageImageFile(file).FilePath, firstPage.GetPageImageStream(file, new AxImageStreamData()).Size);
 		Console.WriteLine("file info: {0}", client.GetPageInfo(first.PageReference, 1));
 		Console.WriteLine("display address: {0}", doc.GetDisplayUrl());
+		// Job queues: a full-text job for the document, listed with its elements, resubmitted, deleted.
+		doc.SubmitFullTextJob("FULLTEXT");
+		AxJobQueues queues = new AxJobQueues("DOCS");
+		Console.WriteLine("job queues: {0}", string.Join(", ", AxJobQueues.LoadList("DOCS").Items.Cast<AxJobQueue>().Select(q => q.Name)));
+		AxJob job = queues.LoadJobs("FULLTEXT").Items.Cast<AxJob>().Last();
+		Console.WriteLine("job {0} ({1}): {2} elements", job.ID, job.Status, queues.LoadJobElements("FULLTEXT", job.ID).Items.Count);
+		queues.ResubmitJobs("FULLTEXT", new[] { job.ID });
+		queues.DeleteJobs("FULLTEXT", new[] { job.ID });
 		doc.MovePage(2, 1);
 		Console.WriteLine("pages after the move: {0}", string.Join(", ", doc.GetPages(1, 0).Select(p => p.PageReference)));
 		doc.CreateBatchFromDocumentPages(1, false, false, "1", "example-" + Guid.NewGuid().ToString("N"));

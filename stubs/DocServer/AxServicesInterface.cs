@@ -476,6 +476,108 @@ namespace DocServer
 			return Path.Combine(folder, page);
 		}
 
+		public string GetJobQueueList(string sessionTicket, string dataSource)
+		{
+			Session(sessionTicket, dataSource);
+			lock (Store)
+				return SerializerHelper.ToXml(new AxJobQueueArray(new ArrayList(JobQueues(dataSource).Root.Elements("JobQueue").Select(q => new AxJobQueue((int)q.Attribute("id"),
+					(AxJobQueue.AxJobQueueType)Enum.Parse(typeof(AxJobQueue.AxJobQueueType), (string)q.Attribute("type")), (string)q.Attribute("name"), (string)q.Attribute("desc"), AxJobQueue.QueueStatus.Unlocked)).ToArray())));
+		}
+
+		public string GetJobList(string sessionTicket, string dataSource, string queueName)
+		{
+			Session(sessionTicket, dataSource);
+			lock (Store)
+				return SerializerHelper.ToXml(new AxJobArray(new ArrayList(Queue(JobQueues(dataSource), queueName).Elements("Job").Select(j => new AxJob((int)j.Attribute("id"), j.Elements("Element").Count(),
+					(string)j.Attribute("desc"), 0, 0, (AxJob.JobStatus)Enum.Parse(typeof(AxJob.JobStatus), (string)j.Attribute("status")), (string)j.Attribute("status"), "", (string)j.Attribute("submitted"), "")).ToArray())));
+		}
+
+		public string GetJobElementList(string sessionTicket, string dataSource, string queueName, int jobId)
+		{
+			Session(sessionTicket, dataSource);
+			lock (Store)
+				return SerializerHelper.ToXml(new AxJobElementArray(new ArrayList(Job(JobQueues(dataSource), queueName, jobId).Elements("Element").Select(e => new AxJobElement((int)e.Attribute("num"), (short)(int)e.Attribute("app"),
+					(uint)e.Attribute("doc"), (int)e.Attribute("page"), 1, (string)e.Attribute("status") == "DONE" ? AxJobElement.AxJobElementStatus.DONE : AxJobElement.AxJobElementStatus.PENDING, (string)e.Attribute("desc"))).ToArray())));
+		}
+
+		/// <summary>The jobs are waiting again, their elements pending.</summary>
+		public void ResubmitJobs(string sessionTicket, string dataSource, string queueName, int[] jobIds)
+		{
+			Session(sessionTicket, dataSource);
+			lock (Store)
+			{
+				XDocument queues = JobQueues(dataSource);
+				foreach (int id in jobIds)
+				{
+					XElement job = Job(queues, queueName, id);
+					job.SetAttributeValue("status", AxJob.JobStatus.Waiting);
+					job.Elements("Element").ToList().ForEach(e => e.SetAttributeValue("status", "PENDING"));
+				}
+				queues.Save(JobQueuesFile(dataSource));
+			}
+		}
+
+		public void DeleteJobs(string sessionTicket, string dataSource, string queueName, int[] jobIds)
+		{
+			Session(sessionTicket, dataSource);
+			lock (Store)
+			{
+				XDocument queues = JobQueues(dataSource);
+				foreach (int id in jobIds)
+					Job(queues, queueName, id).Remove();
+				queues.Save(JobQueuesFile(dataSource));
+			}
+		}
+
+		/// <summary>Adds a waiting job to the queue with an element for each of the document's pages.</summary>
+		public void SubmitFullTextJobByRef(string sessionTicket, string queueName, string docReference)
+		{
+			string folder = Document(sessionTicket, docReference);
+			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
+			lock (Store)
+			{
+				XDocument queues = JobQueues(parts[0]);
+				XElement queue = Queue(queues, queueName);
+				int id = queue.Elements("Job").Select(j => (int)j.Attribute("id")).DefaultIfEmpty(0).Max() + 1;
+				queue.Add(new XElement("Job", new XAttribute("id", id), new XAttribute("desc", docReference), new XAttribute("status", AxJob.JobStatus.Waiting), new XAttribute("submitted", DateTime.Now.ToString("s")),
+					Pages(folder).Select((page, i) => new XElement("Element", new XAttribute("num", i + 1), new XAttribute("app", parts[2]), new XAttribute("doc", parts[3]), new XAttribute("page", i + 1), new XAttribute("status", "PENDING"), new XAttribute("desc", page)))));
+				queues.Save(JobQueuesFile(parts[0]));
+			}
+		}
+
+		public void SubmitFullTextJob(string sessionTicket, string queueName, string strDocPtr)
+		{
+			SubmitFullTextJobByRef(sessionTicket, queueName, Reference(strDocPtr));
+		}
+
+		static string JobQueuesFile(string dataSource)
+		{
+			return Path.Combine(Directory.CreateDirectory(Path.Combine(Root, "documents", dataSource.ToUpper())).FullName, "jobqueues.xml");
+		}
+
+		/// <summary>The data source's job queues as the stand-in keeps them: at first those of data.xml.</summary>
+		static XDocument JobQueues(string dataSource)
+		{
+			string file = JobQueuesFile(dataSource);
+			return File.Exists(file) ? XDocument.Load(file) : new XDocument(new XElement("JobQueues", DataSource(dataSource).Elements("JobQueue")));
+		}
+
+		static XElement Queue(XDocument queues, string queueName)
+		{
+			XElement queue = queues.Root.Elements("JobQueue").FirstOrDefault(q => (string)q.Attribute("name") == queueName);
+			if (queue == null)
+				throw Fault("JobQueue", 1008, "No job queue " + queueName);
+			return queue;
+		}
+
+		static XElement Job(XDocument queues, string queueName, int jobId)
+		{
+			XElement job = Queue(queues, queueName).Elements("Job").FirstOrDefault(j => (int)j.Attribute("id") == jobId);
+			if (job == null)
+				throw Fault("JobQueue", 1009, "No job " + jobId + " in " + queueName);
+			return job;
+		}
+
 		/// <summary>
 		/// Finds the reference row whose key fields hold the index's values and answers an index with
 		/// every field of the application, the data fields taken from that row; with no such row (or no

@@ -84,6 +84,7 @@ namespace DocServer
 			if (value == null) return type.IsValueType ? Activator.CreateInstance(type) : null;
 			if (type == typeof(bool)) return XmlConvert.ToBoolean(value.Value);
 			if (type == typeof(byte[])) return Convert.FromBase64String(value.Value);
+			if (type == typeof(int[])) return value.Elements().Select(item => XmlConvert.ToInt32(item.Value)).ToArray();
 			return Convert.ChangeType(value.Value, type);
 		}
 

@@ -158,4 +158,24 @@ public class DocServerClientTests
         Assert.Equal(doc.GetPages(1, 0).Select(p => p.PageReference), listed.Split('\n'));
         Assert.Throws<AxServicesExceptionDelegate>(() => page.GetPageImageFile(new AxImageFileData { VersionReference = doc.DocReference + "/page9" }));
     }
+
+    [Fact]
+    public void JobQueuesListTheirJobsAndElementsAndTakeFullTextJobsResubmitsAndDeletions()
+    {
+        AxWebServicesClient client = LogOn();
+        AxServicesDocument doc = NewContract(client, "one", "two");
+        doc.SubmitFullTextJob("FULLTEXT");
+        Assert.Contains("FULLTEXT", AxJobQueues.LoadList("DOCS").Items.Cast<AxJobQueue>().Select(q => q.Name));
+        AxJobQueues queues = new AxJobQueues("DOCS");
+        AxJob submitted = queues.LoadJobs("FULLTEXT").Items.Cast<AxJob>().Last();
+        Assert.Equal(AxJob.JobStatus.Waiting, submitted.Status);
+        Assert.Equal(new uint[] { doc.AxDocument.ID, doc.AxDocument.ID }, queues.LoadJobElements("FULLTEXT", submitted.ID).Items.Cast<AxJobElement>().Select(e => e.DocId));
+
+        queues.ResubmitJobs("FULLTEXT", new[] { 1 });
+        Assert.Equal(AxJob.JobStatus.Waiting, queues.LoadJobs("FULLTEXT").Items.Cast<AxJob>().Single(j => j.ID == 1).Status);
+        Assert.All(queues.LoadJobElements("FULLTEXT", 1).Items.Cast<AxJobElement>(), e => Assert.Equal(AxJobElement.AxJobElementStatus.PENDING, e.Status));
+        queues.DeleteJobs("FULLTEXT", new[] { submitted.ID });
+        Assert.DoesNotContain(submitted.ID, queues.LoadJobs("FULLTEXT").Items.Cast<AxJob>().Select(j => j.ID));
+        Assert.Throws<AxServicesExceptionDelegate>(() => queues.LoadJobs("PRINT"));
+    }
 }
