@@ -1,6 +1,6 @@
 // A caller's part against the running server stand-ins (bash stubs/DocServer/start.sh): logs on to
 // the document server (its address the second argument, the stand-in's by default) through 001's
-// classes, then sends a batch of two documents through TransferManager2 to the DocumentServices
+// classes (the annotation client's address the third argument), then sends a batch of two documents through TransferManager2 to the DocumentServices
 // address given as the first argument, verifies it and reads the server's copy back.
 using System;
 using System.Data;
@@ -58,6 +58,15 @@ static class Program
 		Console.WriteLine("page file {0}, stream of {1} bytes", firstPage.GetPageImageFile(file).FilePath, firstPage.GetPageImageStream(file, new AxImageStreamData()).Size);
 		Console.WriteLine("file info: {0}", client.GetPageInfo(first.PageReference, 1));
 		Console.WriteLine("display address: {0}", doc.GetDisplayUrl());
+		// Annotations, through the annotation client pointed at the third argument (the stand-in's by default).
+		AxWebServicesAnnotationClient annotations = AxWebServicesAnnotationClient.Instance;
+		annotations.Url = args.Length > 2 ? args[2] : "http://127.0.0.1:8089/AxServicesAnnotation.asmx";
+		annotations.AnnotationModify(user.SessionTicket, first.PageReference, "<Annotation id='A1' text='checked' />", false);
+		Console.WriteLine("annotations: {0}; found on {1}", annotations.AnnotationGet(user.SessionTicket, first.PageReference),
+			string.Join(", ", ((AxStringArray)SerializerHelper.FromXml(annotations.AnnotationFind(user.SessionTicket, doc.DocReference, "A1", true), typeof(AxStringArray))).Items.Cast<string>()));
+		annotations.AnnotationDelete(user.SessionTicket, first.PageReference, "A1");
+		Console.WriteLine("annotation groups: {0}", client.GetAnnoGroupPermXML("DOCS"));
+
 		// Job queues: a full-text job for the document, listed with its elements, resubmitted, deleted.
 		doc.SubmitFullTextJob("FULLTEXT");
 		AxJobQueues queues = new AxJobQueues("DOCS");

@@ -578,6 +578,65 @@ namespace DocServer
 			return job;
 		}
 
+		/// <summary>The page's annotations: an Annotations element of elements with an id (none at first).</summary>
+		public string GetDocumentPageAnnotationsByRef(string sessionTicket, string pageRef)
+		{
+			return Annotations(sessionTicket, pageRef).ToString();
+		}
+
+		/// <summary>
+		/// Adds the annotations given (one element, or an Annotations element of them) and replaces those of
+		/// the same id; with updateOnly it only replaces.
+		/// </summary>
+		public void ModifyDocumentPageAnnotationByRef(string sessionTicket, string pageRef, string xmlAnno, bool updateOnly)
+		{
+			XElement annotations = Annotations(sessionTicket, pageRef);
+			XElement given = XElement.Parse(xmlAnno);
+			foreach (XElement annotation in given.Name == "Annotations" ? given.Elements().ToArray() : new[] { given })
+			{
+				XElement old = annotations.Elements().FirstOrDefault(a => (string)a.Attribute("id") == (string)annotation.Attribute("id"));
+				if (old != null)
+					old.ReplaceWith(annotation);
+				else if (!updateOnly)
+					annotations.Add(annotation);
+			}
+			annotations.Save(PageFile(sessionTicket, pageRef) + ".annotations.xml");
+		}
+
+		public void DeleteDocumentPageAnnotationByIdStringByRef(string sessionTicket, string pageRef, string idString)
+		{
+			XElement annotations = Annotations(sessionTicket, pageRef);
+			annotations.Elements().Where(a => (string)a.Attribute("id") == idString).Remove();
+			annotations.Save(PageFile(sessionTicket, pageRef) + ".annotations.xml");
+		}
+
+		/// <summary>The references of the document's pages that hold an annotation of that id (an AxStringArray).</summary>
+		public string FindDocumentPageFromIdStringByRef(string sessionTicket, string docRef, string idString, bool bAllVersions)
+		{
+			return SerializerHelper.ToXml(new AxStringArray(Pages(Document(sessionTicket, docRef)).Select(p => docRef.TrimEnd('/') + "/" + p)
+				.Where(page => Annotations(sessionTicket, page).Elements().Any(a => (string)a.Attribute("id") == idString)).ToArray()));
+		}
+
+		/// <summary>The page's annotations become those the stream holds (their XML); answers them.</summary>
+		public string UpdateAnnotationFromStream(string sessionTicket, string pageRef, short version, string streamXML)
+		{
+			XElement annotations = XElement.Parse(Encoding.UTF8.GetString(Stream(streamXML)));
+			annotations.Save(PageFile(sessionTicket, pageRef) + ".annotations.xml");
+			return annotations.ToString();
+		}
+
+		/// <summary>The data source's annotation groups from data.xml.</summary>
+		public string GetAnnGroupSecurityMgr(string sessionTicket, string dataSource)
+		{
+			return new XElement("AnnotationGroups", Session(sessionTicket, dataSource).Elements("AnnotationGroup")).ToString();
+		}
+
+		static XElement Annotations(string ticket, string pageRef)
+		{
+			string file = PageFile(ticket, pageRef) + ".annotations.xml";
+			return File.Exists(file) ? XElement.Load(file) : new XElement("Annotations");
+		}
+
 		/// <summary>
 		/// Finds the reference row whose key fields hold the index's values and answers an index with
 		/// every field of the application, the data fields taken from that row; with no such row (or no

@@ -178,4 +178,31 @@ public class DocServerClientTests
         Assert.DoesNotContain(submitted.ID, queues.LoadJobs("FULLTEXT").Items.Cast<AxJob>().Select(j => j.ID));
         Assert.Throws<AxServicesExceptionDelegate>(() => queues.LoadJobs("PRINT"));
     }
+
+    static string[] Found(AxWebServicesAnnotationClient annotations, string ticket, AxServicesDocument doc, string id)
+    {
+        return ((AxStringArray)SerializerHelper.FromXml(annotations.AnnotationFind(ticket, doc.DocReference, id, true), typeof(AxStringArray))).Items.Cast<string>().ToArray();
+    }
+
+    [Fact]
+    public void AnnotationsAreAddedFoundChangedUploadedAndDeletedPerPage()
+    {
+        AxWebServicesClient client = LogOn();
+        AxWebServicesAnnotationClient annotations = AxWebServicesAnnotationClient.Instance;
+        annotations.Url = "http://127.0.0.1:8089/AxServicesAnnotation.asmx"; // its address from the test's setting
+        AxServicesDocument doc = NewContract(client, "one", "two");
+        string ticket = client.CurrentUser.SessionTicket;
+        string first = doc.GetPages(1, 1)[0].PageReference, second = doc.GetPages(2, 1)[0].PageReference;
+
+        annotations.AnnotationModify(ticket, second, "<Annotation id='A1' text='check' />", false);
+        annotations.AnnotationModify(ticket, second, "<Annotation id='A2' text='other' />", true);
+        annotations.AnnotationModify(ticket, second, "<Annotation id='A1' text='checked' />", true);
+        Assert.Equal(new[] { "A1 checked" }, System.Xml.Linq.XElement.Parse(annotations.AnnotationGet(ticket, second)).Elements().Select(a => a.Attribute("id").Value + " " + a.Attribute("text").Value));
+        Assert.Equal(new[] { second }, Found(annotations, ticket, doc, "A1"));
+        client.UploadAnnotationStream(first, 1, new AxStreamData { ImageBytes = System.Text.Encoding.UTF8.GetBytes("<Annotations><Annotation id='B1' /></Annotations>") });
+        Assert.Equal(new[] { first }, Found(annotations, ticket, doc, "B1"));
+        annotations.AnnotationDelete(ticket, second, "A1");
+        Assert.Empty(Found(annotations, ticket, doc, "A1"));
+        Assert.Contains("Reviewers", client.GetAnnoGroupPermXML("DOCS"));
+    }
 }
