@@ -67,6 +67,13 @@ static class Program
 		annotations.AnnotationDelete(user.SessionTicket, first.PageReference, "A1");
 		Console.WriteLine("annotation groups: {0}", client.GetAnnoGroupPermXML("DOCS"));
 
+		// Form overlays and rubber stamps: their lists and files, downloaded in chunks.
+		AxFormOverlayItemArray forms = (AxFormOverlayItemArray)SerializerHelper.FromXml(client.GetFormOverlaysByName("DOCS", "INVOICE"), typeof(AxFormOverlayItemArray));
+		Console.WriteLine("form overlays INVOICE: {0}; text overlay written to {1}", forms.Items.Count, new AxServicesFormOverlay(firstPage, "DOCS", forms).GenerateTextFormOverlayXml());
+		AxRubberStamp[] stamps = (AxRubberStamp[])SerializerHelper.FromXml(client.GetRubberStampList("DOCS", 1), typeof(AxRubberStamp[]));
+		AxImageStreamResult stamp = (AxImageStreamResult)SerializerHelper.FromXml(client.GetRubberStampItem("DOCS", SerializerHelper.ToXml(stamps[0]), SerializerHelper.ToXml(new AxImageStreamData())), typeof(AxImageStreamResult));
+		Console.WriteLine("rubber stamps: {0}; {1} is {2} bytes", string.Join(", ", stamps.Select(r => r.Name)), stamps[0].Name, stamp.Size);
+
 		// Job queues: a full-text job for the document, listed with its elements, resubmitted, deleted.
 		doc.SubmitFullTextJob("FULLTEXT");
 		AxJobQueues queues = new AxJobQueues("DOCS");

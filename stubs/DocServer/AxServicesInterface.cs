@@ -414,10 +414,15 @@ namespace DocServer
 			return SerializerHelper.ToXml(result);
 		}
 
-		/// <summary>The page's bytes from the start byte asked for, at most its maximum; the rest is asked for next.</summary>
+		/// <summary>The page's bytes, in chunks (see Chunk).</summary>
 		public string GetImageStream(string sessionTicket, string imageFileDataXml, string imageStreamDataXml)
 		{
-			byte[] page = File.ReadAllBytes(PageFile(sessionTicket, ((AxImageFileData)SerializerHelper.FromXml(imageFileDataXml, typeof(AxImageFileData))).VersionReference));
+			return Chunk(File.ReadAllBytes(PageFile(sessionTicket, ((AxImageFileData)SerializerHelper.FromXml(imageFileDataXml, typeof(AxImageFileData))).VersionReference)), imageStreamDataXml);
+		}
+
+		/// <summary>The bytes of a file from the start byte asked for, at most its maximum; the rest is asked for next.</summary>
+		static string Chunk(byte[] page, string imageStreamDataXml)
+		{
 			AxImageStreamData asked = (AxImageStreamData)SerializerHelper.FromXml(imageStreamDataXml, typeof(AxImageStreamData));
 			AxImageStreamResult result = new AxImageStreamResult();
 			result.FileType = AXTypes.FileType.FT_IMAGE;
@@ -635,6 +640,50 @@ namespace DocServer
 		{
 			string file = PageFile(ticket, pageRef) + ".annotations.xml";
 			return File.Exists(file) ? XElement.Load(file) : new XElement("Annotations");
+		}
+
+		/// <summary>The form overlays of that name in the data source (the store), from data.xml.</summary>
+		public string GetFormOverlaysByName(string sessionTicket, string storeName, string formName)
+		{
+			ArrayList forms = new ArrayList();
+			foreach (XElement f in Session(sessionTicket, storeName).Elements("FormOverlay").Where(f => (string)f.Attribute("name") == formName))
+				forms.Add(new AxFormOverlayItem { FormID = (int)f.Attribute("id"), Name = formName, Type = (AxFormOverlayItem.FormTypes)Enum.Parse(typeof(AxFormOverlayItem.FormTypes), (string)f.Attribute("type")),
+					Left = (float)f.Attribute("left"), Top = (float)f.Attribute("top") });
+			return SerializerHelper.ToXml(new AxFormOverlayItemArray(forms));
+		}
+
+		/// <summary>The file reference of the form overlay a pointer names, for DownloadImageStream.</summary>
+		public string GetFormOverlayFileByName(string sessionTicket, string storeName, string formPointer)
+		{
+			AxFormOverlayPointer form = (AxFormOverlayPointer)SerializerHelper.FromXml(formPointer, typeof(AxFormOverlayPointer));
+			return "FormOverlay/" + form.Name + "/" + form.Type;
+		}
+
+		/// <summary>The rubber stamps of the application, from data.xml.</summary>
+		public string GetRubberStampListByAppId(string sessionTicket, string dataSource, short appId)
+		{
+			XElement app = Application(Session(sessionTicket, dataSource), appId);
+			return SerializerHelper.ToXml(DataSource(dataSource).Elements("RubberStamp").Where(r => (int)r.Attribute("app") == appId)
+				.Select(r => new AxRubberStamp { Name = (string)r.Attribute("name"), Desc = (string)r.Attribute("desc"), AppName = (string)app.Attribute("name") }).ToArray());
+		}
+
+		public string GetRubberStampFile(string sessionTicket, string dataSource, string rubberStampXml)
+		{
+			Session(sessionTicket, dataSource);
+			return "RubberStamp/" + ((AxRubberStamp)SerializerHelper.FromXml(rubberStampXml, typeof(AxRubberStamp))).Name;
+		}
+
+		/// <summary>
+		/// A form overlay's or a rubber stamp's file (its text in data.xml), in chunks; the reference
+		/// is the element's name, its name and, for a form, its type.
+		/// </summary>
+		public string DownloadImageStream(string sessionTicket, string dataSource, string rubberStamp, string xmlStreamData)
+		{
+			string[] parts = rubberStamp.Split('/');
+			XElement file = Session(sessionTicket, dataSource).Elements(parts[0]).FirstOrDefault(e => (string)e.Attribute("name") == parts[1] && (parts.Length < 3 || (string)e.Attribute("type") == parts[2]));
+			if (file == null)
+				throw Fault("Download", 1010, "No file " + rubberStamp);
+			return Chunk(Encoding.UTF8.GetBytes(file.Value), xmlStreamData);
 		}
 
 		/// <summary>

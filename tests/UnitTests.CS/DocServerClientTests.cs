@@ -205,4 +205,27 @@ public class DocServerClientTests
         Assert.Empty(Found(annotations, ticket, doc, "A1"));
         Assert.Contains("Reviewers", client.GetAnnoGroupPermXML("DOCS"));
     }
+
+    [Fact]
+    public void FormOverlaysAndRubberStampsAreListedAndTheirFilesDownloadedInChunks()
+    {
+        AxWebServicesClient client = LogOn();
+        AxFormOverlayItemArray forms = (AxFormOverlayItemArray)SerializerHelper.FromXml(client.GetFormOverlaysByName("DOCS", "INVOICE"), typeof(AxFormOverlayItemArray));
+        Assert.Equal(new[] { "Image", "Text" }, forms.Items.Cast<AxFormOverlayItem>().Select(f => f.Type.ToString()));
+        AxServicesDocument doc = NewContract(client, "page");
+        AxServicesFormOverlay overlay = new AxServicesFormOverlay(new AxServicesPage(doc.GetPages(1, 1)[0]), "DOCS", forms);
+        TextFormOverlay text;
+        using (System.IO.Stream file = System.IO.File.OpenRead(overlay.GenerateTextFormOverlayXml()))
+            text = (TextFormOverlay)new System.Xml.Serialization.XmlSerializer(typeof(TextFormOverlay)).Deserialize(file);
+        Assert.Equal("INVOICE  No. ________  Date ________", System.Text.Encoding.UTF8.GetString(text.FormOverlayFile));
+        Assert.Equal(2, text.Top);
+
+        AxRubberStamp[] stamps = (AxRubberStamp[])SerializerHelper.FromXml(client.GetRubberStampList("DOCS", 1), typeof(AxRubberStamp[]));
+        Assert.Equal(new[] { "PAID", "CHECKED" }, stamps.Select(r => r.Name));
+        AxImageStreamResult chunk = (AxImageStreamResult)SerializerHelper.FromXml(client.GetRubberStampItem("DOCS", SerializerHelper.ToXml(stamps[1]), SerializerHelper.ToXml(new AxImageStreamData { MaxByte = 4 })), typeof(AxImageStreamResult));
+        Assert.Equal("CHEC", System.Text.Encoding.UTF8.GetString(chunk.ImageBytes));
+        Assert.True(chunk.IsContinue);
+        Assert.Equal(4, chunk.NextStreamDataRequest.StartByte);
+        Assert.Empty((AxRubberStamp[])SerializerHelper.FromXml(client.GetRubberStampList("DOCS", 2), typeof(AxRubberStamp[])));
+    }
 }
