@@ -21,6 +21,10 @@ namespace DocServer
 		public const string Ns = "urn:scanpro:axservices/";
 		/// <summary>Each session's ticket and the data sources it is logged on to.</summary>
 		static readonly Dictionary<string, HashSet<string>> Sessions = new Dictionary<string, HashSet<string>>();
+		/// <summary>When each session began.</summary>
+		static readonly Dictionary<string, DateTime> Started = new Dictionary<string, DateTime>();
+		/// <summary>Each session's last query results, by the kind of query, for browsing.</summary>
+		static readonly Dictionary<string, ArrayList> LastResults = new Dictionary<string, ArrayList>();
 		/// <summary>The RSA keys handed out for secured logins, by key id.</summary>
 		static readonly Dictionary<string, RSACryptoServiceProvider> Keys = new Dictionary<string, RSACryptoServiceProvider>();
 		static readonly object Store = new object();
@@ -44,7 +48,10 @@ namespace DocServer
 			{
 				string ticket = sessionTicket != null && Sessions.ContainsKey(sessionTicket) ? sessionTicket : Guid.NewGuid().ToString("N");
 				if (!Sessions.ContainsKey(ticket))
+				{
 					Sessions[ticket] = new HashSet<string>();
+					Started[ticket] = DateTime.Now;
+				}
 				Sessions[ticket].Add(dataSourceName.ToUpper());
 				return ticket;
 			}
@@ -301,13 +308,7 @@ namespace DocServer
 				row.TimeStamp = File.GetLastWriteTime(lockFile).ToString("s");
 				rows.Add(row);
 			}
-			AxLockDocumentResults results = new AxLockDocumentResults();
-			results.Results = new ArrayList(rows.Cast<object>().Skip(Math.Max(0, startPosition)).Take(pageSize > 0 ? pageSize : rows.Count).ToArray());
-			results.Count = results.Results.Count;
-			results.Total = results.TotalInRepository = rows.Count;
-			results.StartPosition = startPosition;
-			results.DataSource = dataSource;
-			return SerializerHelper.ToXml(results);
+			return Results(new AxLockDocumentResults { DataSource = dataSource }, sessionTicket, "locks", rows, startPosition, pageSize, maxHits);
 		}
 
 		public void ReleaseDocumentsLock(string sessionTicket, string dataSource, string lockedDocuments)
@@ -684,6 +685,88 @@ namespace DocServer
 			if (file == null)
 				throw Fault("Download", 1010, "No file " + rubberStamp);
 			return Chunk(Encoding.UTF8.GetBytes(file.Value), xmlStreamData);
+		}
+
+		/// <summary>The open sessions, a row each (its ticket, start, data sources).</summary>
+		public string QueryUserSessions(string sessionTicket, int startPosition, int pageSize, int maxHits)
+		{
+			Session(sessionTicket, null);
+			ArrayList rows = new ArrayList();
+			lock (Sessions)
+				foreach (KeyValuePair<string, HashSet<string>> session in Sessions.OrderBy(x => Started[x.Key]))
+				{
+					AxUserSessionResultItem row = new AxUserSessionResultItem();
+					row.SessionID = session.Key;
+					row.CreateTime = row.LastAccessTime = Started[session.Key].ToString("s");
+					row.DataSources.AddRange(session.Value.Select(d => new AxUserSessionDataSource { DataSourceName = d }).ToArray());
+					rows.Add(row);
+				}
+			return Results(new AxUserSessionResults(), sessionTicket, "sessions", rows, startPosition, pageSize, maxHits);
+		}
+
+		public string BrowseUserSessionResults(string sessionTicket, int startPosition, int pageSize)
+		{
+			return Results(new AxUserSessionResults(), sessionTicket, "sessions", null, startPosition, pageSize, 0);
+		}
+
+		/// <summary>Ends the sessions an AxStringArray of tickets names.</summary>
+		public void KillUserSessions(string sessionTicket, string sessionIdsList)
+		{
+			Session(sessionTicket, null);
+			foreach (string ticket in ((AxStringArray)SerializerHelper.FromXml(sessionIdsList, typeof(AxStringArray))).Items)
+				Logout(ticket);
+		}
+
+		/// <summary>The data source's IRM groups and their members, from data.xml.</summary>
+		public string GetIrmMembers(string sessionTicket, string dataSource)
+		{
+			AxIrmGroupCollection groups = new AxIrmGroupCollection();
+			foreach (XElement g in Session(sessionTicket, dataSource).Elements("IrmGroup"))
+			{
+				AxIrmGroup group = new AxIrmGroup((string)g.Attribute("name"), (AxIrmGroup.AxIrmGroupType)Enum.Parse(typeof(AxIrmGroup.AxIrmGroupType), (string)g.Attribute("type")));
+				foreach (XElement member in g.Elements("Member"))
+					group.GroupMembers.Add(new AxIrmIdentity(member.Value, AxIrmIdentity.AxIrmIdentityType.IRMSharedSecretUser));
+				groups.Add(group);
+			}
+			return SerializerHelper.ToXml(groups);
+		}
+
+		/// <summary>The IRM policy templates of the document's application, from data.xml.</summary>
+		public string GetIrmPolicyTemplates(string sessionTicket, string docReference, int rsID)
+		{
+			Document(sessionTicket, docReference);
+			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
+			AxIrmPolicyInfoCollection policies = new AxIrmPolicyInfoCollection();
+			foreach (XElement p in Application(DataSource(parts[0]), short.Parse(parts[2])).Elements("IrmPolicy"))
+			{
+				AxIrmPolicyInfo policy = new AxIrmPolicyInfo((string)p.Attribute("name"), AxIrmPolicyInfo.AxIrmPolicyType.GlobalTemplate, null);
+				foreach (XElement member in p.Elements("Member"))
+					policy.AllowedIdentities.Add(new AxIrmIdentity(member.Value, AxIrmIdentity.AxIrmIdentityType.IRMGroup));
+				policies.Add(policy);
+			}
+			return SerializerHelper.ToXml(policies);
+		}
+
+		/// <summary>
+		/// A page of query results from the 0-based start position (all for a page size of 0 or less),
+		/// of the rows given (at most maxHits of them, when more than 0), which are kept for browsing
+		/// under the kind of query, or, with none given, of those kept.
+		/// </summary>
+		static string Results(AxQueryResults results, string ticket, string kind, ArrayList rows, int startPosition, int pageSize, int maxHits)
+		{
+			lock (LastResults)
+			{
+				if (rows != null)
+					LastResults[ticket + " " + kind] = new ArrayList(rows.Cast<object>().Take(maxHits > 0 ? maxHits : rows.Count).ToArray());
+				else if (!LastResults.TryGetValue(ticket + " " + kind, out rows))
+					throw Fault("Browse", 1011, "No query to browse");
+				rows = LastResults[ticket + " " + kind];
+			}
+			results.Results = new ArrayList(rows.Cast<object>().Skip(Math.Max(0, startPosition)).Take(pageSize > 0 ? pageSize : rows.Count).ToArray());
+			results.Count = results.Results.Count;
+			results.Total = results.TotalInRepository = rows.Count;
+			results.StartPosition = startPosition;
+			return SerializerHelper.ToXml(results);
 		}
 
 		/// <summary>

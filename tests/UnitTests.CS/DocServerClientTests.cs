@@ -228,4 +228,26 @@ public class DocServerClientTests
         Assert.Equal(4, chunk.NextStreamDataRequest.StartByte);
         Assert.Empty((AxRubberStamp[])SerializerHelper.FromXml(client.GetRubberStampList("DOCS", 2), typeof(AxRubberStamp[])));
     }
+
+    [Fact]
+    public void UserSessionsAreListedBrowsedAndKilledAndIrmGroupsAndPolicyTemplatesRead()
+    {
+        AxWebServicesClient client = LogOn();
+        AxServicesUser first = client.CurrentUser;
+        LogOn();
+        AxServicesUser second = client.CurrentUser;
+        AxUserSessionResults sessions = client.GetUserSessions(true, 0, 0, 0);
+        Assert.Contains(first.SessionTicket, sessions.Results.Cast<AxUserSessionResultItem>().Select(r => r.SessionID));
+        Assert.Equal(sessions.Results.Cast<AxUserSessionResultItem>().Skip(1).First().SessionID, client.GetUserSessions(false, 1, 1, 0).Results.Cast<AxUserSessionResultItem>().Single().SessionID);
+        client.KillUserSessions(new System.Collections.ArrayList { first.SessionTicket });
+        client.CurrentUser = first;
+        Assert.Empty(client.GetUserLoggedOnDataSourceList());
+        client.CurrentUser = second;
+        Assert.DoesNotContain(first.SessionTicket, client.GetUserSessions(true, 0, 0, 0).Results.Cast<AxUserSessionResultItem>().Select(r => r.SessionID));
+
+        AxIrmGroup group = client.GetIrmMembers("DOCS")[0];
+        Assert.Equal("Accounts clerk auditor", group.GroupName + " " + string.Join(" ", group.GroupMembers.Cast<AxIrmIdentity>().Select(m => m.Name)));
+        AxIrmPolicyInfo policy = NewContract(client, "page").GetIrmPolicyTemplates(0)[0];
+        Assert.Equal("Confidential Accounts", policy.PolicyName + " " + policy.AllowedIdentities.Cast<AxIrmIdentity>().Single().Name);
+    }
 }
