@@ -79,6 +79,18 @@ static class Program
 		Console.WriteLine("IRM groups: {0}; policy templates: {1}", string.Join(", ", client.GetIrmMembers("DOCS").Cast<AxIrmGroup>().Select(g => g.GroupName)),
 			string.Join(", ", doc.GetIrmPolicyTemplates(0).Cast<AxIrmPolicyInfo>().Select(p => p.PolicyName)));
 
+		// Queries and indexes: the document found by its index values, its index read, a key-reference row.
+		AxDocumentIndexQueryData byValue = new AxDocumentIndexQueryData();
+		byValue.Fields.Add(new AxFieldValue(1, "C-1"));
+		Console.WriteLine("contracts C-1: {0}", new AxServicesIndexes("DOCS", byValue) { AppId = 2 }.Query(true, 0, 0, 0, false, false).Total);
+		AxQueryData query = new AxQueryData { Appid = 2, Name = "Contract C-1" };
+		query.Fields.Add(new AxFieldValue(1, "C-1"));
+		Console.WriteLine("documents found (the query saved): {0}", new AxServicesQuery("DOCS", query).QueryDocuments(0, 0, 0, true, false).Total);
+		Console.WriteLine("the document's index: {0}", string.Join(", ", doc.GetIndexes(true, 0, 0, 0)[0].Fields.Cast<AxFieldValue>().Select(f => f.Value)));
+		AxDocumentIndexQueryData key = new AxDocumentIndexQueryData();
+		key.Fields.Add(new AxFieldValue(1, "INV-1001"));
+		Console.WriteLine("key reference INV-1001: {0}", string.Join(", ", new AxServicesDocIndex().QueryAutoIndex("DOCS", 1, key, false, 0, 0, 0).Results.Cast<AxDocumentIndex>().Single().Fields.Cast<AxFieldValue>().Select(f => f.Value)));
+
 		// Job queues: a full-text job for the document, listed with its elements, resubmitted, deleted.
 		doc.SubmitFullTextJob("FULLTEXT");
 		AxJobQueues queues = new AxJobQueues("DOCS");

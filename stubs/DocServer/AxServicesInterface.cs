@@ -123,7 +123,10 @@ namespace DocServer
 		public string GetApplicationQueries(string sessionTicket, string dataSource, short appId)
 		{
 			ArrayList queries = new ArrayList();
-			foreach (XElement q in Application(Session(sessionTicket, dataSource), appId).Elements("Query"))
+			XElement[] saved;
+			lock (Store)
+				saved = SavedQueries(dataSource).Root.Elements().Where(q => (int)q.Attribute("app") == appId).ToArray();
+			foreach (XElement q in Application(Session(sessionTicket, dataSource), appId).Elements("Query").Concat(saved))
 				queries.Add(new AxApplicationQuery((int)q.Attribute("id"), (string)q.Attribute("name"), 0, 0, appId, (bool?)q.Attribute("public") ?? true, AXTypes.QueryType.Normal));
 			return SerializerHelper.ToXml(new AxApplicationQueryArray(queries));
 		}
@@ -745,6 +748,152 @@ namespace DocServer
 				policies.Add(policy);
 			}
 			return SerializerHelper.ToXml(policies);
+		}
+
+		/// <summary>The indexes of the application's stored documents that hold the query's values (see Matching).</summary>
+		public string QueryApplicationIndexesByAppId(string sessionTicket, string dataSource, short appId, bool outerJoin, bool ingnoreTimestamp, string xml, int startPosition, int pageSize, int maxSize)
+		{
+			Application(Session(sessionTicket, dataSource), appId);
+			ArrayList rows = Matching(dataSource, appId, ((AxDocumentIndexQueryData)SerializerHelper.FromXml(xml, typeof(AxDocumentIndexQueryData))).Fields);
+			return Results(new AxDocumentIndexResults { DataSource = dataSource, AppId = appId }, sessionTicket, "indexes " + appId, rows, startPosition, pageSize, maxSize);
+		}
+
+		public string QueryApplicationIndexesByAppName(string sessionTicket, string dataSource, string appName, bool outerJoin, bool ingnoreTimestamp, string xml, int startPosition, int pageSize, int maxSize)
+		{
+			return QueryApplicationIndexesByAppId(sessionTicket, dataSource, AppId(sessionTicket, dataSource, appName), outerJoin, ingnoreTimestamp, xml, startPosition, pageSize, maxSize);
+		}
+
+		public string BrowseApplicationIndexResultsByAppId(string sessionTicket, string dataSource, short appId, int startPosition, int pageSize)
+		{
+			return Results(new AxDocumentIndexResults { DataSource = dataSource, AppId = appId }, sessionTicket, "indexes " + appId, null, startPosition, pageSize, 0);
+		}
+
+		public string BrowseApplicationIndexResultsByAppName(string sessionTicket, string dataSource, string appName, int startPosition, int pageSize)
+		{
+			return BrowseApplicationIndexResultsByAppId(sessionTicket, dataSource, AppId(sessionTicket, dataSource, appName), startPosition, pageSize);
+		}
+
+		/// <summary>The stored documents of the query's application that hold its values, a row each; the query is saved when asked.</summary>
+		public string QueryDocuments(string sessionTicket, string dataSource, string queryDataXml, int startPosition, int pageSize, int maxSize, bool saveQuery, bool saveQueryPrivate)
+		{
+			AxQueryData query = (AxQueryData)SerializerHelper.FromXml(queryDataXml, typeof(AxQueryData));
+			XElement app = Application(Session(sessionTicket, dataSource), query.Appid);
+			ArrayList rows = new ArrayList();
+			foreach (AxDocumentIndex index in Matching(dataSource, query.Appid, query.Fields))
+			{
+				AxSearchResultItem row = new AxSearchResultItem();
+				row.ID = index.ID;
+				row.DocId = (uint)index.ID;
+				row.AppId = query.Appid;
+				row.AppName = (string)app.Attribute("name");
+				row.Fields = index.Fields;
+				rows.Add(row);
+			}
+			if (saveQuery)
+				SaveQuery(sessionTicket, dataSource, queryDataXml, saveQueryPrivate);
+			return Results(new AxSearchResults { DataSource = dataSource, AppId = query.Appid }, sessionTicket, "documents " + query.Appid, rows, startPosition, pageSize, maxSize);
+		}
+
+		public string BrowseDocumentResults(string sessionTicket, string dataSource, short appid, int startPosition, int pageSize)
+		{
+			return Results(new AxSearchResults { DataSource = dataSource, AppId = appid }, sessionTicket, "documents " + appid, null, startPosition, pageSize, 0);
+		}
+
+		/// <summary>Keeps the query (documents/&lt;data source&gt;/queries.xml) among the application's stored queries.</summary>
+		public void SaveQuery(string sessionTicket, string dataSource, string queryDataXml, bool saveQueryPrivate)
+		{
+			AxQueryData query = (AxQueryData)SerializerHelper.FromXml(queryDataXml, typeof(AxQueryData));
+			Application(Session(sessionTicket, dataSource), query.Appid);
+			lock (Store)
+			{
+				XDocument saved = SavedQueries(dataSource);
+				int id = DataSource(dataSource).Descendants("Query").Concat(saved.Root.Elements()).Select(q => (int)q.Attribute("id")).DefaultIfEmpty(0).Max() + 1;
+				saved.Root.Add(new XElement("Query", new XAttribute("id", id), new XAttribute("app", query.Appid), new XAttribute("name", query.Name ?? ""), new XAttribute("public", !saveQueryPrivate)));
+				saved.Save(Path.Combine(Root, "documents", dataSource.ToUpper(), "queries.xml"));
+			}
+		}
+
+		/// <summary>The index of one document, as a result set to browse.</summary>
+		public string QueryDocumentIndexesByRef(string sessionTicket, string docReference, int startPos, int pageSize, int maxHits)
+		{
+			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
+			return Results(new AxDocumentIndexResults { DataSource = parts[0], AppId = short.Parse(parts[2]) }, sessionTicket, "document " + docReference,
+				new ArrayList { Index(Document(sessionTicket, docReference)) }, startPos, pageSize, maxHits);
+		}
+
+		public string QueryDocumentIndexes(string sessionTicket, string strDocPtr, int startPos, int pageSize, int maxHits)
+		{
+			return QueryDocumentIndexesByRef(sessionTicket, Reference(strDocPtr), startPos, pageSize, maxHits);
+		}
+
+		public string BrowseDocumentIndexResultsByRef(string sessionTicket, string docReference, int startPos, int pageSize)
+		{
+			Document(sessionTicket, docReference);
+			return Results(new AxDocumentIndexResults(), sessionTicket, "document " + docReference, null, startPos, pageSize, 0);
+		}
+
+		public string BrowseDocumentIndexResults(string sessionTicket, string strDocPtr, int startPos, int pageSize)
+		{
+			return BrowseDocumentIndexResultsByRef(sessionTicket, Reference(strDocPtr), startPos, pageSize);
+		}
+
+		public string GetDocumentIndexForEdit(string sessionTicket, string docReference, int rsID)
+		{
+			return SerializerHelper.ToXml(Index(Document(sessionTicket, docReference)));
+		}
+
+		/// <summary>The key-reference rows of the application that hold the query's values, each as a whole index.</summary>
+		public string QueryAutoIndexesByAppId(string sessionTicket, string dataSource, short appId, string xmlIndex, bool ignoreTS, int startPos, int pageSize, int maxHits)
+		{
+			XElement app = Application(Session(sessionTicket, dataSource), appId);
+			AxFieldValue[] wanted = ((AxDocumentIndexQueryData)SerializerHelper.FromXml(xmlIndex, typeof(AxDocumentIndexQueryData))).Fields.Cast<AxFieldValue>().Where(f => !string.IsNullOrEmpty(f.Value)).ToArray();
+			ArrayList rows = new ArrayList();
+			foreach (XElement row in app.Elements("Reference").Elements("Row").Where(r => wanted.All(w => r.Elements("Value").Any(v => (int)v.Attribute("field") == w.ID && v.Value == w.Value))))
+			{
+				AxDocumentIndex index = new AxDocumentIndex();
+				index.ID = rows.Count + 1;
+				foreach (XElement field in app.Elements("Field"))
+					index.Fields.Add(new AxFieldValue((short)(int)field.Attribute("id"), row.Elements("Value").Where(v => (int)v.Attribute("field") == (int)field.Attribute("id")).Select(v => v.Value).FirstOrDefault() ?? ""));
+				rows.Add(index);
+			}
+			return Results(new AxDocumentIndexResults { DataSource = dataSource, AppId = appId }, sessionTicket, "auto " + appId, rows, startPos, pageSize, maxHits);
+		}
+
+		public string BrowseAutoIndexResultsByAppId(string sessionTicket, string dataSource, short appId, int startPos, int pageSize)
+		{
+			return Results(new AxDocumentIndexResults { DataSource = dataSource, AppId = appId }, sessionTicket, "auto " + appId, null, startPos, pageSize, 0);
+		}
+
+		/// <summary>The stored documents of the application whose index holds every value the query fields give (by field id).</summary>
+		static ArrayList Matching(string dataSource, short appId, ArrayList queryFields)
+		{
+			AxFieldValue[] wanted = queryFields.Cast<AxFieldValue>().Where(f => !string.IsNullOrEmpty(f.Value)).ToArray();
+			string apps = Path.Combine(Root, "documents", dataSource.ToUpper(), appId.ToString());
+			return new ArrayList((Directory.Exists(apps) ? Directory.GetDirectories(apps) : new string[0]).OrderBy(d => int.Parse(Path.GetFileName(d))).Select(Index)
+				.Where(index => wanted.All(w => index.Fields.Cast<AxFieldValue>().Any(v => v.ID == w.ID && v.Value == w.Value))).ToArray());
+		}
+
+		/// <summary>A stored document's index, its id the document's.</summary>
+		static AxDocumentIndex Index(string folder)
+		{
+			AxDocumentIndex index = (AxDocumentIndex)SerializerHelper.FromXml(File.ReadAllText(Path.Combine(folder, "index.xml")), typeof(AxDocumentIndex));
+			index.ID = int.Parse(Path.GetFileName(folder));
+			index.DocID = (uint)index.ID;
+			return index;
+		}
+
+		static short AppId(string sessionTicket, string dataSource, string appName)
+		{
+			XElement app = Session(sessionTicket, dataSource).Elements("Application").FirstOrDefault(a => (string)a.Attribute("name") == appName);
+			if (app == null)
+				throw Fault("Application", 1004, "No application " + appName);
+			return (short)(int)app.Attribute("id");
+		}
+
+		static XDocument SavedQueries(string dataSource)
+		{
+			string file = Path.Combine(Directory.CreateDirectory(Path.Combine(Root, "documents", dataSource.ToUpper())).FullName, "queries.xml");
+			return File.Exists(file) ? XDocument.Load(file) : new XDocument(new XElement("Queries"));
 		}
 
 		/// <summary>

@@ -60,7 +60,7 @@ public class DocServerClientTests
         Assert.Equal(new[] { "Invoice Number", "Invoice Date" }, apps.LoadFields(1, AxApplications.FieldsType.REPORT_FIELDS).Select(f => f.Description));
         Assert.Equal(new[] { "Open invoices" }, apps.LoadQueries(1).Select(q => q.Name));
         Assert.Equal(new[] { "Approval", "Payment" }, apps.LoadBusinessProcesses(1));
-        Assert.Empty(apps.LoadQueries(2));
+        Assert.Throws<AxServicesExceptionDelegate>(() => apps.LoadQueries(9));
     }
 
     /// <summary>A page stream as 001 uploads it: bytes standing for the page's file.</summary>
@@ -249,5 +249,48 @@ public class DocServerClientTests
         Assert.Equal("Accounts clerk auditor", group.GroupName + " " + string.Join(" ", group.GroupMembers.Cast<AxIrmIdentity>().Select(m => m.Name)));
         AxIrmPolicyInfo policy = NewContract(client, "page").GetIrmPolicyTemplates(0)[0];
         Assert.Equal("Confidential Accounts", policy.PolicyName + " " + policy.AllowedIdentities.Cast<AxIrmIdentity>().Single().Name);
+    }
+
+    [Fact]
+    public void QueriesFindDocumentsIndexesAndKeyReferencesByTheirValuesBrowseThemAndSaveTheQuery()
+    {
+        AxWebServicesClient client = LogOn();
+        string tag = System.Guid.NewGuid().ToString("N");
+        AxServicesDocument first = NewContract(client, tag), second = NewContract(client, tag);
+        NewContract(client, tag + "x");
+        AxDocumentIndexQueryData byValue = new AxDocumentIndexQueryData();
+        byValue.Fields.Add(new AxFieldValue(1, "C-" + tag));
+        AxServicesIndexes indexes = new AxServicesIndexes("DOCS", byValue) { AppId = 2 };
+        AxDocumentIndexResults found = indexes.Query(true, 0, 1, 0, false, false);
+        Assert.Equal(2, found.Total);
+        Assert.Equal(first.AxDocument.ID, found.Results.Cast<AxDocumentIndex>().Single().DocID);
+        Assert.Equal(second.AxDocument.ID, indexes.Browse(true, 1, 1).Results.Cast<AxDocumentIndex>().Single().DocID);
+        indexes.AppName = "CONTRACTS";
+        Assert.Equal(2, indexes.Query(false, 0, 0, 0, false, false).Total);
+
+        AxApplications.LoadList("DOCS");
+        AxQueryData query = new AxQueryData { Appid = 2, Name = "Contracts " + tag };
+        query.Fields.Add(new AxFieldValue(1, "C-" + tag));
+        AxSearchResults documents = new AxServicesQuery("DOCS", query).QueryDocuments(0, 0, 0, true, false);
+        Assert.Equal(new[] { first.AxDocument.ID, second.AxDocument.ID }, documents.Results.Cast<AxSearchResultItem>().Select(r => r.DocId));
+        Assert.Contains("Contracts " + tag, client.GetDataSourceApplications("DOCS").LoadQueries(2).Select(q => q.Name));
+
+        AxDocumentIndexQueryData key = new AxDocumentIndexQueryData();
+        key.Fields.Add(new AxFieldValue(1, "INV-1002"));
+        AxServicesDocIndex references = new AxServicesDocIndex();
+        Assert.Equal("Globex Ltd", references.QueryAutoIndex("DOCS", 1, key, false, 0, 0, 0).Results.Cast<AxDocumentIndex>().Single().Fields.Cast<AxFieldValue>().ElementAt(1).Value);
+        Assert.Single(references.QueryAutoIndex("DOCS", 1, new AxDocumentIndexQueryData(), false, 0, 0, 0).Results.Cast<AxDocumentIndex>().Skip(1));
+        Assert.Equal("INV-1002", references.BrowseQueryAutoIndexResults("DOCS", 1, 1, 1).Results.Cast<AxDocumentIndex>().Single().Fields.Cast<AxFieldValue>().First().Value);
+    }
+
+    [Fact]
+    public void DocumentIndexesAreReadAndGivenForEditing()
+    {
+        AxWebServicesClient client = LogOn();
+        AxServicesDocument doc = NewContract(client, "indexed");
+        Assert.Equal("C-indexed", doc.GetIndexes(true, 0, 0, 0).Single().Fields.Cast<AxFieldValue>().Single().Value);
+        Assert.Equal(doc.AxDocument.ID, doc.GetIndexes(false, 0, 1, 0).Single().DocID);
+        Assert.Equal("C-indexed", doc.GetIndexForEdit(0).Fields.Cast<AxFieldValue>().Single().Value);
+        Assert.Throws<AxServicesExceptionDelegate>(() => new AxServicesDocument(doc.DocReference.Replace("/2/", "/1/") + "0").GetIndexes(true, 0, 0, 0));
     }
 }
