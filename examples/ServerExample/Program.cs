@@ -43,7 +43,7 @@ static class Program
 		AxServicesDocument doc = new AxServicesDocument(new AxDocumentPointer("DOCS", 2));
 		AxDocumentIndex index = new AxDocumentIndex();
 		index.Fields.Add(new AxFieldValue(1, "C-1"));
-		doc.Create(index, client.UploadStream("", new AxStreamData { ImageBytes = new byte[] { 1 } }), true, false);
+		doc.Create(index, client.UploadStream("", new AxStreamData { ImageBytes = System.Text.Encoding.UTF8.GetBytes("an example page") }), true, false);
 		doc.UploadPage(new AxPageUploadData { FilePath = client.UploadStream(doc.DocReference, new AxStreamData { ImageBytes = new byte[] { 2 } }), Action = AXTypes.PageUploadAction.InsertAfter, Position = 1 });
 		Console.WriteLine("document {0}: {1} pages", doc.DocReference, doc.GetPages(1, 0).Length);
 		Console.WriteLine("checked out, read only: {0}; checked in, read only: {1}", doc.CheckOut("example").IsReadonly, doc.CheckIn(new AxCheckInData()).IsReadonly);
@@ -91,12 +91,18 @@ static class Program
 		key.Fields.Add(new AxFieldValue(1, "INV-1001"));
 		Console.WriteLine("key reference INV-1001: {0}", string.Join(", ", new AxServicesDocIndex().QueryAutoIndex("DOCS", 1, key, false, 0, 0, 0).Results.Cast<AxDocumentIndex>().Single().Fields.Cast<AxFieldValue>().Select(f => f.Value)));
 
+		// Export of pages and its results.
+		doc.ExportPages(new AxDocumentExportData { PageRange = "1-2" });
+		Console.WriteLine("exported: {0}", string.Join(", ", doc.GetExportResults(true).Items.Cast<string>()));
+
 		// Job queues: a full-text job for the document, listed with its elements, resubmitted, deleted.
 		doc.SubmitFullTextJob("FULLTEXT");
 		AxJobQueues queues = new AxJobQueues("DOCS");
 		Console.WriteLine("job queues: {0}", string.Join(", ", AxJobQueues.LoadList("DOCS").Items.Cast<AxJobQueue>().Select(q => q.Name)));
 		AxJob job = queues.LoadJobs("FULLTEXT").Items.Cast<AxJob>().Last();
 		Console.WriteLine("job {0} ({1}): {2} elements", job.ID, job.Status, queues.LoadJobElements("FULLTEXT", job.ID).Items.Count);
+		AxQueryData fullText = new AxQueryData { Appid = 2, FTQuery = new AxFullTextQueryData { FTSearchCriteria = "example" } };
+		Console.WriteLine("full-text documents: {0}; hits in this one: {1}", new AxServicesQuery("DOCS", fullText).QueryDocuments(0, 0, 0, false, false).Total, doc.GetFullTextHitCount());
 		queues.ResubmitJobs("FULLTEXT", new[] { job.ID });
 		queues.DeleteJobs("FULLTEXT", new[] { job.ID });
 		doc.MovePage(2, 1);

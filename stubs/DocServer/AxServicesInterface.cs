@@ -25,6 +25,8 @@ namespace DocServer
 		static readonly Dictionary<string, DateTime> Started = new Dictionary<string, DateTime>();
 		/// <summary>Each session's last query results, by the kind of query, for browsing.</summary>
 		static readonly Dictionary<string, ArrayList> LastResults = new Dictionary<string, ArrayList>();
+		/// <summary>The words of each session's last full-text query.</summary>
+		static readonly Dictionary<string, string[]> FullTextWords = new Dictionary<string, string[]>();
 		/// <summary>The RSA keys handed out for secured logins, by key id.</summary>
 		static readonly Dictionary<string, RSACryptoServiceProvider> Keys = new Dictionary<string, RSACryptoServiceProvider>();
 		static readonly object Store = new object();
@@ -125,9 +127,10 @@ namespace DocServer
 			ArrayList queries = new ArrayList();
 			XElement[] saved;
 			lock (Store)
-				saved = SavedQueries(dataSource).Root.Elements().Where(q => (int)q.Attribute("app") == appId).ToArray();
+				saved = SavedQueries(dataSource).Root.Elements().Where(q => (int)q.Attribute("app") == appId || (int)q.Attribute("app") == 0).ToArray();
+			// Cross-application queries (saved with application 0) are listed for every application.
 			foreach (XElement q in Application(Session(sessionTicket, dataSource), appId).Elements("Query").Concat(saved))
-				queries.Add(new AxApplicationQuery((int)q.Attribute("id"), (string)q.Attribute("name"), 0, 0, appId, (bool?)q.Attribute("public") ?? true, AXTypes.QueryType.Normal));
+				queries.Add(new AxApplicationQuery((int)q.Attribute("id"), (string)q.Attribute("name"), 0, 0, appId, (bool?)q.Attribute("public") ?? true, (int?)q.Attribute("app") == 0 ? AXTypes.QueryType.CAQ : AXTypes.QueryType.Normal));
 			return SerializerHelper.ToXml(new AxApplicationQueryArray(queries));
 		}
 
@@ -551,6 +554,8 @@ namespace DocServer
 				queue.Add(new XElement("Job", new XAttribute("id", id), new XAttribute("desc", docReference), new XAttribute("status", AxJob.JobStatus.Waiting), new XAttribute("submitted", DateTime.Now.ToString("s")),
 					Pages(folder).Select((page, i) => new XElement("Element", new XAttribute("num", i + 1), new XAttribute("app", parts[2]), new XAttribute("doc", parts[3]), new XAttribute("page", i + 1), new XAttribute("status", "PENDING"), new XAttribute("desc", page)))));
 				queues.Save(JobQueuesFile(parts[0]));
+				// The text full-text searches look in: each page's bytes read as UTF-8 text, a line a page (no OCR).
+				File.WriteAllLines(Path.Combine(folder, "fulltext.txt"), Pages(folder).Select(page => Encoding.UTF8.GetString(File.ReadAllBytes(Path.Combine(folder, page))).Replace('\n', ' ')));
 			}
 		}
 
@@ -779,7 +784,10 @@ namespace DocServer
 			AxQueryData query = (AxQueryData)SerializerHelper.FromXml(queryDataXml, typeof(AxQueryData));
 			XElement app = Application(Session(sessionTicket, dataSource), query.Appid);
 			ArrayList rows = new ArrayList();
-			foreach (AxDocumentIndex index in Matching(dataSource, query.Appid, query.Fields))
+			string[] words = query.FTQuery == null ? new string[0] : query.FTQuery.FTSearchCriteria.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+			lock (LastResults)
+				FullTextWords[sessionTicket] = words;
+			foreach (AxDocumentIndex index in Matching(dataSource, query.Appid, query.Fields).Cast<AxDocumentIndex>().Where(i => words.Length == 0 || Hits(sessionTicket, Path.Combine(Root, "documents", dataSource.ToUpper(), query.Appid.ToString(), i.ID.ToString())).Any()))
 			{
 				AxSearchResultItem row = new AxSearchResultItem();
 				row.ID = index.ID;
@@ -811,6 +819,44 @@ namespace DocServer
 				saved.Root.Add(new XElement("Query", new XAttribute("id", id), new XAttribute("app", query.Appid), new XAttribute("name", query.Name ?? ""), new XAttribute("public", !saveQueryPrivate)));
 				saved.Save(Path.Combine(Root, "documents", dataSource.ToUpper(), "queries.xml"));
 			}
+		}
+
+		/// <summary>Keeps a cross-application query's configuration as a saved query of that name; its id goes into the configuration.</summary>
+		public void SaveCAQConfiguration(string sessionTicket, string datasource, string queryName, string caqConfigurationXml)
+		{
+			Session(sessionTicket, datasource);
+			AxCAQConfiguration configuration = (AxCAQConfiguration)SerializerHelper.FromXml(caqConfigurationXml, typeof(AxCAQConfiguration));
+			lock (Store)
+			{
+				XDocument saved = SavedQueries(datasource);
+				configuration.QueryID = DataSource(datasource).Descendants("Query").Concat(saved.Root.Elements()).Select(q => (int)q.Attribute("id")).DefaultIfEmpty(0).Max() + 1;
+				saved.Root.Add(new XElement("Query", new XAttribute("id", configuration.QueryID), new XAttribute("app", 0), new XAttribute("name", queryName), SerializerHelper.ToXml(configuration)));
+				saved.Save(Path.Combine(Root, "documents", datasource.ToUpper(), "queries.xml"));
+			}
+		}
+
+		public string GetCAQConfiguration(string sessionTicket, string datasource, int queryId)
+		{
+			Session(sessionTicket, datasource);
+			lock (Store)
+			{
+				XElement query = SavedQueries(datasource).Root.Elements().FirstOrDefault(q => (int)q.Attribute("id") == queryId && (int)q.Attribute("app") == 0);
+				if (query == null)
+					throw Fault("Query", 1014, "No cross-application query " + queryId);
+				return query.Value;
+			}
+		}
+
+		/// <summary>Refused: Windows authentication is not to be had here.</summary>
+		public string WindowsLogin(string sessionTicket, string dataSourceName, int features)
+		{
+			throw Fault("WindowsLogin", 1015, "Windows authentication is not available at this server.");
+		}
+
+		/// <summary>A licence stand-in: the viewer licence is always refused.</summary>
+		public string GetAxViewerLicense(string sessionTicket, out string appXtenderUrl, out byte[] verifyData)
+		{
+			throw Fault("License", 1016, "No viewer licence.");
 		}
 
 		/// <summary>The index of one document, as a result set to browse.</summary>
@@ -862,6 +908,85 @@ namespace DocServer
 		public string BrowseAutoIndexResultsByAppId(string sessionTicket, string dataSource, short appId, int startPos, int pageSize)
 		{
 			return Results(new AxDocumentIndexResults { DataSource = dataSource, AppId = appId }, sessionTicket, "auto " + appId, null, startPos, pageSize, 0);
+		}
+
+		/// <summary>How often the words of the session's last full-text query stand in the document's kept text.</summary>
+		public int GetFullTextHitCountByRef(string sessionTicket, string docReference)
+		{
+			return Hits(sessionTicket, Document(sessionTicket, docReference)).Count();
+		}
+
+		public int GetFullTextHitCount(string sessionTicket, string strDocPtr)
+		{
+			return GetFullTextHitCountByRef(sessionTicket, Reference(strDocPtr));
+		}
+
+		/// <summary>Where a hit stands: its page, offset and word.</summary>
+		public string GetFullTextHitInfoByRef(string sessionTicket, string docReference, int hitIndex)
+		{
+			AxFullTextHit hit = Hits(sessionTicket, Document(sessionTicket, docReference)).ElementAtOrDefault(hitIndex);
+			if (hit == null)
+				throw Fault("FullText", 1012, "No hit " + hitIndex);
+			hit.ID = hitIndex;
+			return SerializerHelper.ToXml(hit);
+		}
+
+		public string GetFullTextHitInfo(string sessionTicket, string strDocPtr, int hitIndex)
+		{
+			return GetFullTextHitInfoByRef(sessionTicket, Reference(strDocPtr), hitIndex);
+		}
+
+		/// <summary>Each place a word of the session's last full-text query stands in the document's kept text (none before its full-text job).</summary>
+		static IEnumerable<AxFullTextHit> Hits(string ticket, string folder)
+		{
+			string[] words;
+			lock (LastResults)
+				FullTextWords.TryGetValue(ticket, out words);
+			string file = Path.Combine(folder, "fulltext.txt");
+			string[] text = File.Exists(file) ? File.ReadAllLines(file) : new string[0];
+			for (int page = 0; page < text.Length; page++)
+				foreach (string word in words ?? new string[0])
+					for (int at = text[page].IndexOf(word, StringComparison.OrdinalIgnoreCase); at >= 0; at = text[page].IndexOf(word, at + word.Length, StringComparison.OrdinalIgnoreCase))
+						yield return new AxFullTextHit { PageID = page + 1, Offset = at, Length = word.Length, WordList = new ArrayList { new AxFTWordInstance { Instance = 1, Text = text[page].Substring(at, word.Length) } } };
+		}
+
+		/// <summary>
+		/// Copies the pages of the range asked for ("1-2,4"; all when empty) as they are stored (no
+		/// rendering) to documents/exports/&lt;job key&gt;/; answers the job key.
+		/// </summary>
+		public string ExportDocumentPagesByRef(string sessionTicket, string docReference, string strExportData)
+		{
+			string folder = Document(sessionTicket, docReference);
+			List<string> pages = Pages(folder);
+			string range = ((AxDocumentExportData)SerializerHelper.FromXml(strExportData, typeof(AxDocumentExportData))).PageRange;
+			IEnumerable<int> chosen = string.IsNullOrEmpty(range) ? Enumerable.Range(1, pages.Count) : range.Split(',').SelectMany(part =>
+				{
+					string[] ends = part.Split('-');
+					return Enumerable.Range(int.Parse(ends[0]), int.Parse(ends[ends.Length - 1]) - int.Parse(ends[0]) + 1);
+				});
+			string key = Guid.NewGuid().ToString("N");
+			string exports = Directory.CreateDirectory(Path.Combine(Root, "documents", "exports", key)).FullName;
+			string[] names = chosen.Select(page => pages[page - 1]).ToArray();
+			foreach (string name in names)
+				File.Copy(Path.Combine(folder, name), Path.Combine(exports, name));
+			File.WriteAllLines(Path.Combine(exports, "exported.txt"), new[] { docReference }.Concat(names));
+			return key;
+		}
+
+		public string ExportDocumentPages(string sessionTicket, string strDocPtr, string strExportData)
+		{
+			return ExportDocumentPagesByRef(sessionTicket, Reference(strDocPtr), strExportData);
+		}
+
+		/// <summary>The files an export wrote, or, without files, the references of the pages it exported.</summary>
+		public string GetExportDocumentPagesResult(string sessionTicket, string currentDataSource, string currentJobKey, bool files)
+		{
+			Session(sessionTicket, null);
+			string exports = Path.Combine(Root, "documents", "exports", Path.GetFileName(currentJobKey));
+			if (!Directory.Exists(exports))
+				throw Fault("Export", 1013, "No export " + currentJobKey);
+			string[] exported = File.ReadAllLines(Path.Combine(exports, "exported.txt"));
+			return SerializerHelper.ToXml(new AxStringArray(exported.Skip(1).Select(name => files ? Path.Combine(exports, name) : exported[0].TrimEnd('/') + "/" + name).ToArray()));
 		}
 
 		/// <summary>The stored documents of the application whose index holds every value the query fields give (by field id).</summary>

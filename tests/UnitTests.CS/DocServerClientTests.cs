@@ -37,6 +37,8 @@ public class DocServerClientTests
         AxServicesUser refused = new AxServicesUser { IsSecuredLogin = true, IsKeyRequest = true, IsEncryption = true };
         Assert.Throws<AxServicesExceptionDelegate>(() => refused.Login(Clerk("DOCS", "wrong"), false));
         Assert.False(refused.IsLoggedInAny());
+        Assert.Throws<AxServicesExceptionDelegate>(() => new AxServicesUser().WindowsLogin(Clerk("DOCS")));
+        Assert.Throws<AxServicesExceptionDelegate>(() => client.GetAxViewerLicense());
     }
 
     /// <summary>Logs the clerk on to DOCS as the client's current user.</summary>
@@ -58,7 +60,7 @@ public class DocServerClientTests
         AxApplications apps = AxWebServicesClient.Instance.GetDataSourceApplications("DOCS");
         Assert.Equal(new[] { "Invoice Number", "Supplier" }, apps.LoadFields(1, AxApplications.FieldsType.ODMA_FIELDS).Select(f => f.Description));
         Assert.Equal(new[] { "Invoice Number", "Invoice Date" }, apps.LoadFields(1, AxApplications.FieldsType.REPORT_FIELDS).Select(f => f.Description));
-        Assert.Equal(new[] { "Open invoices" }, apps.LoadQueries(1).Select(q => q.Name));
+        Assert.Equal(new[] { "Open invoices" }, apps.LoadQueries(1).Where(q => q.Type == AXTypes.QueryType.Normal).Select(q => q.Name));
         Assert.Equal(new[] { "Approval", "Payment" }, apps.LoadBusinessProcesses(1));
         Assert.Throws<AxServicesExceptionDelegate>(() => apps.LoadQueries(9));
     }
@@ -274,6 +276,9 @@ public class DocServerClientTests
         AxSearchResults documents = new AxServicesQuery("DOCS", query).QueryDocuments(0, 0, 0, true, false);
         Assert.Equal(new[] { first.AxDocument.ID, second.AxDocument.ID }, documents.Results.Cast<AxSearchResultItem>().Select(r => r.DocId));
         Assert.Contains("Contracts " + tag, client.GetDataSourceApplications("DOCS").LoadQueries(2).Select(q => q.Name));
+        AxServicesQuery.SaveCAQConfiguration("DOCS", "All " + tag, new AxCAQConfiguration());
+        int caq = client.GetDataSourceApplications("DOCS").LoadQueries(2).Single(q => q.Name == "All " + tag && q.Type == AXTypes.QueryType.CAQ).ID;
+        Assert.Equal(caq, AxServicesQuery.GetCAQConfiguration("DOCS", caq).QueryID);
 
         AxDocumentIndexQueryData key = new AxDocumentIndexQueryData();
         key.Fields.Add(new AxFieldValue(1, "INV-1002"));
@@ -292,5 +297,27 @@ public class DocServerClientTests
         Assert.Equal(doc.AxDocument.ID, doc.GetIndexes(false, 0, 1, 0).Single().DocID);
         Assert.Equal("C-indexed", doc.GetIndexForEdit(0).Fields.Cast<AxFieldValue>().Single().Value);
         Assert.Throws<AxServicesExceptionDelegate>(() => new AxServicesDocument(doc.DocReference.Replace("/2/", "/1/") + "0").GetIndexes(true, 0, 0, 0));
+    }
+
+    [Fact]
+    public void PagesAreExportedByRangeAndFullTextQueriesFindTheirHitsInTheKeptText()
+    {
+        AxWebServicesClient client = LogOn();
+        string word = "w" + System.Guid.NewGuid().ToString("N").Substring(0, 8);
+        AxServicesDocument doc = NewContract(client, "no match here", "first " + word + " then " + word, "last " + word);
+        doc.ExportPages(new AxDocumentExportData { PageRange = "2-3" });
+        string[] files = doc.GetExportResults(true).Items.Cast<string>().ToArray();
+        Assert.Equal(new[] { "first " + word + " then " + word, "last " + word }, files.Select(System.IO.File.ReadAllText));
+        Assert.Equal(doc.GetPages(2, 2).Select(p => p.PageReference), doc.GetExportResults(false).Items.Cast<string>());
+
+        AxApplications.LoadList("DOCS");
+        AxQueryData query = new AxQueryData { Appid = 2, FTQuery = new AxFullTextQueryData { FTSearchCriteria = word } };
+        Assert.Equal(0, new AxServicesQuery("DOCS", query).QueryDocuments(0, 0, 0, false, false).Total);
+        doc.SubmitFullTextJob("FULLTEXT");
+        Assert.Equal(new[] { doc.AxDocument.ID }, new AxServicesQuery("DOCS", query).QueryDocuments(0, 0, 0, false, false).Results.Cast<AxSearchResultItem>().Select(r => r.DocId));
+        Assert.Equal(3, doc.GetFullTextHitCount());
+        AxFullTextHit hit = doc.GetFullTextHitInfo(1);
+        Assert.Equal(new[] { 2, ("first " + word + " then ").Length }, new[] { hit.PageID, hit.Offset });
+        Assert.Throws<AxServicesExceptionDelegate>(() => doc.GetFullTextHitInfo(3));
     }
 }
