@@ -74,7 +74,9 @@ static class Program
 		AxImageStreamResult stamp = (AxImageStreamResult)SerializerHelper.FromXml(client.GetRubberStampItem("DOCS", SerializerHelper.ToXml(stamps[0]), SerializerHelper.ToXml(new AxImageStreamData())), typeof(AxImageStreamResult));
 		Console.WriteLine("rubber stamps: {0}; {1} is {2} bytes", string.Join(", ", stamps.Select(r => r.Name)), stamps[0].Name, stamp.Size);
 
-		// Users: the open sessions, the IRM groups and the document's IRM policy templates.
+		// Users: permissions, the open sessions, the IRM groups and the document's IRM policy templates.
+		client.GetUserPermissions("DOCS");
+		Console.WriteLine("permission flags: {0}; all access: {1}", string.Join(", ", client.PermissionsDefinition.FlagNames), client.CurentUserPermissions.AllAccess);
 		Console.WriteLine("open sessions: {0}", client.GetUserSessions(true, 0, 0, 0).Total);
 		Console.WriteLine("IRM groups: {0}; policy templates: {1}", string.Join(", ", client.GetIrmMembers("DOCS").Cast<AxIrmGroup>().Select(g => g.GroupName)),
 			string.Join(", ", doc.GetIrmPolicyTemplates(0).Cast<AxIrmPolicyInfo>().Select(p => p.PolicyName)));

@@ -21,6 +21,8 @@ namespace DocServer
 		public const string Ns = "urn:scanpro:axservices/";
 		/// <summary>Each session's ticket and the data sources it is logged on to.</summary>
 		static readonly Dictionary<string, HashSet<string>> Sessions = new Dictionary<string, HashSet<string>>();
+		/// <summary>The user each session was opened by.</summary>
+		static readonly Dictionary<string, string> Users = new Dictionary<string, string>();
 		/// <summary>When each session began.</summary>
 		static readonly Dictionary<string, DateTime> Started = new Dictionary<string, DateTime>();
 		/// <summary>Each session's last query results, by the kind of query, for browsing.</summary>
@@ -53,6 +55,7 @@ namespace DocServer
 				{
 					Sessions[ticket] = new HashSet<string>();
 					Started[ticket] = DateTime.Now;
+					Users[ticket] = name;
 				}
 				Sessions[ticket].Add(dataSourceName.ToUpper());
 				return ticket;
@@ -693,6 +696,31 @@ namespace DocServer
 			if (file == null)
 				throw Fault("Download", 1010, "No file " + rubberStamp);
 			return Chunk(Encoding.UTF8.GetBytes(file.Value), xmlStreamData);
+		}
+
+		/// <summary>The permission flags of data.xml (a boolean mask each).</summary>
+		public string GetPermissionsDefinition(string sessionTicket)
+		{
+			Session(sessionTicket, null);
+			XElement permissions = Data.Element("Permissions");
+			return new XElement("boolean_masks", new XAttribute("node_type", (string)permissions.Attribute("node_type")),
+				permissions.Elements("Flag").Select(f => new XElement((string)f.Attribute("name"), new XAttribute("code", (int)f.Attribute("code"))))).ToString();
+		}
+
+		/// <summary>
+		/// The session's user's access to the data source's applications (the resources, in their
+		/// order): all of them, or those of the bits of the hexadecimal mask data.xml gives the user.
+		/// </summary>
+		public string GetUserPermissions(string sessionTicket, string dataSource)
+		{
+			XElement[] apps = Session(sessionTicket, dataSource).Elements("Application").ToArray();
+			string name;
+			lock (Sessions)
+				name = Users[sessionTicket];
+			string access = (string)Data.Elements("User").First(u => (string)u.Attribute("name") == name).Attribute("access") ?? "all";
+			return new XElement("permissions", new XAttribute("domain", dataSource.ToUpper()), new XAttribute("separator", "/"),
+				new XElement("rs_set", access == "all" ? new XAttribute("all", "true") : new XAttribute("raccess", access),
+					apps.Select((app, i) => new XElement("r" + i, new XAttribute("path", dataSource.ToUpper() + "/" + (string)app.Attribute("name")))))).ToString();
 		}
 
 		/// <summary>The open sessions, a row each (its ticket, start, data sources).</summary>

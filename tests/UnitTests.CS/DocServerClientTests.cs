@@ -232,7 +232,7 @@ public class DocServerClientTests
     }
 
     [Fact]
-    public void UserSessionsAreListedBrowsedAndKilledAndIrmGroupsAndPolicyTemplatesRead()
+    public void UsersPermissionsSessionsAndIrmGroupsAndPolicyTemplatesAreReadAndSessionsKilled()
     {
         AxWebServicesClient client = LogOn();
         AxServicesUser first = client.CurrentUser;
@@ -246,6 +246,16 @@ public class DocServerClientTests
         Assert.Empty(client.GetUserLoggedOnDataSourceList());
         client.CurrentUser = second;
         Assert.DoesNotContain(first.SessionTicket, client.GetUserSessions(true, 0, 0, 0).Results.Cast<AxUserSessionResultItem>().Select(r => r.SessionID));
+
+        client.GetUserPermissions("DOCS");
+        Assert.True(client.CurentUserPermissions.AllAccess);
+        Assert.Equal(4, client.PermissionsDefinition.IntMask("edit"));
+        AxServicesUser auditor = new AxServicesUser();
+        auditor.Login(new AxLoginData { DataSourceName = "DOCS", Name = "auditor", Password = "audit2026" }, false);
+        client.CurrentUser = auditor;
+        client.GetUserPermissions("DOCS");
+        Assert.Equal(new[] { true, false }, new[] { client.CurentUserPermissions.IsGranted(0), client.CurentUserPermissions.IsGranted(1) });
+        client.CurrentUser = second;
 
         AxIrmGroup group = client.GetIrmMembers("DOCS")[0];
         Assert.Equal("Accounts clerk auditor", group.GroupName + " " + string.Join(" ", group.GroupMembers.Cast<AxIrmIdentity>().Select(m => m.Name)));
