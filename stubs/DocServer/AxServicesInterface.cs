@@ -1,7 +1,10 @@
 // Stand-in for the document server's web services, which can't be had here. Served by Program
-// (start.sh) on 127.0.0.1, it answers the operations the program's jobs reach from its own
-// data.xml (users, data sources, applications, fields, key-reference tables) and keeps every
-// document it is sent, index and pages, under documents/<data source>/<application>/<id>/.
+// (start.sh) on 127.0.0.1, it answers every operation of the client (001) from its own data.xml
+// (users, permissions, data sources, applications, fields, key-reference tables, queries, IRM,
+// form overlays, rubber stamps, annotation groups, job queues) and what it keeps under documents/:
+// every document it is sent (index, pages, annotations, lock and check-out state, full-text text)
+// under documents/<data source>/<application>/<id>/, saved queries, job queues as they change,
+// batches made from pages and exports.
 using System;
 using System.Collections;
 using System.Collections.Generic;
