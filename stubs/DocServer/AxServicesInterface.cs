@@ -355,7 +355,7 @@ namespace DocServer
 			List<string> pages = Pages(folder);
 			ArrayList items = new ArrayList();
 			for (int i = Math.Max(1, startPage); i <= pages.Count && (pagAmount <= 0 || i < Math.Max(1, startPage) + pagAmount); i++)
-				items.Add(new AxPage(i, uint.Parse(Path.GetFileName(folder)), docReference.TrimEnd('/') + "/" + pages[i - 1], 1));
+				items.Add(new AxPage(i, uint.Parse(Path.GetFileName(folder)), PageReference(docReference, pages[i - 1]), 1));
 			AxPageArray array = new AxPageArray();
 			array.Items = items;
 			return SerializerHelper.ToXml(array);
@@ -475,9 +475,7 @@ namespace DocServer
 		/// <summary>The page references of a document, for its display address.</summary>
 		public static string Display(string docReference)
 		{
-			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
-			string folder = Path.Combine(Root, "documents", parts[0].ToUpper(), parts[2], parts[3]);
-			return string.Join("\n", Pages(folder).Select(p => docReference.TrimEnd('/') + "/" + p));
+			return string.Join("\n", Pages(Folder(docReference)).Select(p => PageReference(docReference, p)));
 		}
 
 		/// <summary>This stand-in's address as the request reached it, set by Program.</summary>
@@ -633,7 +631,7 @@ namespace DocServer
 		/// <summary>The references of the document's pages that hold an annotation of that id (an AxStringArray).</summary>
 		public string FindDocumentPageFromIdStringByRef(string sessionTicket, string docRef, string idString, bool bAllVersions)
 		{
-			return SerializerHelper.ToXml(new AxStringArray(Pages(Document(sessionTicket, docRef)).Select(p => docRef.TrimEnd('/') + "/" + p)
+			return SerializerHelper.ToXml(new AxStringArray(Pages(Document(sessionTicket, docRef)).Select(p => PageReference(docRef, p))
 				.Where(page => Annotations(sessionTicket, page).Elements().Any(a => (string)a.Attribute("id") == idString)).ToArray()));
 		}
 
@@ -843,13 +841,7 @@ namespace DocServer
 		{
 			AxQueryData query = (AxQueryData)SerializerHelper.FromXml(queryDataXml, typeof(AxQueryData));
 			Application(Session(sessionTicket, dataSource), query.Appid);
-			lock (Store)
-			{
-				XDocument saved = SavedQueries(dataSource);
-				int id = DataSource(dataSource).Descendants("Query").Concat(saved.Root.Elements()).Select(q => (int)q.Attribute("id")).DefaultIfEmpty(0).Max() + 1;
-				saved.Root.Add(new XElement("Query", new XAttribute("id", id), new XAttribute("app", query.Appid), new XAttribute("name", query.Name ?? ""), new XAttribute("public", !saveQueryPrivate)));
-				saved.Save(Path.Combine(Root, "documents", dataSource.ToUpper(), "queries.xml"));
-			}
+			AddSavedQuery(dataSource, query.Appid, query.Name ?? "", !saveQueryPrivate, null);
 		}
 
 		/// <summary>Keeps a cross-application query's configuration as a saved query of that name; its id goes into the configuration.</summary>
@@ -857,13 +849,7 @@ namespace DocServer
 		{
 			Session(sessionTicket, datasource);
 			AxCAQConfiguration configuration = (AxCAQConfiguration)SerializerHelper.FromXml(caqConfigurationXml, typeof(AxCAQConfiguration));
-			lock (Store)
-			{
-				XDocument saved = SavedQueries(datasource);
-				configuration.QueryID = DataSource(datasource).Descendants("Query").Concat(saved.Root.Elements()).Select(q => (int)q.Attribute("id")).DefaultIfEmpty(0).Max() + 1;
-				saved.Root.Add(new XElement("Query", new XAttribute("id", configuration.QueryID), new XAttribute("app", 0), new XAttribute("name", queryName), SerializerHelper.ToXml(configuration)));
-				saved.Save(Path.Combine(Root, "documents", datasource.ToUpper(), "queries.xml"));
-			}
+			AddSavedQuery(datasource, 0, queryName, true, configuration);
 		}
 
 		public string GetCAQConfiguration(string sessionTicket, string datasource, int queryId)
@@ -1017,7 +1003,7 @@ namespace DocServer
 			if (!Directory.Exists(exports))
 				throw Fault("Export", 1013, "No export " + currentJobKey);
 			string[] exported = File.ReadAllLines(Path.Combine(exports, "exported.txt"));
-			return SerializerHelper.ToXml(new AxStringArray(exported.Skip(1).Select(name => files ? Path.Combine(exports, name) : exported[0].TrimEnd('/') + "/" + name).ToArray()));
+			return SerializerHelper.ToXml(new AxStringArray(exported.Skip(1).Select(name => files ? Path.Combine(exports, name) : PageReference(exported[0], name)).ToArray()));
 		}
 
 		/// <summary>The stored documents of the application whose index holds every value the query fields give (by field id).</summary>
@@ -1046,10 +1032,33 @@ namespace DocServer
 			return (short)(int)app.Attribute("id");
 		}
 
+		static string SavedQueriesFile(string dataSource)
+		{
+			return Path.Combine(Directory.CreateDirectory(Path.Combine(Root, "documents", dataSource.ToUpper())).FullName, "queries.xml");
+		}
+
 		static XDocument SavedQueries(string dataSource)
 		{
-			string file = Path.Combine(Directory.CreateDirectory(Path.Combine(Root, "documents", dataSource.ToUpper())).FullName, "queries.xml");
+			string file = SavedQueriesFile(dataSource);
 			return File.Exists(file) ? XDocument.Load(file) : new XDocument(new XElement("Queries"));
+		}
+
+		/// <summary>
+		/// Saves a query of the application (0: a cross-application query, whose configuration is kept
+		/// with it and given the query's id) under the next id after data.xml's and the saved ones.
+		/// </summary>
+		static void AddSavedQuery(string dataSource, short appId, string name, bool isPublic, AxCAQConfiguration configuration)
+		{
+			lock (Store)
+			{
+				XDocument saved = SavedQueries(dataSource);
+				int id = DataSource(dataSource).Descendants("Query").Concat(saved.Root.Elements()).Select(q => (int)q.Attribute("id")).DefaultIfEmpty(0).Max() + 1;
+				if (configuration != null)
+					configuration.QueryID = id;
+				saved.Root.Add(new XElement("Query", new XAttribute("id", id), new XAttribute("app", appId), new XAttribute("name", name), new XAttribute("public", isPublic),
+					configuration == null ? null : SerializerHelper.ToXml(configuration)));
+				saved.Save(SavedQueriesFile(dataSource));
+			}
 		}
 
 		/// <summary>
@@ -1119,11 +1128,23 @@ namespace DocServer
 		}
 
 		/// <summary>The folder of the document a reference "//DSN/DOC/app/id" names.</summary>
-		static string Document(string ticket, string docReference)
+		static string Folder(string docReference)
 		{
 			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
-			Session(ticket, parts[0]);
-			string folder = Path.Combine(Root, "documents", parts[0].ToUpper(), parts[2], parts[3]);
+			return Path.Combine(Root, "documents", parts[0].ToUpper(), parts[2], parts[3]);
+		}
+
+		/// <summary>The reference of a document's page: the document's reference and the page's name.</summary>
+		static string PageReference(string docReference, string page)
+		{
+			return docReference.TrimEnd('/') + "/" + page;
+		}
+
+		/// <summary>The folder of the document, which the session must be logged on to the data source of.</summary>
+		static string Document(string ticket, string docReference)
+		{
+			Session(ticket, docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries)[0]);
+			string folder = Folder(docReference);
 			if (!Directory.Exists(folder))
 				throw Fault("Document", 1005, "No document " + docReference);
 			return folder;
