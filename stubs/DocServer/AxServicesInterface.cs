@@ -49,7 +49,7 @@ namespace DocServer
 		/// <summary>Logs on to one more data source: in the session given when it is open, else a new one.</summary>
 		public string Login(string sessionTicket, string dataSourceName, string name, string password, int features)
 		{
-			if (DataSource(dataSourceName) == null || !Data.Elements("User").Any(u => (string)u.Attribute("name") == name && (string)u.Attribute("password") == password))
+			if (DataSource(dataSourceName) == null || !KnownUser(name, password))
 				throw Fault("Login", 1001, "Wrong user name or password.");
 			lock (Sessions)
 			{
@@ -63,6 +63,12 @@ namespace DocServer
 				Sessions[ticket].Add(dataSourceName.ToUpper());
 				return ticket;
 			}
+		}
+
+		/// <summary>Whether data.xml has a user of that name and password.</summary>
+		internal static bool KnownUser(string name, string password)
+		{
+			return Data.Elements("User").Any(u => (string)u.Attribute("name") == name && (string)u.Attribute("password") == password);
 		}
 
 		public string LoginSet(string sessionTicket, string loginSetXml, int features)
@@ -1173,15 +1179,20 @@ namespace DocServer
 		/// <summary>The document, marked read only while it is checked out or locked.</summary>
 		static string DocumentXml(string folder, string docReference)
 		{
-			AxDocument doc = (AxDocument)SerializerHelper.FromXml(DocumentXml(docReference), typeof(AxDocument));
+			AxDocument doc = Describe(docReference);
 			doc.IsReadonly = File.Exists(Path.Combine(folder, "checkout")) || File.Exists(Path.Combine(folder, "lock"));
 			return SerializerHelper.ToXml(doc);
 		}
 
 		static string DocumentXml(string docReference)
 		{
+			return SerializerHelper.ToXml(Describe(docReference));
+		}
+
+		static AxDocument Describe(string docReference)
+		{
 			string[] parts = docReference.Split(new[] { '/' }, StringSplitOptions.RemoveEmptyEntries);
-			return SerializerHelper.ToXml(Describe(parts[0].ToUpper(), short.Parse(parts[2]), uint.Parse(parts[3])));
+			return Describe(parts[0].ToUpper(), short.Parse(parts[2]), uint.Parse(parts[3]));
 		}
 
 		static AxDocument Describe(string dataSource, short appId, uint id)

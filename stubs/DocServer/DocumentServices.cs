@@ -98,9 +98,10 @@ namespace DocServer
 				.Where(file => !File.Exists(Path.Combine(folder, file))).ToArray();
 			if (missing.Length > 0)
 				return missing;
-			batch.Tables[0].Rows[0]["transferdate"] = DateTime.Now;
+			DateTime verified = DateTime.Now;
+			batch.Tables[0].Rows[0]["transferdate"] = verified;
 			batch.WriteXml(Path.Combine(folder, "batchdata.xml"), XmlWriteMode.WriteSchema);
-			return new[] { DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss") };
+			return new[] { verified.ToString("yyyy-MM-dd HH:mm:ss") };
 		}
 
 		/// <summary>The batch data as the server keeps it, or none for a batch it has not been sent.</summary>
@@ -113,8 +114,7 @@ namespace DocServer
 		bool LoggedIn()
 		{
 			XNamespace ns = Ns;
-			return credentials != null && AxServicesInterface.Data.Elements("User").Any(u =>
-				(string)u.Attribute("name") == (string)credentials.Element(ns + "Username") && (string)u.Attribute("password") == (string)credentials.Element(ns + "Password"));
+			return credentials != null && AxServicesInterface.KnownUser((string)credentials.Element(ns + "Username"), (string)credentials.Element(ns + "Password"));
 		}
 
 		void CheckCredentials()
