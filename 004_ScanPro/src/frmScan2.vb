@@ -848,8 +848,9 @@ Public Class frmScan2
         ' Validation only runs when the selection moves to a different document; the first one
         ' selected (on opening, after an import) is bound without it. Moving between pages of the
         ' current document, or back to its own node, skips validation and keeps the binder position.
-        If tvDocuments.SelectedDocumentNode Is Nothing OrElse (Not e.Node.Parent Is tvDocuments.SelectedDocumentNode And Not e.Node Is tvDocuments.SelectedDocumentNode) Then
-            If tvDocuments.SelectedDocumentNode IsNot Nothing Then ValidateAndUpdateTitle(e)
+        Dim current As BatchViewDoc = tvDocuments.SelectedDocumentNode
+        If current Is Nothing OrElse (Not e.Node.Parent Is current And Not e.Node Is current) Then
+            If current IsNot Nothing Then ValidateAndUpdateTitle(e)
             If e.Cancel = False Then
                 If TypeOf (e.Node) Is BatchViewDoc Then
                     ' The binder position is taken from the tree node index, so the order of
