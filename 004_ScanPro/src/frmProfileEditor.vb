@@ -7,7 +7,7 @@ Imports ExportLib
 Public Class frmProfileEditor
 
     Private WithEvents ApplicationDefinitionBindingSource As New BindingSource
-    Private ListValuesBindingSource As New BindingSource
+    Private WithEvents ListValuesBindingSource As New BindingSource
 
     Private bDisableOptions As Boolean
 
@@ -71,6 +71,8 @@ Public Class frmProfileEditor
         ' Mono's chained list and its grid read the current field while the fields are rebuilt, before
         ' they have a position, and throw: both are chained again once the fields are in place.
         UnchainListValues()
+        ' Mono keeps the field position as the fields are replaced: the first field's lies in any profile's.
+        ApplicationDefinitionBindingSource.MoveFirst()
         ApplicationDefinitionBindingSource.DataSource = cboProfiles.SelectedItem.AppDef
         ChainListValues()
 
@@ -104,12 +106,20 @@ Public Class frmProfileEditor
     ''' Chains the list values to the field binding through the relation name, so the grid shows only
     ''' the list rows of the current field. Mono takes the list's columns from the field it
     ''' reads when chained (none in a profile without fields), and its grid keeps the cell of the
-    ''' field it showed: a new field is added unchained.
+    ''' field it showed: a new field is added unchained. It is chained again as each field is chosen:
+    ''' Mono's grid, reset with the list, keeps its row position in the list of the field before,
+    ''' past the end of a shorter list, and throws.
     ''' </summary>
     Private Sub ChainListValues()
         ListValuesBindingSource.DataSource = ApplicationDefinitionBindingSource
         ListValuesBindingSource.DataMember = "ApplicationDefinition_ListDefinition"
         dgvListItems.DataSource = ListValuesBindingSource
+    End Sub
+
+    Private Sub ChainListValuesOfChosenField() Handles ApplicationDefinitionBindingSource.CurrentChanged
+        If dgvListItems.DataSource Is Nothing Then Exit Sub
+        UnchainListValues()
+        ChainListValues()
     End Sub
 
     ''' <summary>Also run as txtOptions changes: Mono shows the chosen field's options there only after CurrentChanged.</summary>
@@ -152,7 +162,7 @@ Public Class frmProfileEditor
 
         ' Mono's grid keeps a list value being typed in its cell when the focus leaves it.
         dgvListItems.EndEdit()
-        ListValuesBindingSource.EndEdit()
+        EndListValueEdit(Nothing, Nothing)
         ApplicationDefinitionBindingSource.EndEdit()
 
         ' Remove Columns
@@ -203,6 +213,12 @@ Public Class frmProfileEditor
             End If
         Next
 
+        ' Mono's grid keeps the list row its new-row line added once another row is chosen, also when
+        ' nothing was typed into it (.NET's drops it): such rows are not saved.
+        For Each unfilled As DataRow In cboProfiles.SelectedItem.AppDef.Tables("ListDefinition").Select("Value IS NULL")
+            cboProfiles.SelectedItem.AppDef.Tables("ListDefinition").Rows.Remove(unfilled)
+        Next
+
         ' Update Sort order
         Dim iLCount As Integer = 0
         ' List rows are renumbered in table row order across the whole table, not per field.
@@ -236,7 +252,8 @@ Public Class frmProfileEditor
         ' Checking Required sets bit 1 through ToggleOption.
         txtLength.Text = "30"
         cboDataType.SelectedItem = cboDataType.Items(0)
-        ' Mono does not write an unchanged selection to the new row.
+        ' Mono's EndEdit does not write the bound boxes to the row, as .NET's does.
+        txtLength.DataBindings("Text").WriteValue()
         cboDataType.DataBindings("SelectedValue").WriteValue()
         chkRequired.Checked = True
 
@@ -486,6 +503,31 @@ Public Class frmProfileEditor
 
         dgvListItems.Enabled = chkListValues.Checked
 
+    End Sub
+
+    ''' <summary>
+    ''' Mono's grid takes the list row that its new-row line adds for that line and adds one more: the
+    ''' line is hidden while the list adds the row and shown again once the grid is on that row.
+    ''' </summary>
+    Private Sub ListValuesBindingSource_AddingNew(ByVal sender As Object, ByVal e As System.ComponentModel.AddingNewEventArgs) Handles ListValuesBindingSource.AddingNew
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then dgvListItems.AllowUserToAddRows = False
+    End Sub
+
+    Private Sub dgvListItems_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvListItems.CurrentCellChanged
+        If dgvListItems.CurrentCell IsNot Nothing Then dgvListItems.AllowUserToAddRows = True
+    End Sub
+
+    ''' <summary>
+    ''' Mono's grid does not end a list row's edit when it leaves the row, and its list then reports the
+    ''' row as added once more, which the grid would show as another row: the list's events are held
+    ''' while the edit ends. A row the new-row line added stays open while nothing is typed into it.
+    ''' </summary>
+    Private Sub EndListValueEdit(ByVal sender As Object, ByVal e As EventArgs) Handles dgvListItems.RowLeave
+        Dim row As DataRowView = ListValuesBindingSource.Current
+        If Type.GetType("Mono.Runtime") Is Nothing OrElse row Is Nothing OrElse (row.IsNew AndAlso IsDBNull(row("Value"))) Then Exit Sub
+        ListValuesBindingSource.RaiseListChangedEvents = False
+        ListValuesBindingSource.EndEdit()
+        ListValuesBindingSource.RaiseListChangedEvents = True
     End Sub
 
     Private Sub dgvListItems_DataBindingComplete(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewBindingCompleteEventArgs) Handles dgvListItems.DataBindingComplete

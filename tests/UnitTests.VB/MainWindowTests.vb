@@ -302,6 +302,7 @@ Partial Public Class MainWindowTests
     <Fact>
     Public Sub AProfileIsAddedThroughTheScreensBoxesAndReadBackWithItsFields()
         Dim window As frmMain2 = OpenMainWindow()
+        Dim oneField As ProfileGroup = NewProfile("Code")
         Dim folder As String = New Settings().DoctypeDefinitionsFolder
         Dim existing As String() = Directory.GetDirectories(folder)
         Answer(Of frmProfileEditor)(Sub(editor)
@@ -312,13 +313,21 @@ Partial Public Class MainWindowTests
                                         TypeInto(Named(Of TextBox)(editor, "txtFieldName"), "Department")
                                         ClickOn(Named(Of CheckBox)(editor, "chkAutoDuplicate"))
                                         ClickOn(Named(Of Button)(editor, "cmdAddField"))
+                                        ClickOn(Named(Of CheckBox)(editor, "chkListValues"))
+                                        ' Each value is typed into the grid's new-row line; the last one is left there for Save.
+                                        Dim values As DataGridView = Named(Of DataGridView)(editor, "dgvListItems")
+                                        For Each value As String In {"North", "South"}
+                                            ClickOn(values, values.GetCellDisplayRectangle(values.Columns("Value").Index, values.NewRowIndex, False).Location + New Size(5, 5))
+                                            TypeText(value)
+                                        Next
                                         ClickOn(Named(Of CheckBox)(editor, "chkReadOnly"))
                                         ClickOn(Named(Of Button)(editor, "Save"))
                                     End Sub)
         Command(window, "Profiles")
         Dim saved As New ProfileGroup(Guid.Parse(Path.GetFileName(Directory.GetDirectories(folder).Except(existing).Single)))
         Assert.Equal("Typed Invoices Typed by a user", saved.ProfileName & " " & saved.ProfileDescription)
-        Assert.Equal({"Department String 5", "New Field String 3"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.FieldName & " " & f.DataType & " " & f.Options))
+        Assert.Equal({"Department String 30 5", "New Field String 30 3"}, saved.AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.FieldName & " " & f.DataType & " " & f("Length").ToString & " " & f.Options))
+        Assert.Equal({"2 North", "2 South"}, saved.AppDef.ListDefinition.Rows.Cast(Of DataRow).Select(Function(v) v("FieldID") & " " & v("Value")))
         Dim shown As String() = Nothing, options As New List(Of String)
         Answer(Of frmProfileEditor)(Sub(editor)
                                         Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
@@ -330,14 +339,18 @@ Partial Public Class MainWindowTests
                                         ' The option boxes show each field's options as it is chosen.
                                         For Each field As Integer In {1, 0}
                                             ClickOn(fields, fields.GetItemRectangle(field).Location + New Size(5, 5))
-                                            options.Add(String.Join(" ", {"chkRequired", "chkReadOnly", "chkAutoDuplicate"}.Select(Function(n) Named(Of CheckBox)(editor, n).Checked)))
+                                            options.Add(String.Join(" ", {"chkRequired", "chkReadOnly", "chkAutoDuplicate", "chkListValues"}.Select(Function(n) Named(Of CheckBox)(editor, n).Checked)) & " " & String.Join(",", grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("Value").Value)))
                                         Next
+                                        ' A profile of fewer fields is chosen while the second field is.
+                                        ClickOn(fields, fields.GetItemRectangle(1).Location + New Size(5, 5))
+                                        profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = oneField.ProfileID)
+                                        options.Add(String.Join(",", fields.Items.Cast(Of DataRowView).Select(Function(f) f("FieldName"))))
                                         AnswerMessage("No")
                                         editor.Close()
                                     End Sub)
         Command(window, "Profiles")
         Assert.Equal({"Department", "New Field", "Value"}, shown)
-        Assert.Equal({"True True False", "True False True"}, options)
+        Assert.Equal({"True True False True North,South", "True False True False ", "Code"}, options)
         window.Close()
     End Sub
 
