@@ -219,6 +219,8 @@ Partial Class frmProfileEditor
         '
         'cboDataType
         '
+        ' A list only: Mono's editable combo drops its choice as a key is typed into it and then writes no type to the field.
+        Me.cboDataType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboDataType.FormattingEnabled = True
         Me.cboDataType.Location = New System.Drawing.Point(104, 67)
         Me.cboDataType.Name = "cboDataType"

@@ -200,7 +200,8 @@ Public Class frmProfileEditor
             ' fields close on save.
             oDocField.Ordinal = iCount
 
-            If Not oDocField.IsDefaultValueNull Then
+            ' An empty default, left by the box's binding, is no default.
+            If Not oDocField.IsDefaultValueNull AndAlso oDocField.DefaultValue <> "" Then
                 Dim defval = oDocField.DefaultValue.ToUpper
                 ' The TODAY check ignores case. The column default becomes the time of this save,
                 ' captured once.

@@ -355,6 +355,56 @@ Partial Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AFieldsDataTypeChosenWithTheKeyboardIsSaved()
+        Dim profile As ProfileGroup = NewProfile("Receipt")
+        Dim window As frmMain2 = OpenMainWindow()
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
+                                        profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = profile.ProfileID)
+                                        ' One new field's type by Down and Return, another's typed; the first field's box is opened and left with Return.
+                                        For Each field As String() In {({"Amount", "Down Return"}), ({"Paid", "d Return"})}
+                                            ClickOn(Named(Of Button)(editor, "cmdAddField"))
+                                            TypeInto(Named(Of TextBox)(editor, "txtFieldName"), field(0))
+                                            ClickOn(Named(Of ComboBox)(editor, "cboDataType"))
+                                            PressKeys(field(1))
+                                        Next
+                                        Dim fields As ListBox = Named(Of ListBox)(editor, "ListFields")
+                                        ClickOn(fields, fields.GetItemRectangle(0).Location + New Size(5, 5))
+                                        ClickOn(Named(Of ComboBox)(editor, "cboDataType"))
+                                        PressKeys("Return")
+                                        ClickOn(Named(Of Button)(editor, "Save"))
+                                    End Sub)
+        Command(window, "Profiles")
+        Assert.Equal({"Receipt String", "Amount Int32", "Paid DateTime"}, New ProfileGroup(profile.ProfileID).AppDef.ApplicationDefinition.Rows.Cast(Of BatchBase.ApplicationDefinitionRow).Select(Function(f) f.FieldName & " " & f.DataType))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyDefaultIsNoDefaultAndATypedOneIsTheColumnsDefault()
+        Dim profile As ProfileGroup = NewProfile("Count", "Due")
+        profile.AppDef.ApplicationDefinition.Rows(0)("DataType") = "Int32"
+        profile.AppDef.ApplicationDefinition.Rows(1)("DataType") = "DateTime"
+        profile.SaveAppDef()
+        Dim window As frmMain2 = OpenMainWindow()
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
+                                        profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = profile.ProfileID)
+                                        ' The Number's Default Value box is clicked and left empty, the Date's gets TODAY.
+                                        Dim fields As ListBox = Named(Of ListBox)(editor, "ListFields")
+                                        For Each field As Integer In {0, 1}
+                                            ClickOn(fields, fields.GetItemRectangle(field).Location + New Size(5, 5))
+                                            TypeInto(Named(Of TextBox)(editor, "txtDefault"), {"", "today"}(field))
+                                            ClickOn(Named(Of TextBox)(editor, "txtFieldName"))
+                                        Next
+                                        ClickOn(Named(Of Button)(editor, "Save"))
+                                    End Sub)
+        Command(window, "Profiles")
+        Dim columns As DataColumnCollection = New ProfileGroup(profile.ProfileID).GetBatchBase().Tables("Document").Columns
+        Assert.Equal({"Int32 DBNull", "DateTime DateTime"}, {columns("F1"), columns("F2")}.Select(Function(c) c.DataType.Name & " " & c.DefaultValue.GetType.Name))
+        window.Close()
+    End Sub
+
+    <Fact>
     Public Sub AboutAndBarcodeSheetsOpenTheirScreens()
         Dim window As frmMain2 = OpenMainWindow()
         Dim product As String = Nothing
