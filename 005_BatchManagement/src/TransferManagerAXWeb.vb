@@ -167,7 +167,7 @@ Public Class TransferManagerAXWeb
 		If AxWebServicesClient.Instance.CurrentUser Is Nothing OrElse Not AxWebServicesClient.Instance.CurrentUser.IsLoggedInAny() Then
 			Me.AuthenticateUser()
 		End If
-		Return AxWebServicesClient.Instance.CurrentUser.IsLoggedInAny()
+		Return AxWebServicesClient.Instance.CurrentUser IsNot Nothing AndAlso AxWebServicesClient.Instance.CurrentUser.IsLoggedInAny()
 	End Function
 
 	Public Function NewBatchDataSet(ByVal AppId As String) As DataSet Implements ITransferManager.NewBatchDataSet

@@ -255,6 +255,30 @@ Partial Public Class MainWindowTests
         window.Close()
     End Sub
 
+    <Fact>
+    Public Sub ALoginCancelledTwiceSaysTheBatchWasNotSent()
+        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
+        Dim batch As BatchData = ReadyServerBatch(window)
+        StopAnswering()
+        window.Close()
+        ' No user yet, as in a program just started.
+        TelroRen.Web.AxServicesClient.AxWebServicesClient.Instance.CurrentUser = Nothing
+        window = OpenMainWindow(DocServerTests.ServerUrl)
+        Dim before As Integer = DocServerTests.StoredDocuments()
+        Dim told As String = Nothing
+        Answer(Of LoginFormAX)(Sub(dialog) ClickOn(dialog.cmdCancel), everyOne:=True)
+        Answer(Of Form)(Sub(box)
+                            told = box.GetType.GetProperty("UIAMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+                            Named(Of Button)(box, "OK").PerformClick()
+                        End Sub, Nothing, "MessageBoxForm")
+        Command(window, "Transfer")
+        StopAnswering()
+        Assert.Equal("Not logged in to the server: the batch was not sent.", told)
+        Assert.Equal(before, DocServerTests.StoredDocuments())
+        Assert.Equal("RWarning", window.lvBatches.Items(batch.GUID).ImageKey)
+        window.Close()
+    End Sub
+
     ''' <summary>Clicks a toolbar button of the main window with the mouse.</summary>
     Public Shared Sub ClickCommand(ByVal window As frmMain2, ByVal name As String)
         Dim bar As ToolStrip = window.Controls.OfType(Of ToolStrip).First
