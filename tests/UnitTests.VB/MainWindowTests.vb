@@ -231,32 +231,7 @@ Partial Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AfterARefusedLoginTheNextTransferAsksAgainAndSends()
-        Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
-        Dim batch As BatchData = ReadyServerBatch(window)
-        StopAnswering()
-        window.Close()
-        window = OpenMainWindow(DocServerTests.ServerUrl)
-        Dim before As Integer = DocServerTests.StoredDocuments()
-        Dim told As Boolean
-        DocServerTests.AnswerLogin("wrong", everyOne:=True)
-        Answer(Of Form)(Sub(box)
-                            told = True
-                            Named(Of Button)(box, "OK").PerformClick()
-                        End Sub, Nothing, "MessageBoxForm")
-        Command(window, "Transfer")
-        StopAnswering()
-        Assert.True(told)
-        Assert.Equal(before, DocServerTests.StoredDocuments())
-        DocServerTests.AnswerLogin("scan2026")
-        Command(window, "Transfer")
-        Assert.Equal(before + 1, DocServerTests.StoredDocuments())
-        Assert.Equal("OK", window.lvBatches.Items(batch.GUID).ImageKey)
-        window.Close()
-    End Sub
-
-    <Fact>
-    Public Sub ALoginCancelledTwiceSaysTheBatchWasNotSent()
+    Public Sub AfterACancelledOrRefusedLoginTheNextTransferAsksAgainAndSends()
         Dim window As frmMain2 = OpenMainWindow(DocServerTests.ServerUrl)
         Dim batch As BatchData = ReadyServerBatch(window)
         StopAnswering()
@@ -265,17 +240,23 @@ Partial Public Class MainWindowTests
         TelroRen.Web.AxServicesClient.AxWebServicesClient.Instance.CurrentUser = Nothing
         window = OpenMainWindow(DocServerTests.ServerUrl)
         Dim before As Integer = DocServerTests.StoredDocuments()
-        Dim told As String = Nothing
-        Answer(Of LoginFormAX)(Sub(dialog) ClickOn(dialog.cmdCancel), everyOne:=True)
-        Answer(Of Form)(Sub(box)
-                            told = box.GetType.GetProperty("UIAMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
-                            Named(Of Button)(box, "OK").PerformClick()
-                        End Sub, Nothing, "MessageBoxForm")
-        Command(window, "Transfer")
-        StopAnswering()
-        Assert.Equal("Not logged in to the server: the batch was not sent.", told)
+        Dim told As New List(Of String)
+        ' The login dialogs cancelled with their Cancel buttons, then refused.
+        For Each answerLogin As Action In {Sub() Answer(Of LoginFormAX)(Sub(dialog) ClickOn(dialog.cmdCancel), everyOne:=True), Sub() DocServerTests.AnswerLogin("wrong", everyOne:=True)}
+            answerLogin()
+            Answer(Of Form)(Sub(box)
+                                told.Add(box.GetType.GetProperty("UIAMessage", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                Named(Of Button)(box, "OK").PerformClick()
+                            End Sub, Nothing, "MessageBoxForm")
+            Command(window, "Transfer")
+            StopAnswering()
+        Next
+        Assert.Equal(Enumerable.Repeat("Not logged in to the server: the batch was not sent.", 2), told)
         Assert.Equal(before, DocServerTests.StoredDocuments())
-        Assert.Equal("RWarning", window.lvBatches.Items(batch.GUID).ImageKey)
+        DocServerTests.AnswerLogin("scan2026")
+        Command(window, "Transfer")
+        Assert.Equal(before + 1, DocServerTests.StoredDocuments())
+        Assert.Equal("OK", window.lvBatches.Items(batch.GUID).ImageKey)
         window.Close()
     End Sub
 
