@@ -65,6 +65,8 @@ Partial Public Class MainWindowTests
         window.lvBatches.Items(batch.GUID).Selected = True
         Dim failure As Exception = Nothing
         Answer(Of frmScan2)(Sub(scan)
+                                ' Taller than the screen, and placed lower for each window opened before: at the top its scan buttons can be clicked.
+                                scan.Location = Point.Empty
                                 Try
                                     action(scan)
                                 Catch ex As Exception
