@@ -391,7 +391,9 @@ Partial Public Class MainWindowTests
     <Fact>
     Public Sub PagesAreImportedAndSavedAsThroughTheFileDialogs()
         Dim batch As BatchData = StoredBatch()
-        Dim imported As String = PageFile(30, ".jpg")
+        ' In a folder of its own: Mono's file dialog lists the folder of the name typed, slowly when it is as full as a temp folder can be.
+        Dim imported As String = NewFolder() & "page.jpg"
+        File.Move(PageFile(30, ".jpg"), imported)
         Dim savedAs As String = NewFolder() & "copy.jpg"
         Dim pages As String()() = Nothing
         InScanWindow(batch, Sub(scan)
