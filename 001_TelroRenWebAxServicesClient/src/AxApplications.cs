@@ -14,9 +14,11 @@ namespace TelroRen.Web.AxServicesClient
     public class AxApplications
     {
         /// <summary>
-        /// Static, so every instance shares it. Each load resets it to "" and then holds the raw
-        /// XML of the latest call, so after a failure it holds "" or the last reply received.
+        /// Static, so every instance shares it, one per thread so concurrent loads do not read
+        /// each other's reply. Each load resets it to "" and then holds the raw XML of the thread's
+        /// latest call, so after a failure it holds "" or the last reply received.
         /// </summary>
+        [ThreadStatic]
         public static string XmlResponse;
         private String _dataSource;
         private AxApplication _CurrentApp;

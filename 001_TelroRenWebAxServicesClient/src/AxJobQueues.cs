@@ -8,7 +8,8 @@ namespace TelroRen.Web.AxServicesClient
 {
 	public class AxJobQueues
 	{
-        // Static outputs for integration tool
+        // Static outputs for integration tool, one per thread so concurrent calls keep their own reply
+        [ThreadStatic]
         public static string XmlResponse;
 
         public AxJobQueues()

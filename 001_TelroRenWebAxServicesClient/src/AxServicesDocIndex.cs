@@ -13,9 +13,11 @@ namespace TelroRen.Web.AxServicesClient
     public class AxServicesDocIndex
     {
         /// <summary>
-        /// Shared by every instance. Each call resets it to "" first, so it holds only the raw XML
-        /// of the latest call, or "" if that call failed before a reply.
+        /// Shared by every instance, one per thread, so concurrent calls do not read each other's
+        /// reply. Each call resets it to "" first, so it holds only the raw XML of the thread's
+        /// latest call, or "" if that call failed before a reply.
         /// </summary>
+        [ThreadStatic]
         public static string XmlResponse;
 
         public AxServicesDocIndex()

@@ -9,10 +9,11 @@ namespace TelroRen.Web.AxServicesClient
 	public class AxServicesDocument
 	{
 		/// <summary>
-		/// Static, so it is shared by every instance and every thread. Each call resets it and then
-		/// holds that call's raw reply, which means only the most recent call's response can be
-		/// read back.
+		/// Static, so it is shared by every instance, one per thread so concurrent calls do not
+		/// read each other's reply. Each call resets it and then holds that call's raw reply, which
+		/// means only the thread's most recent call's response can be read back.
 		/// </summary>
+		[ThreadStatic]
 		public static string XmlResponse;
 		private AxDocument _AxDocument = null;
 		private AxDocumentPointer _DocPointer = null;

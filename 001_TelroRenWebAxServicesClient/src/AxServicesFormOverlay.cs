@@ -89,10 +89,17 @@ namespace TelroRen.Web.AxServicesClient
 				FileStream fs = new FileStream(returnXmlFilePath, FileMode.Create);
 				StreamWriter sw = new StreamWriter(fs, System.Text.Encoding.UTF8);
                 
-				xs.Serialize(sw, imageFormOverlay);
-				// Closing the underlying stream rather than the StreamWriter is how the writer is
-				// ended here; keep Serialize before this call so the XML is written out first.
-				fs.Close();
+				try
+				{
+					xs.Serialize(sw, imageFormOverlay);
+				}
+				finally
+				{
+					// Closing the underlying stream rather than the StreamWriter is how the writer
+					// is ended here, also when Serialize fails; Serialize has written the XML out
+					// by then.
+					fs.Close();
+				}
 			}
 			return returnXmlFilePath;
 		}
@@ -130,8 +137,14 @@ namespace TelroRen.Web.AxServicesClient
                 FileStream fs = new FileStream(returnXmlFilePath, FileMode.Create);
                 StreamWriter sw = new StreamWriter(fs, System.Text.Encoding.UTF8);
 
-                xs.Serialize(sw, textFormOverlay);
-                fs.Close();
+                try
+                {
+                    xs.Serialize(sw, textFormOverlay);
+                }
+                finally
+                {
+                    fs.Close();
+                }
             }
             return returnXmlFilePath;
             

@@ -11,7 +11,8 @@ namespace TelroRen.Web.AxServicesClient
 	/// </summary>
 	public class AxServicesPage
 	{
-		// Static outputs for integration tool
+		// Static outputs for integration tool, one per thread so concurrent calls keep their own reply
+		[ThreadStatic]
 		public static string XmlResponse;
 
 		private AxPage _DocPage;

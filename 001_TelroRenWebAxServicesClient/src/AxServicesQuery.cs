@@ -7,7 +7,8 @@ namespace TelroRen.Web.AxServicesClient
 {
 	public class AxServicesQuery
 	{
-        // Static outputs for integration tool
+        // Static outputs for integration tool, one per thread so concurrent calls keep their own reply
+        [ThreadStatic]
         public static string XmlResponse;
         
 		private AxQueryData _QueryData;

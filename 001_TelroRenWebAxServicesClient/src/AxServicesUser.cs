@@ -135,7 +135,7 @@ namespace TelroRen.Web.AxServicesClient
 		{
 			try
 			{
-				_loginDataSet[loginData.DataSourceName] = loginData;
+				_loginDataSet[loginData.DataSourceName.ToUpper()] = loginData;
 			
 				AxServicesInterface axWebService = AxWebServicesClient.Instance.AxWebServices;
 				
@@ -183,7 +183,7 @@ namespace TelroRen.Web.AxServicesClient
 		{
 			try
 			{
-				_loginDataSet[loginData.DataSourceName] = loginData;
+				_loginDataSet[loginData.DataSourceName.ToUpper()] = loginData;
 				if(loginAll)
 				{
 					LoginAll();

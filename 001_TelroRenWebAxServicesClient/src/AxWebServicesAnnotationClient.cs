@@ -13,6 +13,8 @@ namespace TelroRen.Web.AxServicesClient
 	{
 		/* Instance variables */
 		public static readonly AxWebServicesAnnotationClient Instance = new AxWebServicesAnnotationClient();
+		// One per thread, so concurrent calls do not read each other's reply.
+		[ThreadStatic]
 		public static string XmlResponse;
 		private static AxAlerts _Alerts = null;
 

@@ -14,6 +14,8 @@ namespace TelroRen.Web.AxServicesClient
 	{
 		/* Instance variables */
 		public static readonly AxWebServicesClient Instance = new AxWebServicesClient();
+		// One per thread, so concurrent calls do not read each other's reply.
+		[ThreadStatic]
 		public static string XmlResponse;
 		private static AxAlerts _Alerts = null;
 
@@ -132,7 +134,8 @@ namespace TelroRen.Web.AxServicesClient
 				if(sourceListObj != null)
 				{
                     sourceList = sourceListObj.Items.ToArray(typeof(string)) as string[];
-                    _dataSources = new ArrayList(sourceList);
+                    // Kept upper-cased, as AddDataSource adds and looks them up.
+                    _dataSources = new ArrayList(Array.ConvertAll(sourceList, name => name.ToUpper()));
 				}
 			}
 			catch(SoapException ex)

@@ -34,6 +34,9 @@ public class DocServerClientTests
         Assert.True(secured.IsKeyObtained);
         client.CurrentUser = secured;
         Assert.Equal(new[] { "DOCS" }, client.GetUserLoggedOnDataSourceList());
+        AxServicesUser mixedCase = new AxServicesUser();
+        mixedCase.Login(Clerk("Docs"), false);
+        Assert.Equal("clerk", mixedCase["Docs"].Name);
         AxServicesUser refused = new AxServicesUser { IsSecuredLogin = true, IsKeyRequest = true, IsEncryption = true };
         Assert.Throws<AxServicesExceptionDelegate>(() => refused.Login(Clerk("DOCS", "wrong"), false));
         Assert.False(refused.IsLoggedInAny());
