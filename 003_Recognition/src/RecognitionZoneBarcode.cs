@@ -39,7 +39,9 @@ namespace Recognition
 				this.initReader();
 			}
 			bool result;
-			if (this.BCReader == null)
+			// Autodetection's nested calls have already applied Unique to their reading.
+			bool detecting = this.BCReader == null;
+			if (detecting)
 			{
 				this.BCReader = new BarcodeReader3of9();
 				// Recursion ends because BCReader is now set, so the nested call takes the zone
@@ -71,6 +73,11 @@ namespace Recognition
 							{
 								this.zBarcodeType = "Patch";
 							}
+							else
+							{
+								// Nothing found: the next page is autodetected again.
+								this.BCReader = null;
+							}
 						}
 					}
 				}
@@ -96,7 +103,7 @@ namespace Recognition
 			}
 			// With Unique set, a value equal to the previous non-empty read is blanked and marked
 			// rejected, so a barcode spanning two pages breaks only once.
-			if (this.Unique && Operators.CompareString(this.zRecognizedValue, "", false) != 0)
+			if (!detecting && this.Unique && Operators.CompareString(this.zRecognizedValue, "", false) != 0)
 			{
 				if (Operators.CompareString(this.zRecognizedValue, this.LastValue, false) == 0)
 				{

@@ -28,9 +28,12 @@ public class RecognitionTests
     }
 
     [Fact]
-    public void ZoneOfUnknownTypeFindsCode128AndKeepsTheType()
+    public void ZoneOfUnknownTypeFindsCode128AfterABlankPageAndKeepsTheType()
     {
         RecognitionDefBarcode def = ZoneAroundBarcode("");
+        Zone(def).Unique = true;
+        Bitmap blank = Pages.Blank();
+        Assert.False(def.Evaluate(ref blank));
         Bitmap page = Pages.WithBarcode(new Code128Writer(), "Inv 20261215-x", 3);
         Assert.True(def.Evaluate(ref page));
         Assert.Equal("Inv 20261215-x", Zone(def).RecognizedValue);
