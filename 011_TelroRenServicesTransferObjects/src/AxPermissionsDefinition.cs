@@ -27,9 +27,8 @@ namespace TelroRen.Services.TransferObjects
             int m = 0;
             // An unknown name gives a null entry, and unboxing it throws NullReferenceException.
             int code = (int)m_codes[name];
-            // A code of 32 passes this test, and the shift count is taken mod 32, so 1 << 32
-            // yields 1, the same mask as code 0.
-            if(code <= 32)
+            // An int holds bits 0 to 31; a shift by 32 would be taken mod 32 and give code 0's mask.
+            if(code < 32)
             {
                 m = 1 << code;
             }

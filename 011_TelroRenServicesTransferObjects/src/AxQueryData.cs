@@ -181,8 +181,9 @@ namespace TelroRen.Services.TransferObjects
         {
             get
             {
-                // Each get appends every non-null entry of Fields to _fields again, so repeated
-                // reads after deserialization pile up duplicates in the returned collection.
+                // Each get rebuilds _fields from the non-null entries of Fields, so repeated reads
+                // after deserialization give the same items once each.
+                _fields.Clear();
                 for (int j = 0; j < Fields.Count; j++)
                 {
                     AxFieldValue fv = (AxFieldValue)Fields[j];
@@ -219,8 +220,8 @@ namespace TelroRen.Services.TransferObjects
         {
             get
             {
-                // Same behaviour as FieldValues: each read appends ODMAFields again, so repeated
-                // reads add duplicates.
+                // Same behaviour as FieldValues: each read rebuilds the collection from ODMAFields.
+                _odmaFields.Clear();
                 for (int j = 0; j < ODMAFields.Count; j++)
                 {
                     AxFieldValue fv = (AxFieldValue)ODMAFields[j];

@@ -22,7 +22,7 @@ namespace TelroRen.Services.TransferObjects
         private string m_UserId;
         private TimeSpan m_Timeout;
         private DateTime m_CreateTime;
-        private string[] m_LoginNameFields;
+        private string[] m_LoginNameFields = new string[0];
         private StringDictionary m_Attributes;
 
         /// <summary>
@@ -238,8 +238,7 @@ namespace TelroRen.Services.TransferObjects
                     {
                         case Tag.login_name:
                             // The login read does not affect the result, so a principal without a
-                            // value leaves m_LoginNameFields null, and then LoginName, GetDigest
-                            // and Split-based callers would throw.
+                            // value keeps no login fields, and LoginName is empty.
                             LoginDataFromXml(xmlReader, full);
                             break;
 

@@ -103,10 +103,9 @@ namespace TelroRen.Services.TransferObjects
         string[] m_resourcePath = new string[0];   
         ArrayList m_resources = new ArrayList(); // Array with resource paths for the resources presented in m_resourcesAccess
         /// <summary>
-        /// Bit i grants resource ordinal i; it is replaced by the raccess value when rs_set
-        /// supplies one.
+        /// Bit i grants resource ordinal i; it is empty until rs_set supplies the raccess value.
         /// </summary>
-        BitArray m_resourcesAccess = new BitArray(64);
+        BitArray m_resourcesAccess = new BitArray(0);
 
         #region Properties
 
@@ -251,8 +250,8 @@ namespace TelroRen.Services.TransferObjects
             // Ordinals at or beyond the resource count are denied rather than thrown.
             if( resourceOrdinal < m_resources.Count )
             {
-                // The mask holds at least 64 bits, so the string path is used only for ordinals
-                // above the mask length.
+                // Ordinals beyond the raccess mask (all of them without one) are checked through
+                // their resource path.
                 if(resourceOrdinal < m_resourcesAccess.Count )
                     granted = m_resourcesAccess[resourceOrdinal];
                 else
@@ -285,8 +284,7 @@ namespace TelroRen.Services.TransferObjects
             bitResult.Xor(bitRequest);
             bitResult.Not();
 
-			// Starts at bit 1, so bit 0 of the request never affects the result.
-			for (int i = 1; i < bitRequest.Count; i++)
+			for (int i = 0; i < bitRequest.Count; i++)
             {
                 isGranted &= bitResult[i];
             }
@@ -480,8 +478,9 @@ namespace TelroRen.Services.TransferObjects
 
                         if(xmlReader.MoveToAttribute(xt1.TagString(Tag.path, full)))
                         {
-                            // A repeated ordinal throws ArgumentException.
-                            srSorter.Add(name, SplitName(xmlReader.Value));
+                            // Keyed by the ordinal's number, so r10 sorts after r9. A repeated
+                            // ordinal throws ArgumentException.
+                            srSorter.Add(Int32.Parse(name), SplitName(xmlReader.Value));
                         }
                     }
 

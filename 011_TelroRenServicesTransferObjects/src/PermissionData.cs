@@ -135,8 +135,7 @@ namespace TelroRen.Services.TransferObjects
         }
 
         /// <summary>
-        /// Reads at most one denied or granted child: the loop ends when either flag is cleared, so
-        /// a second child is never read here.
+        /// Reads at most one denied and one granted child.
         /// </summary>
         public static PermissionData FromXml(System.Xml.XmlReader xmlReader, bool full)
         {
@@ -146,17 +145,21 @@ namespace TelroRen.Services.TransferObjects
 
             bool deniedEmpty = true;
             bool grantedEmpty = true;
+            // ReadInnerXml has already moved onto the next node, which is then not read past.
+            bool skipRead = false;
             // Stops at the parent's end tag, which leaves the reader there for the caller.
-            while (xmlReader.Read() && 
+            while ((skipRead || xmlReader.Read()) && 
                 xmlReader.NodeType != XmlNodeType.EndElement &&
-                deniedEmpty && grantedEmpty)
+                (deniedEmpty || grantedEmpty))
             {
+                skipRead = false;
                 if (deniedEmpty && xmlReader.NodeType == XmlNodeType.Element &&
                     (Tag)xt.GetTag(xmlReader.Name) == Tag.denied)
                 {
                     deniedEmpty = false;
                     // ReadInnerXml moves past the element, so its subtree is parsed from text.
                     pd.m_deniedAccess = AccessDescriptor.FromXmlString(xmlReader.ReadInnerXml(), full);
+                    skipRead = true;
                 }
 
                 if (grantedEmpty && xmlReader.NodeType == XmlNodeType.Element &&
@@ -164,6 +167,7 @@ namespace TelroRen.Services.TransferObjects
                 {
                     grantedEmpty = false;
                     pd.m_grantedAccess = AccessDescriptor.FromXmlString(xmlReader.ReadInnerXml(), full);
+                    skipRead = true;
                 }
             }
 
@@ -227,9 +231,9 @@ namespace TelroRen.Services.TransferObjects
                 if (xmlReader.NodeType == System.Xml.XmlNodeType.Element)
                 {
                     ad = Create(xmlReader, full);
-                    // Create returns null for unknown types, and this call then throws
-                    // NullReferenceException.
-                    ad.FromXml(xmlReader, full);
+                    // Create returns null for unknown types, which are passed over.
+                    if (ad != null)
+                        ad.FromXml(xmlReader, full);
                 }
             }
 
@@ -280,8 +284,8 @@ namespace TelroRen.Services.TransferObjects
                 }
                 case Tag.permission:
                 {
-                    // Shared singleton, so its schema name is overwritten by each Create.
-                    access = SetPermission.Instance;
+                    // One per node, as each keeps the permission its parent gives it.
+                    access = new SetPermission();
                     break;
                 }
             }
@@ -380,9 +384,6 @@ namespace TelroRen.Services.TransferObjects
     [Serializable]
     internal class SetPermission : AccessDescriptor
     {
-        /// <summary>
-        /// Its Permission setter ignores writes, so Check always returns the default false.
-        /// </summary>
         public static readonly SetPermission Instance = new SetPermission();
         
         internal override void FromXml(System.Xml.XmlReader xmlReader, bool full)
@@ -397,10 +398,10 @@ namespace TelroRen.Services.TransferObjects
         internal override bool Permission
         {
             get { return m_Permission; }
-            set { }
+            set { m_Permission = value; }
         }
 
-        private SetPermission()
+        internal SetPermission()
         {
         }
     }

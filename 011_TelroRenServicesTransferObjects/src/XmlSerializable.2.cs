@@ -46,8 +46,8 @@ namespace TelroRen.Services.TransferObjects
 					(mp.Type == typeof(System.Int64)) ||
 					(mp.Type == typeof(System.Int16)))
 				{
-					mp.Value = 0;
-					return 0;
+					mp.Value = Convert.ChangeType(0, mp.Type);
+					return mp.Value;
 				}
 				else if (mp.Type == typeof(System.String))
 				{

@@ -736,8 +736,8 @@ namespace TelroRen.Services.TransferObjects
         }
         
         /// <summary>
-        /// Any exception raised while adding is swallowed, so items added before it stay in the
-        /// collection and the rest are dropped silently.
+        /// A null entry, which the collection refuses, is passed over. Any other exception raised
+        /// while adding is swallowed, so items added before it stay and the rest are dropped.
         /// </summary>
         public void AddRange(AxCAQConfigField[] value)
         {
@@ -747,7 +747,8 @@ namespace TelroRen.Services.TransferObjects
 				{
 					foreach (AxCAQConfigField item in value)
 					{
-						this.Add(item);
+						if (item != null)
+							this.Add(item);
 					}
 				}
             }
@@ -1004,8 +1005,8 @@ namespace TelroRen.Services.TransferObjects
         }
         
         /// <summary>
-        /// Any exception raised while adding is swallowed, so items added before it stay in the
-        /// collection and the rest are dropped silently.
+        /// A null entry, which the collection refuses, is passed over. Any other exception raised
+        /// while adding is swallowed, so items added before it stay and the rest are dropped.
         /// </summary>
         public void AddRange(AxCAQFieldApp[] value)
         {
@@ -1015,7 +1016,8 @@ namespace TelroRen.Services.TransferObjects
 				{
 					foreach (AxCAQFieldApp item in value)
 					{
-						this.Add(item);
+						if (item != null)
+							this.Add(item);
 					}
 				}
             }
@@ -1155,8 +1157,8 @@ namespace TelroRen.Services.TransferObjects
         }
         
         /// <summary>
-        /// Any exception raised while adding is swallowed, so items added before it stay in the
-        /// collection and the rest are dropped silently.
+        /// A null entry, which the collection refuses, is passed over. Any other exception raised
+        /// while adding is swallowed, so items added before it stay and the rest are dropped.
         /// </summary>
         public void AddRange(AxCAQField[] value)
         {
@@ -1166,7 +1168,8 @@ namespace TelroRen.Services.TransferObjects
 				{
 					foreach (AxCAQField item in value)
 					{
-						this.Add(item);
+						if (item != null)
+							this.Add(item);
 					}
 				}
             }
