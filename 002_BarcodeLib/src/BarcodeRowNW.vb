@@ -85,8 +85,8 @@ Public Class BarcodeRowNW
                     End If
                 Next
 
-                ' A band still open after the last run ends at the last column.
-                If counter > 0 And X2 = 0 Then X2 = i - 1
+                ' A band of more than 10 runs still open after the last run ends at the last column.
+                If counter > 10 And X2 = 0 Then X2 = i - 1
                 ' The limit is the midpoint between narrowest and widest, so 30 and 70 give 50
                 ' and only wider runs count as wide.
                 whiteLimit = CInt((maxWhiteWidth + maxWhiteStrength) / 2)

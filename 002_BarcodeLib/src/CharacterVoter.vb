@@ -27,7 +27,7 @@ Public Class CharacterVoter
 
             If ary Is Nothing = False Then
                 ' Sorting puts equal readings next to each other, so adjacent matches count
-                ' all copies. A "~" entry resets the count.
+                ' all copies. A "~" entry resets the count and is never voted.
                 System.Array.Sort(ary)
                 Dim lastValue As String = ""
                 Dim currentValue As String = ""
@@ -42,8 +42,8 @@ Public Class CharacterVoter
                         strengthCounter = 0
                     End If
 
-                    If strengthCounter = iRequiredstrength - 1 Then
-                        FirstVote = lastValue
+                    If strengthCounter = iRequiredstrength - 1 AndAlso currentValue <> "~" Then
+                        FirstVote = currentValue
                         Exit For
                     End If
 

@@ -23,6 +23,14 @@ Public Class BarcodeLibTests
     End Sub
 
     <Fact>
+    Public Sub VoterOfStrengthOneVotesTheFirstKnownReading()
+        Dim voter As New CharacterVoter With {.RequiredStrength = 1}
+        voter.AddItem("~")
+        voter.AddItem("7")
+        Assert.Equal("7", voter.VotedValue)
+    End Sub
+
+    <Fact>
     Public Sub MaskedValueIsThePartTheMaskMatches()
         Dim reader As New BarcodeReaderBase
         Assert.Equal("INV-0042", reader.GetMaskedValue("INV-0042"))
