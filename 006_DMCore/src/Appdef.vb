@@ -26,14 +26,17 @@ Public Class QueryDef
                 Else
                     sSQLWhereClause &= " and "
                 End If
+                Dim conditionAt As Integer = sSQLWhereClause.Length
                 sSQLWhereClause &= "Document{0}." & q.FieldName & " " & q.OperatorString & " "
 
                 Select Case q.FieldType.Name
                     Case "String"
-                        sSQLWhereClause &= "'" & q.SearchValue.ToString.Replace("'", "''").Replace("*", "%")
-                        'test for equality and replace with like
-                        If SQLWhereClause.Contains(" = ") Then
-                            sSQLWhereClause = sSQLWhereClause.Replace(" = ", " like ")
+                        ' Braces are doubled, as the clause goes through String.Format below.
+                        sSQLWhereClause &= "'" & q.SearchValue.ToString.Replace("'", "''").Replace("*", "%").Replace("{", "{{").Replace("}", "}}")
+                        'test this condition for equality and replace it with like
+                        If Trim(q.OperatorString) = "=" Then
+                            Dim at As Integer = sSQLWhereClause.IndexOf(" = ", conditionAt)
+                            sSQLWhereClause = sSQLWhereClause.Remove(at, 3).Insert(at, " like ")
                             If sSQLWhereClause.EndsWith("%") = False Then
                                 sSQLWhereClause &= "%"
                             End If
@@ -42,7 +45,8 @@ Public Class QueryDef
                     Case "Int32", "Int16", "Long", "Decimal"
                         sSQLWhereClause &= Val(q.SearchValue.ToString)
                     Case "DateTime"
-                        sSQLWhereClause &= "#" & CDate(q.SearchValue.ToString) & "#"
+                        ' A date literal is read as month/day/year whatever the culture.
+                        sSQLWhereClause &= "#" & CDate(q.SearchValue.ToString).ToString(Globalization.CultureInfo.InvariantCulture) & "#"
                     Case Else
                         Throw New Exception("Error building query: Data Type " & q.FieldType.Name & " not supported")
                 End Select
@@ -68,6 +72,7 @@ Public Class QueryDef
     Public Sub ClearQueryValues()
         sSQLSelectClause = ""
         sSQLWhereClause = ""
+        sSQLSelectPage = ""
         sFullTextParameter = ""
         For Each qu As QueryField In oAppDef.cAppFieldCollection
             qu.SearchValue = Nothing

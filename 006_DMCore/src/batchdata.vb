@@ -105,13 +105,22 @@ Public Class BatchData : Inherits baseBatchData
     End Sub
     Public Function Purge() As Boolean
         Try
-            If Not Load() AndAlso MsgBox("Error loading batch data.  Do you want to continue with purge?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Return False
+            Dim loaded As Boolean
+            Try
+                loaded = Load()
+            Catch ex As Exception When Not TypeOf ex Is FileNotFoundException
+                ' Batch data that cannot be read (a corrupt file) is a failed load.
+            End Try
+            If Not loaded AndAlso MsgBox("Error loading batch data.  Do you want to continue with purge?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Return False
             Delete()
-            drBatchLevel.Item("purgedate") = Now
+            ' A batch made from its GUID has no batch row until it loads.
+            If drBatchLevel IsNot Nothing Then drBatchLevel.Item("purgedate") = Now
             Return True
         Catch ex As FileNotFoundException
-            'if no batchdata file, just set the purge date
-            drBatchLevel.Item("purgedate") = Now
+            'if no batchdata file, the folder is deleted all the same and the purge date set
+            Delete()
+            If drBatchLevel IsNot Nothing Then drBatchLevel.Item("purgedate") = Now
+            Return True
         Catch ex As IO.IOException
             MsgBox("Error deleting batch folder.")
             Return False

@@ -31,6 +31,20 @@ Public Class BatchStorageTests
     End Sub
 
     <Fact>
+    Public Sub PurgeDeletesABatchWhoseDataIsMissingOrUnreadableOnceAsked()
+        Dim dir As String = NewFolder()
+        Dim missing As New BatchData(BlankBatch("12", "Name"), dir)
+        File.Delete(missing.Path & "batchdata.xml")
+        Assert.True(New BatchData(dir, missing.GUID).Purge())
+        Assert.False(Directory.Exists(missing.Path))
+        Dim corrupt As New BatchData(BlankBatch("12", "Name"), dir)
+        File.WriteAllText(corrupt.Path & "batchdata.xml", "<batch")
+        AnswerMessage("Yes")
+        Assert.True(New BatchData(dir, corrupt.GUID).Purge())
+        Assert.False(Directory.Exists(corrupt.Path))
+    End Sub
+
+    <Fact>
     Public Sub ProfileDefinitionReadsBackIntoTheTypedDataSet()
         Dim file As String = Path.GetTempFileName()
         Dim def As BatchBase = NewDefinition("3", "Name", "Date")
