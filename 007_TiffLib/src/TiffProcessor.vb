@@ -107,7 +107,10 @@ Public Class TiffProcessor
             psi.UseShellExecute = False
             psi.Arguments = " -b 1 -c 3 -r 300 -m -i """ & tmpFile & """"
             Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
-            proc.WaitForExit()
+            ' The output is read as it comes, so a full pipe does not stall the converter, and a
+            ' converter that stalls all the same is given ten minutes.
+            proc.BeginOutputReadLine()
+            proc.WaitForExit(600000)
             If proc.HasExited = False Then
                 Console.WriteLine("Error: timeout processing " & sPath)
                 proc.Kill()
@@ -143,10 +146,12 @@ Public Class TiffProcessor
             Dim stampindex As Integer
             Dim targetindex As Integer
 
+            ' The target's bits past the stamp's width in its last byte are kept.
+            Dim keepMask As Byte = CByte(&HFF >> (((Stamp.Width - 1) Mod 8) + 1))
             For yrow = 0 To Stamp.Height - 1
-                ' Runs over whole bytes of the stamp row, eight pixels per byte, including the
-                ' stride's padding bytes.
-                For xcol = 0 To bmdStamp.Stride - 1
+                ' Runs over the bytes that hold the stamp row, eight pixels per byte, and not over
+                ' the stride's padding bytes.
+                For xcol = 0 To (Stamp.Width - 1) \ 8
 
                     stampindex = (yrow * bmdStamp.Stride) + xcol
                     targetindex = (yrow * bmdtarget.Stride) + xcol
@@ -166,6 +171,7 @@ Public Class TiffProcessor
                         byteStamp = byteStamp Xor byteTarget
                     End If
 
+                    If xcol = (Stamp.Width - 1) \ 8 Then byteStamp = (byteStamp And Not keepMask) Or (Marshal.ReadByte(bmdtarget.Scan0, targetindex) And keepMask)
                     Marshal.WriteByte(bmdtarget.Scan0, targetindex, byteStamp)
 
                 Next
@@ -281,9 +287,12 @@ Public Class TiffProcessor
     Public Sub SaveBitonal(ByRef bMap As Bitmap, ByVal DestinationFilePath As String)
         Dim fMemStream As New MemoryStream
         bMap.Save(fMemStream, ImageFormat.Tiff)
-        Dim b As Bitmap = New Bitmap(bMap.Width, bMap.Height, PixelFormat.Format1bppIndexed)
+        Dim b As Bitmap = ConvertToBitonal(bMap)
         Dim x As Image = Image.FromStream(fMemStream)
         SaveSinglePage(b, DestinationFilePath)
+        b.Dispose()
+        x.Dispose()
+        fMemStream.Dispose()
     End Sub
 
     Public Sub SaveSinglePage(ByRef bMap As Bitmap, ByVal DestinationFilePath As String)

@@ -39,4 +39,19 @@ Public Class TiffLibTests
         Assert.Equal({20, 200, 120}, shades)
         File.Delete(src)
     End Sub
+
+    <Fact>
+    Public Sub AStampChangesOnlyThePixelsItCovers()
+        Dim target As New Bitmap(64, 2, PixelFormat.Format1bppIndexed)
+        Dim stamp As New Bitmap(20, 2, PixelFormat.Format1bppIndexed)
+        ' A white target (bits of 1); the stamp's bits stay 0, so it turns what it covers black.
+        Dim bits As BitmapData = target.LockBits(New Rectangle(0, 0, 64, 2), ImageLockMode.WriteOnly, PixelFormat.Format1bppIndexed)
+        For i As Integer = 0 To bits.Stride * 2 - 1
+            Runtime.InteropServices.Marshal.WriteByte(bits.Scan0, i, &HFF)
+        Next
+        target.UnlockBits(bits)
+        Dim stamper As New TiffLib.TiffProcessor
+        stamper.StampImage(target, stamp, Point.Empty, False)
+        Assert.Equal(New String("0"c, 20) & New String("1"c, 44), String.Concat(Enumerable.Range(0, 64).Select(Function(x) If(target.GetPixel(x, 1).R > 128, "1", "0"))))
+    End Sub
 End Class
