@@ -263,8 +263,8 @@ Public Class BatchManager
             Case FetchType.purge
                 ' Cutoff is now minus the wait plus one minute. With 30 days at 10:00, batches
                 ' transferred up to 10:01 thirty days earlier match. The date becomes text in the
-                ' current culture.
-                colBatches = GetBatches("purgedate is null and transferdate <= '" & Now().AddDays(iPurgeWaitDays * -1).AddMinutes(1) & "'", "")
+                ' list's own culture, in which the filter reads it.
+                colBatches = GetBatches("purgedate is null and transferdate <= '" & Now().AddDays(iPurgeWaitDays * -1).AddMinutes(1).ToString(dsBatchManData.Locale) & "'", "")
             Case FetchType.transfer
                 colBatches = GetBatches("transferdate is null and scandate is not null", "createdate")
             Case FetchType.verify
@@ -290,7 +290,7 @@ Public Class BatchManager
             Case FetchType.export
                 colBatches = GetBatchCollection("exportdate is null and transferdate is not null", "")
             Case FetchType.purge
-                colBatches = GetBatchCollection("purgedate is null and transferdate < '" & Now().AddDays(iPurgeWaitDays * -1).AddMinutes(1) & "'", "")
+                colBatches = GetBatchCollection("purgedate is null and transferdate <= '" & Now().AddDays(iPurgeWaitDays * -1).AddMinutes(1).ToString(dsBatchManData.Locale) & "'", "")
             Case FetchType.transfer
                 colBatches = GetBatchCollection("transferdate is null and scandate is not null", "createdate")
             Case FetchType.verify

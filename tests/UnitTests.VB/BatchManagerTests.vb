@@ -27,8 +27,19 @@ Public Class BatchManagerTests
         Return batches.Select(Function(b) b.GUID).OrderBy(Function(g) g).ToArray()
     End Function
 
+    ''' <summary>Under a day-first culture, as the purge cutoff must be read alike everywhere.</summary>
     <Fact>
     Public Sub EachStageListsTheBatchesWhoseDatesPlaceThemThere()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            ListsEachStage()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    Private Sub ListsEachStage()
         Dim manager As New BatchManager(dir, 5)
         manager.Load()
         Dim fresh As BatchData = NewBatch()
