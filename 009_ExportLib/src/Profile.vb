@@ -43,11 +43,11 @@ Public Class Profile
         m_DocProcessOptions = New DocProcessOptions
 
         If File.Exists(DocProcessConfigFile) Then
-            Dim fs As FileStream = File.OpenRead(DocProcessConfigFile)
+            Using fs As FileStream = File.OpenRead(DocProcessConfigFile)
 
-            Dim serializer As New XmlSerializer(GetType(DocProcessOptions))
-            m_DocProcessOptions = serializer.Deserialize(fs)
-            fs.Close()
+                Dim serializer As New XmlSerializer(GetType(DocProcessOptions))
+                m_DocProcessOptions = serializer.Deserialize(fs)
+            End Using
         End If
     End Sub
     Public Sub SaveDocProcessOptions()
@@ -113,10 +113,10 @@ Public Class Profile
     Private Sub ReadExportOptions()
         m_ExportDef = New ExportOptions
         If File.Exists(ExportConfigFile) Then
-            Dim fs As FileStream = File.OpenRead(ExportConfigFile)
-            Dim frmt As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            m_ExportDef = frmt.Deserialize(fs)
-            fs.Close()
+            Using fs As FileStream = File.OpenRead(ExportConfigFile)
+                Dim frmt As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                m_ExportDef = frmt.Deserialize(fs)
+            End Using
         End If
     End Sub
     Public Sub SaveExportOptions()
@@ -170,7 +170,8 @@ Public Class Profile
         End Get
         Set(ByVal Value As String)
             Using swScannerSettings As New StreamWriter(ScannerConfigFilePath(DriverName), False)
-                swScannerSettings.WriteLine(Value)
+                ' Written as read back, so a save and load cycle adds no line break.
+                swScannerSettings.Write(Value)
             End Using
         End Set
     End Property
