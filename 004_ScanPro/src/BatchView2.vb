@@ -247,6 +247,7 @@ Public Class BatchView2
                             For Each docNode As BatchViewDoc In GetCheckedDocumentNodes()
                                 docNode.Delete()
                             Next
+                            Me.oBatchData.Save()
 
                             Me.CheckBoxes = False
                         End If
@@ -528,7 +529,7 @@ Public Class BatchView2
             oTempdoc = SelectedNode
         End If
         Dim oTempPage As BatchViewPage
-        oTempPage = New BatchViewPage(oBatchData.dsBatchDataset.Tables(2), sFilePath)
+        oTempPage = New BatchViewPage(oBatchData.dsBatchDataset.Tables(2), sPath)
         oTempdoc.PutPageNode(-1, oTempPage)
 
 
@@ -833,6 +834,7 @@ Public Class BatchView2
     Public WithEvents BackgroundWorker1 As New System.ComponentModel.BackgroundWorker
 
     Private Sub BackgroundWorker1_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        ShowThumbnails()
+        ' The tree's nodes belong to the UI thread, where F5 may clear them: they are walked there.
+        Me.Invoke(New MethodInvoker(AddressOf ShowThumbnails))
     End Sub
 End Class

@@ -35,6 +35,8 @@ Public Class ImagePanel
             picturebox1.Image.Dispose()
             picturebox1.Image = Nothing
         End If
+        ' The disposed image is no longer the shown one.
+        bMap = Nothing
 
         ' Mono's browser has no engine: its Url stays Nothing and setting Nothing throws.
         If WebBrowser1.Url IsNot Nothing Then WebBrowser1.Url = Nothing
@@ -87,7 +89,7 @@ Public Class ImagePanel
 
     End Sub
     Public Sub RotateClockwise(ByVal sDegrees As String)
-        If WebBrowser1.Visible = False Then
+        If WebBrowser1.Visible = False AndAlso bMap IsNot Nothing Then
             ' A copy is turned: Mono's libgdiplus frees the image the picture box has painted twice
             ' when that one is turned.
             Dim shown As Bitmap = bMap
@@ -108,7 +110,7 @@ Public Class ImagePanel
         End If
     End Sub
     Public Function SaveImage() As Boolean
-        SaveImage(bMap)
+        Return SaveImage(bMap)
     End Function
     Public Function SaveImage(ByRef bmap As Bitmap) As Boolean
         Try

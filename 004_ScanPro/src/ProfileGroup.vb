@@ -28,10 +28,10 @@ Public Class ProfileGroup
     Private Sub ReadScanFormOptions()
         m_ScanFormOptions = New ScanFormOptions
         If File.Exists(ScanFormConfigFile) Then
-            Dim bfileStream As FileStream = File.OpenRead(ScanFormConfigFile)
-            Dim reader As New XmlSerializer(GetType(ScanFormOptions))
-            m_ScanFormOptions = CType(reader.Deserialize(bfileStream), ScanFormOptions)
-            bfileStream.Close()
+            Using bfileStream As FileStream = File.OpenRead(ScanFormConfigFile)
+                Dim reader As New XmlSerializer(GetType(ScanFormOptions))
+                m_ScanFormOptions = CType(reader.Deserialize(bfileStream), ScanFormOptions)
+            End Using
         End If
     End Sub
     Public Sub SaveScanFormOptions()
@@ -45,10 +45,10 @@ Public Class ProfileGroup
         Dim DefFile As String = MyBase.Path & "Scan.def"
         Dim oldoptions As New DoctypeOptions
         If File.Exists(DefFile) Then
-            Dim bfileStream As FileStream = File.OpenRead(DefFile)
-            Dim binaryFormatter As New BinaryFormatter()
-            oldoptions = CType(binaryFormatter.Deserialize(bfileStream, Nothing), DoctypeOptions)
-            bfileStream.Close()
+            Using bfileStream As FileStream = File.OpenRead(DefFile)
+                Dim binaryFormatter As New BinaryFormatter()
+                oldoptions = CType(binaryFormatter.Deserialize(bfileStream, Nothing), DoctypeOptions)
+            End Using
             m_DocProcessOptions = New ExportLib.DocProcessOptions
 
             m_DocProcessOptions.BlankPageThreshold = oldoptions.BlankPageThreshold

@@ -35,9 +35,9 @@ Public Class SettingsBaseReg
 
         RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sSubKey)
 
-        ' A machine-wide copy is moved to the current user, overwriting same-named values, and the
-        ' user key is reopened; after the move the machine key is gone.
-        If Not Microsoft.Win32.Registry.LocalMachine.OpenSubKey(sSubKey) Is Nothing Then
+        ' A machine-wide copy is moved to a current user who has no settings yet, and the user key
+        ' is reopened; after the move the machine key is gone, unless the user may not delete it.
+        If RegKey Is Nothing AndAlso Not Microsoft.Win32.Registry.LocalMachine.OpenSubKey(sSubKey) Is Nothing Then
             RenameSubKey(Microsoft.Win32.Registry.LocalMachine, sSubKey, Microsoft.Win32.Registry.CurrentUser)
             RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(sSubKey)
         End If
@@ -103,6 +103,7 @@ Public Class SettingsBaseReg
         For Each Setting In SettingsCollection
             RegKey.SetValue(Setting.Name, Setting.sValue)
         Next
+        RegKey.Close()
 
 
     End Sub
@@ -127,8 +128,13 @@ Public Class SettingsBaseReg
 
         'Copy the old key to the new key, then delete the old key.
         Me.CopyKey(parentKey, subKeyName, newSubKeyName)
-        ' The source is deleted only after the copy returns, so a failed copy leaves it in place.
-        parentKey.DeleteSubKeyTree(subKeyName)
+        ' The source is deleted only after the copy returns, so a failed copy leaves it in place. A
+        ' standard user may read a machine-wide key but not delete it: the copy then stands alone.
+        Try
+            parentKey.DeleteSubKeyTree(subKeyName)
+        Catch ex As Exception When TypeOf ex Is UnauthorizedAccessException OrElse TypeOf ex Is System.Security.SecurityException
+            Return False
+        End Try
         Return True
     End Function
 

@@ -45,6 +45,9 @@ Public Class BatchViewPage
 
     Public Sub New(ByRef dtPageTable As DataTable, ByVal spath As String)
         BatchPath = spath
+        If Not BatchPath.EndsWith("\") Then
+            BatchPath &= "\"
+        End If
         Dim drPage As DataRow = dtPageTable.NewRow()
         ' The row is added to the table here and becomes this node's Tag, so the node has a
         ' row even before it is placed in the tree.

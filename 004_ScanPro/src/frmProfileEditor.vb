@@ -167,11 +167,11 @@ Public Class frmProfileEditor
 
         ' Remove Columns
         Dim len As Integer = cboProfiles.SelectedItem.AppDef.Document.Columns.count
-        ' The first five Document columns are kept. Each later column is removed by the name F1,
-        ' F2 and so on, so 8 columns means F1, F2 and F3 are removed before the field columns are
-        ' rebuilt.
+        ' The first five Document columns are kept. Each later column is removed by its place, as
+        ' the field columns are named by FieldID (F1, F3 after F2's field was deleted), so 8
+        ' columns means three are removed before the field columns are rebuilt.
         For i As Integer = 6 To len
-            cboProfiles.SelectedItem.AppDef.Document.Columns.remove("F" & CStr((i - 5)))
+            cboProfiles.SelectedItem.AppDef.Document.Columns.RemoveAt(5)
         Next
 
         ' Add Columns
@@ -267,6 +267,7 @@ Public Class frmProfileEditor
     End Sub
 
     Private Sub cmdDeleteField_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDeleteField.Click
+        If ApplicationDefinitionBindingSource.Current Is Nothing Then Return
         ApplicationDefinitionBindingSource.RemoveCurrent()
     End Sub
 
@@ -337,10 +338,11 @@ Public Class frmProfileEditor
             Next
         End If
 
-        ' An ExportFile ending in "xml" selects XML. Otherwise the TXT button keeps its current
-        ' state.
+        ' An ExportFile ending in "xml" selects XML, any other TXT.
         If oExportOptions.ExportFile.ToLower.EndsWith("xml") Then
             rdoXML.Checked = True
+        Else
+            rdoTXT.Checked = True
         End If
 
     End Sub
@@ -406,6 +408,8 @@ Public Class frmProfileEditor
     End Sub
 
     Private Sub cboProfiles_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboProfiles.SelectedIndexChanged
+        ' A deleted profile leaves the combo with no selection.
+        If cboProfiles.SelectedItem Is Nothing Then Return
         TabControl1.Enabled = True
         txtProfileDescription.Enabled = True
         LoadProfile()

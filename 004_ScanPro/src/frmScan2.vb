@@ -360,8 +360,9 @@ Public Class frmScan2
                     .FileName = IO.Path.GetFileName(tvDocuments.SelectedNode.Tag.item("filename"))
                     If .ShowDialog = System.Windows.Forms.DialogResult.OK Then
                         ' File.Copy without overwrite throws if the target exists, so the old file
-                        ' is deleted first. The dialog already asked the user to confirm.
-                        If File.Exists(SaveFileDialog1.FileName) Then
+                        ' is deleted first. The dialog already asked the user to confirm. The page's
+                        ' own file is kept: the copy onto it fails.
+                        If File.Exists(SaveFileDialog1.FileName) AndAlso String.Compare(IO.Path.GetFullPath(SaveFileDialog1.FileName), IO.Path.GetFullPath(Path.Replace("\", IO.Path.DirectorySeparatorChar)), True) <> 0 Then
                             File.Delete(SaveFileDialog1.FileName)
                         End If
                         IO.File.Copy(Path, SaveFileDialog1.FileName)
@@ -373,7 +374,7 @@ Public Class frmScan2
 
 
         Catch ex As Exception
-            MessageBox.Show("Please select a page")
+            MessageBox.Show(ex.Message)
         End Try
 
 
@@ -780,11 +781,11 @@ Public Class frmScan2
                 If Not tvDocuments.SelectedNode Is Nothing Then
 
                     If MessageBox.Show("are you sure you want to auto-index?", "ScanPro", MessageBoxButtons.YesNo) = DialogResult.Yes Then
-                        ' The loop stops at the last document. If SelectNextDocument fails, the
-                        ' handler returns before the final validation.
-                        Do Until tvDocuments.Nodes.Count = tvDocuments.SelectedNode.Index + 1
+                        ' The loop stops at the last document, also when a page is selected. If
+                        ' SelectNextDocument fails, the handler returns before the final validation.
+                        Do Until tvDocuments.Nodes.Count = tvDocuments.SelectedDocumentNode.Index + 1
 
-                            If tvDocuments.Nodes.Count > (tvDocuments.SelectedNode.Index + 1) Then
+                            If tvDocuments.Nodes.Count > (tvDocuments.SelectedDocumentNode.Index + 1) Then
                                 For Each aCtl As System.Windows.Forms.Control In IndexPanel.Controls
                                     If TypeOf (aCtl) Is IDataEntryBox Then
                                         aCi = CType(aCtl, IDataEntryBox)
@@ -909,9 +910,10 @@ Public Class frmScan2
                 ' This extension test is case-sensitive, unlike the one in ImportFiles, so ".TIF"
                 ' paths go to Panel1.ShowFile.
                 If FilePath.EndsWith(".tif") Or FilePath.EndsWith(".tiff") Or FilePath.EndsWith(".jpg") Then
-                    Dim fstreamPage As New IO.FileStream(FilePath, FileMode.Open)
+                    ' GDI+ reads the image from its stream while the bitmap lives: the stream holds
+                    ' the file's bytes, and the file stays free to be rewritten (rotate).
+                    Dim fstreamPage As New IO.MemoryStream(IO.File.ReadAllBytes(FilePath))
                     Dim bmp As System.Drawing.Bitmap = System.Drawing.Image.FromStream(fstreamPage)
-                    fstreamPage.Close()
                     bmp.Tag = FilePath
                     ShowImage(bmp)
                 Else

@@ -66,7 +66,6 @@ Partial Class frmScanSettings
         'CheckBox1
         '
         Me.CheckBox1.Checked = CType(AppReader.GetValue("IgnoreSeparatorPages", GetType(System.Boolean)), Boolean)
-        Me.CheckBox1.CheckState = System.Windows.Forms.CheckState.Checked
         Me.CheckBox1.Location = New System.Drawing.Point(32, 72)
         Me.CheckBox1.Name = "CheckBox1"
         Me.CheckBox1.Size = New System.Drawing.Size(96, 32)
@@ -124,7 +123,6 @@ Partial Class frmScanSettings
         'CheckBox2
         '
         Me.CheckBox2.Checked = CType(AppReader.GetValue("ViewGreyscaleWhileScanning", GetType(System.Boolean)), Boolean)
-        Me.CheckBox2.CheckState = System.Windows.Forms.CheckState.Checked
         Me.CheckBox2.Location = New System.Drawing.Point(32, 24)
         Me.CheckBox2.Name = "CheckBox2"
         Me.CheckBox2.Size = New System.Drawing.Size(256, 32)

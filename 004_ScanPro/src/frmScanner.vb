@@ -17,6 +17,7 @@ Public Class frmScanner
 
     Public Sub New(ByVal bShowUI As Boolean)
         MyBase.New()
+        InitializeComponent()
         _bShowUI = CType(bShowUI, ScannerUIOption)
 
     End Sub

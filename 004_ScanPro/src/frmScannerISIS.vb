@@ -77,7 +77,8 @@ Public Class frmScannerISIS
                                     pageInfo = pipe.Run
 
                                     If pageInfo Is Nothing Then
-                                        If MsgBox("ScanPro Error: Pipe returned nothing.  Continue scanning?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit While
+                                        ' Going on asks the pipe for the next page; the last one is not sent again.
+                                        If MsgBox("ScanPro Error: Pipe returned nothing.  Continue scanning?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit While Else Continue While
                                     Else
                                         hpixImage = pageInfo.PrimaryStream
                                     End If
@@ -105,7 +106,8 @@ SelectedScanner.BitsPerSample, CType(1, PixPhotometric))))
                                 Catch ex As Exception
                                     If MsgBox("ScanPro error during GetBitmap: " & ex.Message & ".  Continue scanning?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit While
                                 End Try
-                            Catch ex As Exception
+                            Catch ex As Exception When Not TypeOf ex Is ZaldeRix.PixCore.PixFeederEmptyException
+                                ' An empty feeder goes on to the outer handler, which ends the scan.
                                 If MsgBox(ex.Message & ".  Continue scanning?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit While
                             End Try
 
@@ -139,7 +141,8 @@ SelectedScanner.BitsPerSample, CType(1, PixPhotometric))))
         End If
 
 
-        OnScanComplete()
+        ' The settings dialog raises completion itself.
+        If Not CBool(_bShowUI) Then OnScanComplete()
 
     End Sub
 

@@ -16,7 +16,6 @@ Public Class frmScannerTwain
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If disposing Then
             tw.Dispose()
-            MyBase.Dispose(disposing)
         End If
         MyBase.Dispose(disposing)
     End Sub

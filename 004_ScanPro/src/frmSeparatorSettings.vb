@@ -56,6 +56,11 @@ Public Class frmSeparatorSettings
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
+        ' Nothing is saved until both boxes hold numbers; the form stays open.
+        If Not IsNumeric(txtBlankPageThreshold.Text) OrElse Not IsNumeric(txtPagesPerDocument.Text) Then
+            MessageBox.Show("The blank page threshold and the pages per document must be numbers.")
+            Return
+        End If
         If chkSeparate.Checked Then
             ' The case strings must match the combo items exactly.
             Select Case cboSeparatorTypes.SelectedItem.ToString

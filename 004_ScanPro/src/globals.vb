@@ -34,10 +34,10 @@ Module Globals
                 Dim parms() As String = uri.Query.Remove(0, 1).Split(CChar("&"))
                 ' loop thru each param and add to collection
                 For i As Integer = 0 To parms.Length - 1
-                    Dim value() As String = parms(i).Split(CChar("="))
-                    ' A pair without "=" or a repeated name throws here, so the Catch returns ""
-                    ' for every parameter.
-                    oCol.Add(value(1), value(0), Nothing, Nothing)
+                    ' A value is cut at its first "=" only, and decoded; a pair without "=" or a
+                    ' repeated name is passed over, so the other parameters are still read.
+                    Dim value() As String = parms(i).Split(New Char() {CChar("=")}, 2)
+                    If value.Length = 2 AndAlso Not oCol.Contains(value(0)) Then oCol.Add(Uri.UnescapeDataString(value(1)), value(0), Nothing, Nothing)
                 Next i
 
                 ' Set return value

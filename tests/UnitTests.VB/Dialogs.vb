@@ -55,7 +55,7 @@ Public Module Dialogs
         Return window.Controls.Find(name, True).OfType(Of C).Concat(AllControls(window).OfType(Of C).Where(Function(b) b.Text.Replace("&", "") = name)).First
     End Function
 
-    Private Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 End Module

@@ -410,6 +410,64 @@ Partial Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AFieldDeletedFromTheMiddleLeavesAProfileThatSavesAgain()
+        Dim profile As ProfileGroup = NewProfile("Receipt", "Kind", "Amount")
+        Dim oneField As ProfileGroup = NewProfile("Code")
+        Dim window As frmMain2 = OpenMainWindow()
+        For Each pass As Integer In {1, 2}
+            Answer(Of frmProfileEditor)(Sub(editor)
+                                            Dim profiles As ComboBox = Named(Of ComboBox)(editor, "cboProfiles")
+                                            If pass = 2 Then
+                                                ' A profile's only field is deleted, and Delete Field pressed once more on none.
+                                                profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = oneField.ProfileID)
+                                                ClickOn(Named(Of Button)(editor, "cmdDeleteField"))
+                                                ClickOn(Named(Of Button)(editor, "cmdDeleteField"))
+                                            End If
+                                            profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = profile.ProfileID)
+                                            If pass = 1 Then
+                                                Dim fields As ListBox = Named(Of ListBox)(editor, "ListFields")
+                                                ClickOn(fields, fields.GetItemRectangle(1).Location + New Size(5, 5))
+                                                ClickOn(Named(Of Button)(editor, "cmdDeleteField"))
+                                            End If
+                                            ClickOn(Named(Of Button)(editor, "Save"))
+                                        End Sub)
+            Command(window, "Profiles")
+        Next
+        Assert.Equal({"F1", "F3"}, New ProfileGroup(profile.ProfileID).GetBatchBase().Tables("Document").Columns.Cast(Of DataColumn).Skip(5).Select(Function(c) c.ColumnName))
+        window.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AProfileChosenAfterAnXmlOneSavesItsTextDataFileAndADeletedOneLeavesNoneChosen()
+        Dim xml As ProfileGroup = NewProfile("Receipt"), txt As ProfileGroup = NewProfile("Code")
+        xml.ExportDef.ExportFile = "xml"
+        xml.SaveExportOptions()
+        txt.ExportDef.ExportFile = "txt"
+        txt.SaveExportOptions()
+        Dim window As frmMain2 = OpenMainWindow()
+        Dim choose = Sub(profiles As ComboBox, chosen As ProfileGroup) profiles.SelectedItem = profiles.Items.Cast(Of ProfileGroup).First(Function(p) p.ProfileID = chosen.ProfileID)
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        choose(Named(Of ComboBox)(editor, "cboProfiles"), xml)
+                                        choose(Named(Of ComboBox)(editor, "cboProfiles"), txt)
+                                        ClickOn(Named(Of Button)(editor, "Save"))
+                                    End Sub)
+        Command(window, "Profiles")
+        Assert.Equal("txt", New ProfileGroup(txt.ProfileID).ExportDef.ExportFile)
+        Dim chosenAfter As Object = txt
+        Answer(Of frmProfileEditor)(Sub(editor)
+                                        choose(Named(Of ComboBox)(editor, "cboProfiles"), txt)
+                                        AnswerMessage("Yes")
+                                        ClickOn(Named(Of Button)(editor, "cmdDelete"))
+                                        chosenAfter = Named(Of ComboBox)(editor, "cboProfiles").SelectedItem
+                                        editor.Close()
+                                    End Sub)
+        Command(window, "Profiles")
+        Assert.Null(chosenAfter)
+        Assert.DoesNotContain(txt.ProfileID.ToString, Directory.GetDirectories(New Settings().DoctypeDefinitionsFolder).Select(Function(d) Path.GetFileName(d)))
+        window.Close()
+    End Sub
+
+    <Fact>
     Public Sub AboutAndBarcodeSheetsOpenTheirScreens()
         Dim window As frmMain2 = OpenMainWindow()
         Dim product As String = Nothing
@@ -453,8 +511,11 @@ Partial Public Class MainWindowTests
                             Named(Of ComboBox)(dialog).SelectedItem = "gray"
                             Named(Of Button)(dialog, "OK").PerformClick()
                         End Sub, "Scanner settings")
+        Dim completions As Integer = 0
+        AddHandler Application.OpenForms.OfType(Of frmScanner).Last.ScanComplete, Sub() completions += 1
         Command(window, "Scanner settings")
         Assert.Equal("folder=" & feed & ";mode=gray", profile("ZaldeRix Folder Scanner").Trim)
+        Assert.Equal(1, completions)
         window.Close()
     End Sub
 End Class

@@ -106,17 +106,24 @@ Partial Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' Starts a scan with the Scan button and waits for the scanner to finish; the ISIS scanner
-    ''' asks whether to go on when its feeder is empty, and is told No.
+    ''' Starts a scan with the Scan button and waits for the scanner to finish. The scan ends
+    ''' without a question when the feeder is empty: a scanner's question whether to go on is
+    ''' told No and fails the test.
     ''' </summary>
-    Private Shared Sub ScanWith(ByVal window As frmScan2, ByVal mode As String, Optional ByVal isis As Boolean = True)
-        If isis Then AnswerMessage("No")
+    Private Shared Sub ScanWith(ByVal window As frmScan2, ByVal mode As String)
+        Dim scanning As Boolean = True, asked As Boolean = False
+        Answer(Of Form)(Sub(box)
+                            asked = True
+                            Named(Of Button)(box, "No").PerformClick()
+                        End Sub, Nothing, "MessageBoxForm", fits:=Function(box) scanning AndAlso AllControls(box).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "No"))
         Named(Of RadioButton)(window, mode).Checked = True
         Named(Of Button)(window, "cmdNewDoc").PerformClick()
         Dim giveUp As Date = Now.AddSeconds(60)
         Do
             Application.DoEvents()
         Loop Until window.Enabled Or Now > giveUp
+        scanning = False
+        Assert.False(asked, "the scanner asked whether to go on")
     End Sub
 
     ''' <summary>The pages of each document in the window's tree, as their file names.</summary>
@@ -158,8 +165,8 @@ Partial Public Class MainWindowTests
         Dim batch As BatchData = StoredBatch()
         Dim pages As String()() = Nothing
         InScanWindow(batch, Sub(scan)
-                                ScanWith(scan, "optInsert", isis:=False)
-                                ScanWith(scan, "optAppend", isis:=False)
+                                ScanWith(scan, "optInsert")
+                                ScanWith(scan, "optAppend")
                                 pages = Tree(scan)
                             End Sub, Feed(Written()), "TWAIN")
         Assert.Equal({"00000002.jpg", "00000001.jpg", "00000003.jpg"}, pages.Single)
@@ -206,7 +213,7 @@ Partial Public Class MainWindowTests
                                 Raise(tv, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                                 deleted = deleted.Concat(Tree(scan)).ToArray
                                 numbers.Add(Numbering(scan))
-                                ScanWith(scan, "optNewDoc", isis:=False)
+                                ScanWith(scan, "optNewDoc")
                                 scanned = Tree(scan)
                                 numbers.Add(Numbering(scan))
                             End Sub, Feed(Written()), "TWAIN")
@@ -268,6 +275,67 @@ Partial Public Class MainWindowTests
         Assert.True(File.Exists(batch.Path.TrimEnd("\"c) & "/00000002-tn.jpg"))
     End Sub
 
+    <Fact>
+    Public Sub APageWhoseFileIsMissingShowsNothingToRotate()
+        Dim batch As BatchData = StoredBatch(pages:=2)
+        File.Delete(batch.Path.TrimEnd("\"c) & "/00000002.jpg")
+        Dim complained As Boolean
+        InScanWindow(batch, Sub(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                tv.ExpandAll()
+                                ClickNode(scan, tv.Nodes(0).Nodes(1))
+                                Answer(Of Form)(Sub(box)
+                                                    complained = True
+                                                    Named(Of Button)(box, "OK").PerformClick()
+                                                End Sub, Nothing, "MessageBoxForm", fits:=Function(box) AllControls(box).OfType(Of Button).Any(Function(b) b.Text = "OK"))
+                                ClickButton(scan, "btnRotate")
+                                Settle()
+                            End Sub)
+        Assert.False(complained)
+        Assert.Equal(New Size(60, 40), PageSize(batch, "00000001.jpg"))
+    End Sub
+
+    <Fact>
+    Public Sub AutoIndexFromAPageOfTheLastDocumentEndsThere()
+        Dim batch As BatchData = StoredBatch(pages:=3)
+        Dim page As TreeNode = Nothing, selected As TreeNode = Nothing
+        InScanWindow(batch, Sub(scan)
+                                Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
+                                tv.ExpandAll()
+                                page = tv.Nodes(0).Nodes(2)
+                                ClickNode(scan, page)
+                                AnswerMessage("Yes")
+                                PressKeys("F12")
+                                selected = tv.SelectedNode
+                            End Sub)
+        Assert.Same(page, selected)
+    End Sub
+
+    <Fact>
+    Public Sub SeparatorSettingsAreSavedOnlyWhenTheirBoxesHoldNumbers()
+        Dim batch As BatchData = StoredBatch()
+        Dim before As String = Nothing, kept As String = Nothing, saved As String = Nothing
+        InScanWindow(batch, Sub(scan)
+                                Dim options As ExportLib.DocProcessOptions = Named(Of BatchView2)(scan).Profile.DocProcOptions
+                                Dim shown = Function() options.SeparatorType.ToString & " " & options.FixedPages
+                                before = shown()
+                                Answer(Of frmSeparatorSettings)(Sub(dialog)
+                                                                    ClickOn(Named(Of CheckBox)(dialog, "chkSeparate"))
+                                                                    Named(Of ComboBox)(dialog, "cboSeparatorTypes").SelectedItem = "Fixed Number of Pages"
+                                                                    TypeInto(Named(Of TextBox)(dialog, "txtPagesPerDocument"), "three")
+                                                                    AnswerMessage("OK")
+                                                                    ClickOn(Named(Of Button)(dialog, "cmdSave"))
+                                                                    kept = shown()
+                                                                    Named(Of TextBox)(dialog, "txtPagesPerDocument").Text = "3"
+                                                                    Named(Of Button)(dialog, "cmdSave").PerformClick()
+                                                                End Sub)
+                                ClickButton(scan, "btnSeparatorSettings")
+                                saved = shown()
+                            End Sub)
+        Assert.Equal(before, kept)
+        Assert.Equal("Fixed 3", saved)
+    End Sub
+
     ''' <summary>Answers the separator settings dialog with the type, blank-page threshold and pages per document given.</summary>
     Private Shared Sub SetSeparator(ByVal scan As frmScan2, ByVal type As String, ByVal threshold As String, ByVal pages As String, ByVal dropSeparators As Boolean)
         Answer(Of frmSeparatorSettings)(Sub(dialog)
@@ -287,12 +355,12 @@ Partial Public Class MainWindowTests
         Dim atBlanks, atCounts As String()()
         InScanWindow(batch, Sub(scan)
                                 SetSeparator(scan, "Blank Page", "10000", "0", True)
-                                ScanWith(scan, "optAppend", isis:=False)
+                                ScanWith(scan, "optAppend")
                                 atBlanks = Tree(scan)
                                 Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(Written(), Blank(), Written(), Blank()))
                                 SetSeparator(scan, "Fixed Number of Pages", "10000", "1", False)
                                 Click(scan, "btnIgnoreBlankBacks")
-                                ScanWith(scan, "optNewDoc", isis:=False)
+                                ScanWith(scan, "optNewDoc")
                                 atCounts = Tree(scan)
                             End Sub, Feed(Written(), Blank(), Written()), "TWAIN")
         Assert.Equal({({"00000001.jpg", "00000002.jpg"}), ({"00000003.jpg"})}, atBlanks)
@@ -305,7 +373,7 @@ Partial Public Class MainWindowTests
         Dim pages As String()() = Nothing
         Dim values As String() = Nothing
         InScanWindow(batch, Sub(scan)
-                                ScanWith(scan, "optAppend", isis:=False)
+                                ScanWith(scan, "optAppend")
                                 AnswerMessage("OK")
                                 Click(scan, "btnBarcode")
                                 Dim shown As PictureBox = Named(Of ImagePanel)(scan).picturebox1
@@ -320,7 +388,7 @@ Partial Public Class MainWindowTests
                                 Raise(shown, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(220 * scale), CInt(120 * scale), 0))
                                 Click(scan, "btnBarcode")
                                 Environment.SetEnvironmentVariable("SCANPRO_SCANNER_FOLDER", Feed(WithBarcode("INV-2"), Written(), WithBarcode("INV-3")))
-                                ScanWith(scan, "optAppend", isis:=False)
+                                ScanWith(scan, "optAppend")
                                 pages = Tree(scan)
                                 values = Named(Of TreeView)(scan, "tvDocuments").Nodes.Cast(Of TreeNode).Select(Function(d) CType(d.Tag, DataRow)("F1").ToString).ToArray
                             End Sub, Feed(WithBarcode("INV-1")), "TWAIN")
@@ -346,8 +414,8 @@ Partial Public Class MainWindowTests
         DocServerTests.AnswerLogin("scan2026", everyOne:=True)
         AnswerChooser(Of frmSelectDoctype)("1")
         Answer(Of frmScan2)(Sub(scan)
-                                ScanWith(scan, "optNewDoc", isis:=False)
-                                ScanWith(scan, "optNewDoc", isis:=False)
+                                ScanWith(scan, "optNewDoc")
+                                ScanWith(scan, "optNewDoc")
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
                                 ClickNode(scan, tv.Nodes(0))
                                 ' A key not in the server's table leaves the data field empty (the
@@ -410,9 +478,14 @@ Partial Public Class MainWindowTests
                                 tv.SelectedNode = tv.Nodes(1).Nodes(0)
                                 AnswerFileDialog(savedAs, "Save")
                                 Click(scan, "btnSaveImageAs")
+                                ' Saved as its own file: the dialog's question whether to replace it and the report of the failed copy are answered OK, and the page stays.
+                                Answer(Of Form)(Sub(box) Named(Of Button)(box, "OK").PerformClick(), Nothing, "MessageBoxForm", everyOne:=True, fits:=Function(box) AllControls(box).OfType(Of Button).Any(Function(b) b.Text = "OK"))
+                                AnswerFileDialog(batch.Path.TrimEnd("\"c) & "/00000002.jpg", "Save")
+                                Click(scan, "btnSaveImageAs")
                             End Sub)
         Assert.Equal({({"00000001.jpg"}), ({"00000002.jpg"})}, pages)
         Assert.Equal(File.ReadAllBytes(imported), File.ReadAllBytes(savedAs))
+        Assert.Equal(File.ReadAllBytes(imported), File.ReadAllBytes(batch.Path.TrimEnd("\"c) & "/00000002.jpg"))
     End Sub
 
     <Fact>
@@ -421,7 +494,7 @@ Partial Public Class MainWindowTests
         Dim pages As String()() = Nothing
         InScanWindow(batch, Sub(scan)
                                 AnswerMessage("OK")
-                                ScanWith(scan, "optAppend", isis:=False)
+                                ScanWith(scan, "optAppend")
                                 pages = Tree(scan)
                             End Sub, Feed(Enumerable.Range(1, 20).Select(Function(i) Blank()).ToArray), "TWAIN")
         Assert.Equal(20, pages.Single.Length)
