@@ -129,6 +129,8 @@ Partial Class frmSeparatorSettings
         '
         'cboSeparatorTypes
         '
+        ' A list only: Mono's editable combo drops its choice as a key reaches it, and Save then finds no type.
+        Me.cboSeparatorTypes.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboSeparatorTypes.FormattingEnabled = True
         Me.cboSeparatorTypes.Items.AddRange(New Object() {"Barcode", "Blank Page", "Fixed Number of Pages"})
         Me.cboSeparatorTypes.Location = New System.Drawing.Point(21, 32)

@@ -321,7 +321,10 @@ Partial Public Class MainWindowTests
                                 before = shown()
                                 Answer(Of frmSeparatorSettings)(Sub(dialog)
                                                                     ClickOn(Named(Of CheckBox)(dialog, "chkSeparate"))
-                                                                    Named(Of ComboBox)(dialog, "cboSeparatorTypes").SelectedItem = "Fixed Number of Pages"
+                                                                    ' The type is chosen in the list with the keyboard: Barcode, Blank Page, Fixed Number of Pages.
+                                                                    Dim types As ComboBox = Named(Of ComboBox)(dialog, "cboSeparatorTypes")
+                                                                    ClickOn(types, New Point(types.Width - 8, types.Height \ 2))
+                                                                    PressKeys("Down Down Return")
                                                                     TypeInto(Named(Of TextBox)(dialog, "txtPagesPerDocument"), "three")
                                                                     AnswerMessage("OK")
                                                                     ClickOn(Named(Of Button)(dialog, "cmdSave"))
