@@ -118,7 +118,8 @@ Public Class RecognitionZonePIxBarcode
             Dim br As ZaldeRix.PixScan.BarcodeList = result(bcDetector).Item("BarcodeList")
             If br.Count > 0 Then
                 For Each b As ZaldeRix.Barcode In br
-                    If BarcodeType <> ZaldeRix.PixBarcodeType.Delphion Then BarcodeType = b.Type
+                    ' A zone of unknown type takes the type found; one set to any type (Auto) keeps it.
+                    If BarcodeType <> ZaldeRix.PixBarcodeType.Delphion AndAlso BarcodeType <> ZaldeRix.PixBarcodeType.AUTO Then BarcodeType = b.Type
 
                     zRecognizedValue = b.Text
                     If zRecognizedValue <> "" Then

@@ -43,10 +43,10 @@ Partial Public Class MainWindowTests
         Return page
     End Function
 
-    ''' <summary>A page with a Code 128 barcode of the text in its top left quarter, at (40, 40).</summary>
-    Private Shared Function WithBarcode(ByVal text As String) As Bitmap
+    ''' <summary>A page with a barcode (Code 128 unless told) of the text in its top left quarter, at (40, 40).</summary>
+    Private Shared Function WithBarcode(ByVal text As String, Optional ByVal format As ZXing.BarcodeFormat = ZXing.BarcodeFormat.CODE_128) As Bitmap
         Dim page As Bitmap = Blank()
-        Dim writer As New ZXing.BarcodeWriter With {.Format = ZXing.BarcodeFormat.CODE_128, .Options = New ZXing.Common.EncodingOptions With {.Height = 60, .Width = 160, .PureBarcode = True}}
+        Dim writer As New ZXing.BarcodeWriter With {.Format = format, .Options = New ZXing.Common.EncodingOptions With {.Height = 60, .Width = 160, .PureBarcode = True}}
         Graphics.FromImage(page).DrawImage(writer.Write(text), 40, 40)
         Return page
     End Function
@@ -406,6 +406,15 @@ Partial Public Class MainWindowTests
         saved.ReadXml(batch.Path.TrimEnd("\"c) & "/batchdata.xml")
         Assert.Equal({"INV-1", "INV-2", "INV-3", "INV-4", "INV-5", "INV-6"}, saved.Tables("Document").Rows.Cast(Of DataRow).Select(Function(r) r("F1").ToString))
         Assert.Equal("F1", CType(New ProfileGroup(Guid.Parse(batch.ProfileID)).RecognitionDefinition, Recognition.IRecognitionDefZonal).RecognitionZones(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub AZoneSetToAnyTypeReadsEachPagesBarcodeWhateverItsType()
+        Dim zone As New PixBarcodeRef.RecognitionZonePixBarcode2 With {.Top = 0, .Left = 0, .Bottom = 0.5D, .Right = 1, .BarcodeType = ZaldeRix.PixBarcodeType.AUTO}
+        Dim first As Bitmap = WithBarcode("INV-7"), second As Bitmap = WithBarcode("INV-8", ZXing.BarcodeFormat.CODE_39)
+        Assert.True(zone.Evaluate(first))
+        Assert.True(zone.Evaluate(second))
+        Assert.Equal("INV-8", zone.RecognizedValue)
     End Sub
 
     <Fact>
