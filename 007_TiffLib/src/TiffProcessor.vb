@@ -147,11 +147,12 @@ Public Class TiffProcessor
             Dim targetindex As Integer
 
             ' The target's bits past the stamp's width in its last byte are kept.
+            Dim lastByte As Integer = (Stamp.Width - 1) \ 8
             Dim keepMask As Byte = CByte(&HFF >> (((Stamp.Width - 1) Mod 8) + 1))
             For yrow = 0 To Stamp.Height - 1
                 ' Runs over the bytes that hold the stamp row, eight pixels per byte, and not over
                 ' the stride's padding bytes.
-                For xcol = 0 To (Stamp.Width - 1) \ 8
+                For xcol = 0 To lastByte
 
                     stampindex = (yrow * bmdStamp.Stride) + xcol
                     targetindex = (yrow * bmdtarget.Stride) + xcol
@@ -171,7 +172,7 @@ Public Class TiffProcessor
                         byteStamp = byteStamp Xor byteTarget
                     End If
 
-                    If xcol = (Stamp.Width - 1) \ 8 Then byteStamp = (byteStamp And Not keepMask) Or (Marshal.ReadByte(bmdtarget.Scan0, targetindex) And keepMask)
+                    If xcol = lastByte Then byteStamp = (byteStamp And Not keepMask) Or (Marshal.ReadByte(bmdtarget.Scan0, targetindex) And keepMask)
                     Marshal.WriteByte(bmdtarget.Scan0, targetindex, byteStamp)
 
                 Next

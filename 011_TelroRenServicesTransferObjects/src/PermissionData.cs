@@ -384,8 +384,6 @@ namespace TelroRen.Services.TransferObjects
     [Serializable]
     internal class SetPermission : AccessDescriptor
     {
-        public static readonly SetPermission Instance = new SetPermission();
-        
         internal override void FromXml(System.Xml.XmlReader xmlReader, bool full)
         {
         }

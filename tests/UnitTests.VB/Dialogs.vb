@@ -44,9 +44,15 @@ Public Module Dialogs
         End SyncLock
     End Sub
 
-    ''' <summary>Answers the next message box that has a button of that text with it.</summary>
-    Public Sub AnswerMessage(ByVal button As String)
-        Answer(Of Form)(Sub(box) Named(Of Button)(box, button).PerformClick(), Nothing, "MessageBoxForm", fits:=Function(box) AllControls(box).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = button))
+    ''' <summary>
+    ''' Answers the next message box that has a button of that text with it (every one, with
+    ''' everyOne; only while whileTrue holds, when given), running answered first.
+    ''' </summary>
+    Public Sub AnswerMessage(ByVal button As String, Optional ByVal answered As Action = Nothing, Optional ByVal everyOne As Boolean = False, Optional ByVal whileTrue As Func(Of Boolean) = Nothing)
+        Answer(Of Form)(Sub(box)
+                            If answered IsNot Nothing Then answered()
+                            Named(Of Button)(box, button).PerformClick()
+                        End Sub, Nothing, "MessageBoxForm", everyOne, fits:=Function(box) (whileTrue Is Nothing OrElse whileTrue()) AndAlso AllControls(box).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = button))
     End Sub
 
     ''' <summary>A control of a window by its name or its text; with no name, the first of its type.</summary>
@@ -55,7 +61,7 @@ Public Module Dialogs
         Return window.Controls.Find(name, True).OfType(Of C).Concat(AllControls(window).OfType(Of C).Where(Function(b) b.Text.Replace("&", "") = name)).First
     End Function
 
-    Friend Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+    Private Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 End Module

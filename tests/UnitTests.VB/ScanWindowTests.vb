@@ -112,10 +112,7 @@ Partial Public Class MainWindowTests
     ''' </summary>
     Private Shared Sub ScanWith(ByVal window As frmScan2, ByVal mode As String)
         Dim scanning As Boolean = True, asked As Boolean = False
-        Answer(Of Form)(Sub(box)
-                            asked = True
-                            Named(Of Button)(box, "No").PerformClick()
-                        End Sub, Nothing, "MessageBoxForm", fits:=Function(box) scanning AndAlso AllControls(box).OfType(Of Button).Any(Function(b) b.Text.Replace("&", "") = "No"))
+        AnswerMessage("No", Sub() asked = True, whileTrue:=Function() scanning)
         Named(Of RadioButton)(window, mode).Checked = True
         Named(Of Button)(window, "cmdNewDoc").PerformClick()
         Dim giveUp As Date = Now.AddSeconds(60)
@@ -284,10 +281,7 @@ Partial Public Class MainWindowTests
                                 Dim tv As TreeView = Named(Of TreeView)(scan, "tvDocuments")
                                 tv.ExpandAll()
                                 ClickNode(scan, tv.Nodes(0).Nodes(1))
-                                Answer(Of Form)(Sub(box)
-                                                    complained = True
-                                                    Named(Of Button)(box, "OK").PerformClick()
-                                                End Sub, Nothing, "MessageBoxForm", fits:=Function(box) AllControls(box).OfType(Of Button).Any(Function(b) b.Text = "OK"))
+                                AnswerMessage("OK", Sub() complained = True)
                                 ClickButton(scan, "btnRotate")
                                 Settle()
                             End Sub)
@@ -491,7 +485,7 @@ Partial Public Class MainWindowTests
                                 AnswerFileDialog(savedAs, "Save")
                                 Click(scan, "btnSaveImageAs")
                                 ' Saved as its own file: the dialog's question whether to replace it and the report of the failed copy are answered OK, and the page stays.
-                                Answer(Of Form)(Sub(box) Named(Of Button)(box, "OK").PerformClick(), Nothing, "MessageBoxForm", everyOne:=True, fits:=Function(box) AllControls(box).OfType(Of Button).Any(Function(b) b.Text = "OK"))
+                                AnswerMessage("OK", everyOne:=True)
                                 AnswerFileDialog(batch.Path.TrimEnd("\"c) & "/00000002.jpg", "Save")
                                 Click(scan, "btnSaveImageAs")
                             End Sub)
