@@ -57,7 +57,7 @@ namespace ZaldeRix.PixSimpleScan
         /// <summary>
         /// Same deserialization hook as above; keep the signature unchanged.
         /// </summary>
-        protected PixSSNoSubscribersException(SerializationInfo info, System.Runtime.Serialization.StreamingContext context)
+        protected PixSSNoSubscribersException(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
         }
