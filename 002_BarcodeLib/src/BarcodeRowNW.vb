@@ -16,52 +16,52 @@ Public Class BarcodeRowNW
             CalculateModes(1)
             Dim results As String = ""
 
-            Dim maxWhiteWidth As Integer = 0
-            Dim maxWhiteStrength As Integer = 0
-            Dim minBlackWidth As Integer = 0
-            Dim minBlackStrength As Integer = 0
+            Dim narrowWhite As Integer = 0
+            Dim wideWhite As Integer = 0
+            Dim narrowBlack As Integer = 0
+            Dim wideBlack As Integer = 0
             modesWhite.SortByValue()
             modesBlack.SortByValue()
 
 
-            ' SortByValue is descending, so maxWhiteStrength gets the widest white mode seen more
+            ' SortByValue is descending, so wideWhite gets the widest white mode seen more
             ' than once (a lone white run is the quiet zone ahead of the code) and the loop below
-            ' puts the narrowest nonzero one into maxWhiteWidth.
+            ' puts the narrowest nonzero one into narrowWhite.
             For Each m As Mode In modesWhite
                 If m.Strength > 1 Then
-                    maxWhiteStrength = m.Number
+                    wideWhite = m.Number
                     Exit For
                 End If
             Next
             If modesWhite.Count > 1 Then
                 For j As Integer = modesWhite.Count - 1 To 0 Step -1
                     If modesWhite(j).number > 0 Then
-                        maxWhiteWidth = CInt(modesWhite(j).number)
+                        narrowWhite = CInt(modesWhite(j).number)
                         Exit For
                     End If
                 Next
             End If
 
-            ' Black works the same way: minBlackStrength gets the widest mode and
-            ' minBlackWidth the narrowest nonzero one.
-            minBlackStrength = CInt(modesBlack(0).number)
+            ' Black works the same way: wideBlack gets the widest mode and
+            ' narrowBlack the narrowest nonzero one.
+            wideBlack = CInt(modesBlack(0).number)
 
             If modesBlack.Count > 1 Then
                 For j As Integer = modesBlack.Count - 1 To 0 Step -1
                     If modesBlack(j).number > 0 Then
-                        minBlackWidth = CInt(modesBlack(j).number)
+                        narrowBlack = CInt(modesBlack(j).number)
                         Exit For
                     End If
                 Next
             End If
 
-            If (maxWhiteWidth > 0 And maxWhiteStrength > 0 And minBlackWidth > 0) And minBlackStrength Then
+            If (narrowWhite > 0 And wideWhite > 0 And narrowBlack > 0) And wideBlack Then
                 For i = 0 To iBarcodeRead.GetUpperBound(1)
                     If iBarcodeRead(0, i) = 0 Then
                         ' A run qualifies above narrow*(0.0051*narrow+0.1) and below three
                         ' times the widest. For example, narrow 30 and widest 70 give 7.59 to
                         ' 210.
-                        If (maxWhiteWidth * (0.0051 * maxWhiteWidth + 0.1)) < iBarcodeRead(1, i) And iBarcodeRead(1, i) < (maxWhiteStrength * 3) Then
+                        If (narrowWhite * (0.0051 * narrowWhite + 0.1)) < iBarcodeRead(1, i) And iBarcodeRead(1, i) < (wideWhite * 3) Then
                             If counter = 0 Then X1 = i
                             counter = counter + 1
                         Else
@@ -72,7 +72,7 @@ Public Class BarcodeRowNW
                             counter = 0
                         End If
                     Else
-                        If minBlackWidth * (0.0051 * minBlackWidth + 0.1) < iBarcodeRead(1, i) And iBarcodeRead(1, i) < (minBlackStrength * 3) Then
+                        If narrowBlack * (0.0051 * narrowBlack + 0.1) < iBarcodeRead(1, i) And iBarcodeRead(1, i) < (wideBlack * 3) Then
                             If counter = 0 Then X1 = i
                             counter = counter + 1
                         Else
@@ -89,8 +89,8 @@ Public Class BarcodeRowNW
                 If counter > 10 And X2 = 0 Then X2 = i - 1
                 ' The limit is the midpoint between narrowest and widest, so 30 and 70 give 50
                 ' and only wider runs count as wide.
-                whiteLimit = CInt((maxWhiteWidth + maxWhiteStrength) / 2)
-                blackLimit = CInt((minBlackWidth + minBlackStrength) / 2)
+                whiteLimit = CInt((narrowWhite + wideWhite) / 2)
+                blackLimit = CInt((narrowBlack + wideBlack) / 2)
                 ' X2 is only ever set to 10 or more, so zero means no band was found.
                 If X2 Then
                     For i = X1 To X2
