@@ -1,6 +1,4 @@
-using Microsoft.VisualBasic;
 using System.Drawing;
-using System.Drawing.Imaging;
 namespace Recognition
 {
 	/// <summary>
@@ -18,7 +16,6 @@ namespace Recognition
 		
 		public bool evaluate(ref Bitmap bmap)
 		{
-			bool flag = true;
 			bool result = false;
 			if (this.oBlankPageEvaluator.BlankPageThreshold != 0)
 			{
@@ -28,7 +25,7 @@ namespace Recognition
 				{
 					result = true;
 				}
-				this.isBack ^= flag;
+				this.isBack = !this.isBack;
 			}
 			return result;
 		}

@@ -1,6 +1,4 @@
-using Microsoft.VisualBasic;
 using System;
-using System.Collections;
 using System.Drawing;
 namespace Recognition
 {
@@ -17,13 +15,13 @@ namespace Recognition
 		
 		public override void AddZone(string BarcodeType, decimal Top, decimal Left, decimal Bottom, decimal Right)
 		{
-			RecognitionZoneBarcode value = new RecognitionZoneBarcode();
-			value.Top = Top;
-			value.Left = Left;
-			value.Bottom = Bottom;
-			value.Right = Right;
-			value.BarcodeType = BarcodeType;
-			this.Zones.Add(value, null, null, null);
+			RecognitionZoneBarcode zone = new RecognitionZoneBarcode();
+			zone.Top = Top;
+			zone.Left = Left;
+			zone.Bottom = Bottom;
+			zone.Right = Right;
+			zone.BarcodeType = BarcodeType;
+			this.Zones.Add(zone);
 		}
 		
 		/// <summary>
@@ -32,52 +30,29 @@ namespace Recognition
 		/// </summary>
 		public override bool Evaluate(ref Bitmap bmap)
 		{
-			bool flag = false;
+			bool isBreak = false;
 			if (this.FixedPagesEvaluator != null)
 			{
 				// The page counter advances on every call, even when a zone later decides the
 				// result.
-				flag = this.FixedPagesEvaluator.Evaluate(ref bmap);
+				isBreak = this.FixedPagesEvaluator.Evaluate(ref bmap);
 			}
-			IEnumerator enumerator = default(IEnumerator);
-			try
+			foreach (RecognitionZoneBarcode zone in this.Zones)
 			{
-				enumerator = this.Zones.GetEnumerator();
-
-				while (enumerator.MoveNext())
+				isBreak |= zone.Evaluate(ref bmap);
+				if (zone.Rejected)
 				{
-					RecognitionZoneBarcode recognitionZoneBarcode = (RecognitionZoneBarcode)enumerator.Current;
-					flag |= recognitionZoneBarcode.Evaluate(ref bmap);
-					if (recognitionZoneBarcode.Rejected)
-					{
-						flag = false;
-					}
+					isBreak = false;
 				}
 			}
-			finally
-			{
-				if (enumerator is IDisposable)
-				{
-					(enumerator as IDisposable).Dispose();
-				}
-			}
-			return flag;
+			return isBreak;
 		}
 		
 		public int PagesPerDocument
 		{
 			get
 			{
-				int pagesPerDocument;
-				if (this.FixedPagesEvaluator != null)
-				{
-					pagesPerDocument = this.FixedPagesEvaluator.PagesPerDocument;
-				}
-				else
-				{
-					pagesPerDocument = 0;
-				}
-				return pagesPerDocument;
+				return this.FixedPagesEvaluator != null ? this.FixedPagesEvaluator.PagesPerDocument : 0;
 			}
 			set
 			{

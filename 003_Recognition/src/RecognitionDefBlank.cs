@@ -18,7 +18,6 @@ namespace Recognition
 		
 		public bool Evaluate(ref Bitmap bMap)
 		{
-			bool result = default(bool);
 			MemoryStream memoryStream = new MemoryStream();
 			// Bilevel images are sized as Group 4 TIFF, others as JPEG, so one threshold gives
 			// different byte limits per pixel format.
@@ -32,15 +31,7 @@ namespace Recognition
 			}
 			// With a threshold of zero no page can be blank, since a stream length is never
 			// negative.
-			if (memoryStream.Length < (long)this.iBlankPageThreshold)
-			{
-				result = true;
-			}
-			else
-			{
-				memoryStream = null;
-			}
-			return result;
+			return memoryStream.Length < this.iBlankPageThreshold;
 		}
 
 		public int BlankPageThreshold
@@ -61,12 +52,8 @@ namespace Recognition
 			{
 				if (this.encCCITGroup4 == null)
 				{
-					EncoderParameters encoderParameters = new EncoderParameters(1);
-					// Compression value 4 is the Group 4 fax entry of the GDI+ EncoderValue
-					// enumeration.
-					EncoderParameter value = new EncoderParameter(Encoder.Compression, 4L);
-					encoderParameters.Param[0] = value;
-					this.encCCITGroup4 = encoderParameters;
+					this.encCCITGroup4 = new EncoderParameters(1);
+					this.encCCITGroup4.Param[0] = new EncoderParameter(Encoder.Compression, (long)EncoderValue.CompressionCCITT4);
 				}
 				return this.encCCITGroup4;
 			}
@@ -80,8 +67,7 @@ namespace Recognition
 				{
 					// Only the extension of this path is used, to find the TIFF codec; no file is
 					// touched.
-					ImageCodecInfo codecInfo = this.GetCodecInfo("C:\\temp\\temp.tif");
-					this.encTiffEncoder = codecInfo;
+					this.encTiffEncoder = this.GetCodecInfo("C:\\temp\\temp.tif");
 				}
 				return this.encTiffEncoder;
 			}
@@ -89,25 +75,18 @@ namespace Recognition
 		
 		private ImageCodecInfo GetCodecInfo(string filename)
 		{
-			string text = Path.GetExtension(filename);
 			// Matches against the codec's extension list, for example "*.TIF" within
 			// "*.TIF;*.TIFF".
-			text = "*" + text.ToUpper();
-			ImageCodecInfo[] imageEncoders = ImageCodecInfo.GetImageEncoders();
-			checked
+			string extension = "*" + Path.GetExtension(filename).ToUpper();
+			foreach (ImageCodecInfo codec in ImageCodecInfo.GetImageEncoders())
 			{
-				for (int i = 0; i < imageEncoders.Length; i++)
+				if (codec.FilenameExtension.IndexOf(extension) >= 0)
 				{
-					ImageCodecInfo imageCodecInfo = imageEncoders[i];
-					if (imageCodecInfo.FilenameExtension.IndexOf(text) >= 0)
-					{
-						ImageCodecInfo result = imageCodecInfo;
-						return result;
-					}
+					return codec;
 				}
-				// Null when no installed encoder lists the extension.
-				return null;
 			}
+			// Null when no installed encoder lists the extension.
+			return null;
 		}
 		
 		private EncoderParameters MultiPageParams;

@@ -19,20 +19,15 @@ namespace Recognition
 			checked
 			{
 				this.counter += 1L;
-				bool result;
-				// With 3 pages per document, calls 4, 7, 10 return true, since the counter resets
-				// to 1 on the breaking page.
-				if (this.counter > (long)this.iPagesPerDocument)
-				{
-					this.counter = 1L;
-					result = true;
-				}
-				else
-				{
-					result = false;
-				}
-				return result;
 			}
+			// With 3 pages per document, calls 4, 7, 10 return true, since the counter resets
+			// to 1 on the breaking page.
+			if (this.counter > this.iPagesPerDocument)
+			{
+				this.counter = 1L;
+				return true;
+			}
+			return false;
 		}
 		
 		public int PagesPerDocument

@@ -1,6 +1,4 @@
 using BarcodeLib;
-using Microsoft.VisualBasic;
-using Microsoft.VisualBasic.CompilerServices;
 using System;
 using System.Drawing;
 namespace Recognition
@@ -38,7 +36,6 @@ namespace Recognition
 			{
 				this.initReader();
 			}
-			bool result;
 			// Autodetection's nested calls have already applied Unique to their reading.
 			bool detecting = this.BCReader == null;
 			if (detecting)
@@ -88,24 +85,21 @@ namespace Recognition
 				Point start = default(Point);
 				// Zone edges are fractions of the page size; on a 1000 pixel high page, Top 0.25
 				// gives row 250 and Bottom 0.5 gives stop row 499.
-				start.Y = Convert.ToInt32(decimal.Multiply(new decimal(this.BCReader.BitMapImage.Height), this.zTop));
-				start.X = Convert.ToInt32(decimal.Multiply(new decimal(this.BCReader.BitMapImage.Width), this.zLeft));
+				start.Y = Convert.ToInt32(bmap.Height * this.zTop);
+				start.X = Convert.ToInt32(bmap.Width * this.zLeft);
 				Point stop = default(Point);
-				checked
-				{
-					stop.X = Convert.ToInt32(decimal.Subtract(decimal.Multiply(new decimal(this.BCReader.BitMapImage.Width), this.zRight), decimal.One));
-					stop.Y = Convert.ToInt32(decimal.Subtract(decimal.Multiply(new decimal(this.BCReader.BitMapImage.Height), this.zBottom), decimal.One));
-					this.BCReader.MaximumLength = this.iMaxLength;
-					this.BCReader.MinimumLength = this.iMinLength;
-					this.BCReader.MaskExpression = this.sMaskExpression;
-					this.zRecognizedValue = this.BCReader.SearchZone(start, stop, 5, 0).ToString();
-				}
+				stop.X = Convert.ToInt32(bmap.Width * this.zRight - 1);
+				stop.Y = Convert.ToInt32(bmap.Height * this.zBottom - 1);
+				this.BCReader.MaximumLength = this.iMaxLength;
+				this.BCReader.MinimumLength = this.iMinLength;
+				this.BCReader.MaskExpression = this.sMaskExpression;
+				this.zRecognizedValue = this.BCReader.SearchZone(start, stop, 5, 0);
 			}
 			// With Unique set, a value equal to the previous non-empty read is blanked and marked
 			// rejected, so a barcode spanning two pages breaks only once.
-			if (!detecting && this.Unique && Operators.CompareString(this.zRecognizedValue, "", false) != 0)
+			if (!detecting && this.Unique && !string.IsNullOrEmpty(this.zRecognizedValue))
 			{
-				if (Operators.CompareString(this.zRecognizedValue, this.LastValue, false) == 0)
+				if (this.zRecognizedValue == this.LastValue)
 				{
 					this.zRecognizedValue = "";
 					this.Rejected = true;
@@ -115,15 +109,7 @@ namespace Recognition
 					this.LastValue = this.zRecognizedValue;
 				}
 			}
-			if (Operators.CompareString(this.zRecognizedValue, "", false) != 0)
-			{
-				result = true;
-			}
-			else
-			{
-				result = false;
-			}
-			return result;
+			return !string.IsNullOrEmpty(this.zRecognizedValue);
 		}
 		
 		public string BarcodeType
@@ -144,22 +130,20 @@ namespace Recognition
 		
 		private void initReader()
 		{
-			string value = this.zBarcodeType;
-			if (Operators.CompareString(value, "3of9", false) == 0)
+			switch (this.zBarcodeType)
 			{
-				this.BCReader = new BarcodeReader3of9();
-			}
-			else if (Operators.CompareString(value, "2of5", false) == 0)
-			{
-				this.BCReader = new BarcodeReader2of5();
-			}
-			else if (Operators.CompareString(value, "Code128", false) == 0)
-			{
-				this.BCReader = new BarcodeReaderCode128();
-			}
-			else
-			{
-				this.BCReader = null;
+				case "3of9":
+					this.BCReader = new BarcodeReader3of9();
+					break;
+				case "2of5":
+					this.BCReader = new BarcodeReader2of5();
+					break;
+				case "Code128":
+					this.BCReader = new BarcodeReaderCode128();
+					break;
+				default:
+					this.BCReader = null;
+					break;
 			}
 		}
 
