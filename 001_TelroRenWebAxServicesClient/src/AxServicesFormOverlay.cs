@@ -53,7 +53,7 @@ namespace TelroRen.Web.AxServicesClient
 			AxFormOverlayItem item = null;
 
 			foreach (AxFormOverlayItem i in this.overlayItemArray.Items) 
-				if ((int) i.Type == (int) AxFormOverlayItem.FormTypes.Image) 
+				if (i.Type == AxFormOverlayItem.FormTypes.Image) 
 				{
 					item = i;
 					break;
@@ -109,7 +109,7 @@ namespace TelroRen.Web.AxServicesClient
 			AxFormOverlayItem item = null;
 
 			foreach (AxFormOverlayItem i in this.overlayItemArray.Items) 
-				if ((int) i.Type == (int) AxFormOverlayItem.FormTypes.Text) 
+				if (i.Type == AxFormOverlayItem.FormTypes.Text) 
 				{
 					item = i;
 					break;
