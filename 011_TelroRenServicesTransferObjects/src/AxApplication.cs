@@ -1,44 +1,101 @@
+using System;
+using System.Collections;
+using System.Xml.Serialization;
+using System.Xml;
+using System.Xml.Schema;
+using TelroRen.Services.TransferObjects;
+
 namespace TelroRen.Services.TransferObjects
 {
-	partial class AxApplication
-	{
-		/// <summary>
-		/// This enum describes all the flag bits associated with an application. These flags control
-		/// workflow settings such as whether to use locking, auditing, and history for a document class
-		/// </summary>
-		public enum AppFlags : int
-		{
-			/// <summary>
-			/// Each flag is a single bit, so values combine with bitwise OR and are tested with AND
-			/// against FlagsEx.
-			/// </summary>
-			DUP_INDEX		= 0x00000001,	// Duplicate index data.   						(1)
-			DLS 			= 0x00000002,	// Activated DLS									(2) NOT USED ANYMORE
-			AUTOINDEX		= 0x00000004,	// Auto index function activated					(4) NOT USED ANYMORE
-			REFFILES 		= 0x00000008,	// Reference IX data to image file in cache		(8)
-			/// <summary>
-			/// UNIQUEKEY and DUP_INDEX are separate bits, and nothing in these types prevents both
-			/// from being set.
-			/// </summary>
-			UNIQUEKEY		= 0x00000010,	// Unique index data								(16)
-			CLUSTINDEX		= 0x00000020,	// 													(32)
-			DOCRESERVED		= 0x00000040,	// COLD same as reserved documents					(64) NOT USED ANYMORE
-			PROMPTCHKOUT	= 0x00000080,	// Prompt User to store Comment by check out		(128)
-			CHKOUTCOMMENT	= 0x00000100,	// Prompt User to enter comment at check out		(256)
-			CHKINCOMMENT	= 0x00000200,	// Prompt User to enter comment at check in			(512)
-			HIPAACOMMENT	= 0x00000400,	// COLD displays the Hipaa Comments at logon		(1024)
-			DOCUMENTSIGNING = 0x00000800,	// COLD when applied to a COLD application can hold signature and signatorie sigings metadata			(2048)
-			RETENTION		= 0x00001000,	// Enterprise Mode: The document is part of a records management process, disables deletion for the document	(4096)
-			RMTRANSFER		= 0x00002000,	// Enterprise Mode: Flag that signifies this document can be transferred to another content management system	(8192)
-			CENTERA			= 0x00004000,	// Enterprise Mode: Flag that signifies documents will be transfered to Centera	(16384)
-			IRM_OPTIONAL	= 0x00008000,	// Flag that signifies documents may be protected with Rights Management encryption	(32768)
-			SOFT_RETENTION	= 0x00010000,	// Flag that signifies documents will have a "Flag" set that but will allow users to still delete them, enforcement of deletion policies will be up to the storage system	(65536)
-			EDB				= 0x00020000,	// Flag that signifies app will contain encrypted data fields	(131072)
-			/// <summary>
-			/// Bits from here up lie above 0x7fff, so the legacy Flags property always drops them;
-			/// read FlagsEx instead.
-			/// </summary>
-			IRM_REQUIRED	= 0x00040000,	// Flag that signifies documents will be protected with Rights Management encryption	(262144)
-		}
-	}
+    /// <summary>
+    /// A transfer object for applications
+    /// </summary>
+    [Serializable]
+    [XmlRoot("AxApp", Namespace = "http://www.docvendor.example/ax")]
+    public partial class AxApplication : XmlSerializable
+    {
+        [XmlAttribute("id")]
+        public Int16 Id;
+
+        [XmlAttribute("name")]
+        public string Name;
+
+        [XmlAttribute("desc")]
+        public string Desc;
+
+        [XmlAttribute("flagsEx")]
+        public int FlagsEx;
+
+        [Obsolete("Replaced by FlagsEx")]
+        [XmlAttribute("flags")]
+        public Int16 Flags
+        {
+            // Keeps only the low 15 bits so the value fits a non-negative Int16. For example,
+            // 0x00010081 gives 0x0081 (129) and loses SOFT_RETENTION.
+            get { return (short)((FlagsEx) & 0x7fff); }
+            // The setter ignores writes, so deserializing the legacy flags attribute never changes
+            // FlagsEx.
+            set { }
+        }
+
+        [XmlAttribute("timestamp")]
+        public string Tstamp;
+
+        [XmlAttribute("ftProviderId")]
+        public Int32 FTProviderId;
+
+        [XmlAttribute("workflow")]
+        public bool WorkflowEnabled;
+
+        [XmlElement("permissions")]
+        public AxApplicationPermissions Permissions;
+
+        [XmlElement("autoIndexFeatures")]
+        public AxAutoIndexFeatures AutoIndex;
+
+        public AxApplication()
+        {
+            Id = 0;
+            Name = null;
+            Desc = null;
+            Tstamp = null;
+            FTProviderId = 0;
+            FlagsEx = 0;
+        }
+        public AxApplication(Int16 id, string name, string desc, Int32 flags, string timestamp)
+        {
+            Id = id;
+            Name = name;
+            Desc = desc;
+            Tstamp = timestamp;
+			FTProviderId = 0;
+            // The flags argument fills FlagsEx, not the obsolete Int16 Flags.
+            FlagsEx = flags;
+        }
+    }
+
+    [Serializable]
+    [XmlRoot("AxApplicationArray", Namespace = "http://www.docvendor.example/ax")]
+    public class AxApplicationArray : XmlSerializable
+    {
+        /// <summary>
+        /// Each AxApplication item is written as a repeated AxApp element with no wrapper; the
+        /// serializer rejects items of other types.
+        /// </summary>
+        [XmlElement(typeof(AxApplication), ElementName = "AxApp")]
+        public ArrayList Items;
+
+        public AxApplicationArray()
+        {
+            Items = new ArrayList();
+        }
+
+        public AxApplicationArray(ArrayList arr)
+        {
+            Items = new ArrayList();
+            // Copies into a new list, so later changes to arr do not affect Items; a null arr
+            // throws.
+            Items.AddRange(arr);
+        }
+    }
 }

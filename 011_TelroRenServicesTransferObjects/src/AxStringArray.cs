@@ -5,36 +5,53 @@ using System.Xml.Serialization;
 namespace TelroRen.Services.TransferObjects
 {
 	/// <summary>
-	/// Serializable String Array.
+	/// String list serialized as repeated "String" elements.
 	/// </summary>
-	/// <remarks>
-	/// <para>Required Privilege: None</para>
-	/// </remarks>
-	public partial class AxStringArray
+	[Serializable]
+	[XmlRootAttribute("AxStringArray", Namespace="http://www.docserver.example/ax")]
+	public partial class AxStringArray : XmlSerializable
 	{
-		/// <summary>
-		/// An ArrayList of string values.
-		/// </summary>
-		/// <remarks>
-		/// <para>Required Privilege: None</para>
-		/// </remarks>
-		[XmlArray("StringCollection"),
-		 XmlArrayItem("Item", typeof(String))]
-		public ArrayList item = new ArrayList();
+		#region Data members
+		private string _attribute;
+		private ArrayList _list = new ArrayList();
+		#endregion
 
-
-		/// <summary>
-		/// Adds a string (can be null) to the list of strings.
-		/// </summary>
-		/// <param name="str">The string to be added to the list of strings.</param>
-		/// <remarks>
-		/// <para>Required Privilege: None</para>
-		/// </remarks>
-        public void Add(string str)
+		#region Public properties
+		[XmlAttribute("attribute")]
+		public string ArrayAttribute
 		{
-			// Null is accepted and kept as an entry.
-			item.Add(str);
+			get { return _attribute; }
+			set { _attribute = value; }
 		}
 
+		/// <summary>
+		/// typeof(string) tells XmlSerializer the element type of the untyped ArrayList; items of
+		/// other types do not fit this mapping.
+		/// </summary>
+		[XmlElement(typeof(string),ElementName="String")]
+		public ArrayList Items
+		{
+			get { return _list; }
+			set { _list = value; }
+		}
+		#endregion
+
+		#region Constructors
+		public AxStringArray()
+		{
+		}
+
+		public AxStringArray(string[] array)
+		{
+			// Throws when array is null, because the ArrayList constructor requires a collection.
+			Items = new ArrayList(array);
+		}
+
+		public AxStringArray(ArrayList arr)
+		{
+			// Appends to the list created at field initialization; a null arr throws.
+			Items.AddRange(arr);
+		}
+		#endregion
 	}
 }
