@@ -13,7 +13,6 @@ Public Class DocTypeDef
         End Get
         Set(ByVal value As QueryDef)
             oQueryDef = value
-            oAppDef.AppID = oAppDef.AppID
         End Set
     End Property
 

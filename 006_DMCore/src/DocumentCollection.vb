@@ -105,12 +105,12 @@ Public Class DocumentPage : Implements IPage
     Private Class SortOrdinalHelper : Implements IComparer
 
         Public Function Compare(ByVal a As Object, ByVal b As Object) As Integer Implements System.Collections.IComparer.Compare
-            Dim docsarray As DocumentPage = CType(a, DocumentPage)
-            Dim docsbarray As DocumentPage = CType(b, DocumentPage)
+            Dim pageA As DocumentPage = CType(a, DocumentPage)
+            Dim pageB As DocumentPage = CType(b, DocumentPage)
 
-            If docsarray.Ordinal < docsbarray.Ordinal Then
+            If pageA.Ordinal < pageB.Ordinal Then
                 Return -1
-            ElseIf docsarray.Ordinal > docsbarray.Ordinal Then
+            ElseIf pageA.Ordinal > pageB.Ordinal Then
                 Return 1
             Else
                 Return 0
@@ -244,12 +244,12 @@ Public Class PageBase : Implements IPage
     Private Class SortOrdinalHelper : Implements IComparer
 
         Public Function Compare(ByVal a As Object, ByVal b As Object) As Integer Implements System.Collections.IComparer.Compare
-            Dim docsarray As PageBase = CType(a, PageBase)
-            Dim docsbarray As PageBase = CType(b, PageBase)
+            Dim pageA As PageBase = CType(a, PageBase)
+            Dim pageB As PageBase = CType(b, PageBase)
 
-            If docsarray.Ordinal < docsbarray.Ordinal Then
+            If pageA.Ordinal < pageB.Ordinal Then
                 Return -1
-            ElseIf docsarray.Ordinal > docsbarray.Ordinal Then
+            ElseIf pageA.Ordinal > pageB.Ordinal Then
                 Return 1
             Else
                 Return 0

@@ -68,7 +68,7 @@ Public Class BatchData : Inherits baseBatchData
         drBatchLevel = BlankBatchData.Tables(0).NewRow
         drBatchLevel.Item("BatchGUID") = System.Guid.NewGuid.ToString
         drBatchLevel.Item("CreateDate") = Now
-        drBatchLevel.Item("Workstation") = System.Net.Dns.GetHostName.ToString
+        drBatchLevel.Item("Workstation") = System.Net.Dns.GetHostName
         If IsNumeric(BlankBatchData.DataSetName) Then
             drBatchLevel.Item("ApplicationID") = BlankBatchData.DataSetName
         Else
