@@ -286,14 +286,9 @@ Public Class TiffProcessor
 
     End Function
     Public Sub SaveBitonal(ByRef bMap As Bitmap, ByVal DestinationFilePath As String)
-        Dim fMemStream As New MemoryStream
-        bMap.Save(fMemStream, ImageFormat.Tiff)
         Dim b As Bitmap = ConvertToBitonal(bMap)
-        Dim x As Image = Image.FromStream(fMemStream)
         SaveSinglePage(b, DestinationFilePath)
         b.Dispose()
-        x.Dispose()
-        fMemStream.Dispose()
     End Sub
 
     Public Sub SaveSinglePage(ByRef bMap As Bitmap, ByVal DestinationFilePath As String)
@@ -499,20 +494,14 @@ Public Class TiffProcessor
     Private ReadOnly Property TiffEncoder() As ImageCodecInfo
         Get
             If encTiffEncoder Is Nothing Then
-                Dim tempCodec As ImageCodecInfo
                 ' Only the extension of this path is used. The file is never opened.
-                tempCodec = Me.GetCodecInfo("C:\temp\temp.tif")
-
-                encTiffEncoder = tempCodec
-
-
+                encTiffEncoder = Me.GetCodecInfo("C:\temp\temp.tif")
             End If
             Return encTiffEncoder
         End Get
     End Property
 
     Private Function GetCodecInfo(ByVal filename As String) As ImageCodecInfo
-        Dim The_guid As Guid = System.Guid.Empty
         Dim Ext As String = System.IO.Path.GetExtension(filename)
         ' FilenameExtension lists patterns such as *.TIF;*.TIFF. The test is a case-sensitive
         ' substring match, so the extension is uppercased and given a * prefix.
@@ -521,7 +510,6 @@ Public Class TiffProcessor
         ' Returns the first encoder whose list contains the pattern.
         For Each Codec In Imaging.ImageCodecInfo.GetImageEncoders()
             If Codec.FilenameExtension.IndexOf(Ext) >= 0 Then
-                The_guid = Codec.Clsid
                 Return Codec
             End If
         Next
