@@ -1,7 +1,6 @@
 Public Class PathBuilderComponent
     Inherits PathBuilderBase
 
-    Private Components As New Collection
     Private iCounter As Integer = 0
     Sub New(ByVal sExpression As String)
         MyBase.New(sExpression)

@@ -1,6 +1,5 @@
 Imports System.Runtime.Serialization.formatters.Binary.BinaryFormatter
 Imports DMCore.BatchBase
-Imports DMCore.RecognitionDef
 Imports System.IO
 Imports System.Xml.Serialization
 Imports DMCore
@@ -197,11 +196,7 @@ Public Class Profile
             Dim frmt As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
             Try
                 m_RecognitionDef = CType(frmt.Deserialize(fs), Recognition.IRecognitionDefBase)
-            Catch ex As Exception
-                fs.Close()
-                Throw
             Finally
-
                 fs.Close()
             End Try
 
