@@ -135,11 +135,11 @@ Public Class BatchManager
         SyncLock Me
             If File.Exists(SPath & "batchlist.xml") Then
 
-                Dim dsch_tempsav As New DataSet
+                Dim dsChanges As DataSet
 
                 ' Must run before Clear, which discards pending changes. It gives Nothing when
                 ' there are none, and then the file is only reloaded and rewritten.
-                dsch_tempsav = dsBatchManData.GetChanges
+                dsChanges = dsBatchManData.GetChanges
 
                 dsBatchManData.Clear()
                 dsBatchManData.ReadXml(SPath & "batchlist.xml")
@@ -153,8 +153,8 @@ Public Class BatchManager
                 ' Marks the rows just read as unchanged so that only the merged edits differ from
                 ' disk.
                 dsBatchManData.AcceptChanges()
-                If Not dsch_tempsav Is Nothing Then
-                    dsBatchManData.Merge(dsch_tempsav)
+                If Not dsChanges Is Nothing Then
+                    dsBatchManData.Merge(dsChanges)
                     dsBatchManData.AcceptChanges()
                 End If
 
