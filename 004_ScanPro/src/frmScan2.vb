@@ -682,57 +682,57 @@ Public Class frmScan2
             ' upward or leftward gives negative sizes and is dropped the same way as a small one.
             If ptMouseUp.Y - ptMouseDown.Y > 20 And ptMouseUp.X - ptMouseDown.X > 100 Then
                 If ptMouseUp.Y - ptMouseDown.Y > 20 And ptMouseUp.X - ptMouseDown.X > 100 Then
-                    Dim recognitionZone2 As New PixBarcodeRef.RecognitionZonePixBarcode2
+                    Dim zone As New PixBarcodeRef.RecognitionZonePixBarcode2
                     ' Zone edges are stored as fractions of the picture box size, not pixels. A
                     ' mouse-down at (50, 100) in a 500 by 1000 box gives Left "0.1" and Top "0.1".
-                    recognitionZone2.Top = (ptMouseDown.Y / Me.Panel1.picturebox1.Height).ToString
-                    recognitionZone2.Left = (ptMouseDown.X / Me.Panel1.picturebox1.Width).ToString
-                    recognitionZone2.Bottom = (ptMouseUp.Y / Me.Panel1.picturebox1.Height).ToString
-                    recognitionZone2.Right = (ptMouseUp.X / Me.Panel1.picturebox1.Width).ToString
+                    zone.Top = (ptMouseDown.Y / Me.Panel1.picturebox1.Height).ToString
+                    zone.Left = (ptMouseDown.X / Me.Panel1.picturebox1.Width).ToString
+                    zone.Bottom = (ptMouseUp.Y / Me.Panel1.picturebox1.Height).ToString
+                    zone.Right = (ptMouseUp.X / Me.Panel1.picturebox1.Width).ToString
 
-                    If recognitionZone2.Evaluate(Me.Panel1.Image) Then
-                        MessageBox.Show("Barcode type " & recognitionZone2.BarcodeType.ToString & " Found: " & recognitionZone2.RecognizedValue & ".")
+                    If zone.Evaluate(Me.Panel1.Image) Then
+                        MessageBox.Show("Barcode type " & zone.BarcodeType.ToString & " Found: " & zone.RecognizedValue & ".")
                     Else
                         MessageBox.Show("Barcode Not Found.")
                         Panel1.ClearLastRectangle()
                     End If
 
-                    Dim f As New frmSelectField(tvDocuments.oBatchData.dsBatchDataset.Tables("ApplicationDefinition"), recognitionZone2.BarcodeType.ToString())
+                    Dim f As New frmSelectField(tvDocuments.oBatchData.dsBatchDataset.Tables("ApplicationDefinition"), zone.BarcodeType.ToString())
                     f.ShowDialog()
                     If f.lstFields.SelectedItem Is Nothing Then
-                        recognitionZone2.Name = ""
+                        zone.Name = ""
                     Else
-                        recognitionZone2.Name = "F" & f.lstFields.SelectedItem.item("fieldID").ToString
-                        recognitionZone2.Unique = f.chkUnique.Checked
+                        zone.Name = "F" & f.lstFields.SelectedItem.item("fieldID").ToString
+                        zone.Unique = f.chkUnique.Checked
                     End If
                     ' Choosing "Auto" replaces the detected barcode type, so the zone will look
                     ' for any type later.
                     If f.cboBarcodeType.SelectedItem = "Auto" Then
-                        recognitionZone2.BarcodeType = ZaldeRix.PixBarcodeType.AUTO
+                        zone.BarcodeType = ZaldeRix.PixBarcodeType.AUTO
                     End If
-                    recognitionZone2.MaskExpression = f.txtMask.Text
-                    Dim recognitionDefPixBarcode2 As PixBarcodeRef.RecognitionDefPixBarcode2 = _
+                    zone.MaskExpression = f.txtMask.Text
+                    Dim separator As PixBarcodeRef.RecognitionDefPixBarcode2 = _
                     CType(tvDocuments.Separator, PixBarcodeRef.RecognitionDefPixBarcode2)
-                    If recognitionDefPixBarcode2 Is Nothing Then recognitionDefPixBarcode2 = New PixBarcodeRef.RecognitionDefPixBarcode2
+                    If separator Is Nothing Then separator = New PixBarcodeRef.RecognitionDefPixBarcode2
                     ' A non-numeric pages-per-document entry throws here and is reported by the
                     ' outer handler, and no zone is added.
-                    recognitionDefPixBarcode2.PagesPerDocument = CType(f.txtPagesPerDocument.Text, Integer)
+                    separator.PagesPerDocument = CType(f.txtPagesPerDocument.Text, Integer)
 
                     Try
 
                         ' The recognized value is written only when the zone name is a column of
                         ' the document row. A zone with no field selected is still added to the
                         ' separator.
-                        If Me.tvDocuments.SelectedDocumentNode.Tag.table.columns.Contains(recognitionZone2.Name) Then
+                        If Me.tvDocuments.SelectedDocumentNode.Tag.table.columns.Contains(zone.Name) Then
                             'if the defined field exists then update data
-                            Me.tvDocuments.SelectedDocumentNode.Tag.item(recognitionZone2.Name) = recognitionZone2.RecognizedValue
+                            Me.tvDocuments.SelectedDocumentNode.Tag.item(zone.Name) = zone.RecognizedValue
                             Me.tvDocuments.SelectedDocumentNode.RefreshText()
                             ' sDisplayField is set through the type, so it changes the display
                             ' field for every document node, not just this one.
-                            BatchViewDoc.sDisplayField = recognitionZone2.Name
+                            BatchViewDoc.sDisplayField = zone.Name
                         End If
-                        recognitionDefPixBarcode2.RecognitionZones.Add(recognitionZone2)
-                        Me.tvDocuments.Separator = recognitionDefPixBarcode2
+                        separator.RecognitionZones.Add(zone)
+                        Me.tvDocuments.Separator = separator
                     Catch ex As ArgumentException
                         MsgBox("barcode error: " & ex.Message)
                     End Try
@@ -978,9 +978,7 @@ Public Class frmScan2
                 Panel1.picturebox1.ScaleToGrey = False
             End If
 
-            Dim t1 As DateTime = Now
             Dim img As Bitmap = tw.GetBitmapFromHandle(hbitmap)
-            Dim t2 As TimeSpan = Now.Subtract(t1)
             ShowImage(img)
 
             Refresh()
@@ -1006,9 +1004,7 @@ Public Class frmScan2
             Else
                 Panel1.picturebox1.ScaleToGrey = False
             End If
-            Dim t1 As DateTime = Now
             Dim img As Bitmap = hbitmap
-            Dim t2 As TimeSpan = Now.Subtract(t1)
             ShowImage(img)
 
             Refresh()
