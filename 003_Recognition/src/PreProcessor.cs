@@ -14,7 +14,7 @@ namespace Recognition
 			this.oBlankPageEvaluator = new RecognitionDefBlank();
 		}
 		
-		public bool evaluate(ref Bitmap bmap)
+		public bool Evaluate(ref Bitmap bmap)
 		{
 			bool result = false;
 			if (this.oBlankPageEvaluator.BlankPageThreshold != 0)
@@ -30,7 +30,7 @@ namespace Recognition
 			return result;
 		}
 
-		public long ThreshHold
+		public long Threshold
 		{
 			set
 			{

@@ -34,7 +34,7 @@ namespace Recognition
 			this.Rejected = false;
 			if (this.BCReader == null)
 			{
-				this.initReader();
+				this.InitReader();
 			}
 			// Autodetection's nested calls have already applied Unique to their reading.
 			bool detecting = this.BCReader == null;
@@ -45,8 +45,8 @@ namespace Recognition
 				// search branch.
 				if (this.Evaluate(ref bmap))
 				{
-					// Stored type fixes the next initReader to this symbology; Patch is never
-					// recreated by initReader, so autodetection repeats after any reset.
+					// Stored type fixes the next InitReader to this symbology; Patch is never
+					// recreated by InitReader, so autodetection repeats after any reset.
 					this.zBarcodeType = "3of9";
 				}
 				else
@@ -124,11 +124,11 @@ namespace Recognition
 			{
 				this.zBarcodeType = value;
 				this.zRecognizedValue = "";
-				this.initReader();
+				this.InitReader();
 			}
 		}
 		
-		private void initReader()
+		private void InitReader()
 		{
 			switch (this.zBarcodeType)
 			{

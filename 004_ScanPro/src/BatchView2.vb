@@ -425,7 +425,7 @@ Public Class BatchView2
             End If
         End If
 
-        If oBlankBackProcessor.evaluate(bmap) Then
+        If oBlankBackProcessor.Evaluate(bmap) Then
             Exit Sub
         End If
 
@@ -622,10 +622,10 @@ Public Class BatchView2
         End If
 
         If Me.m_Profile.DocProcOptions.IgnoreBlankBacks Then
-            oBlankBackProcessor.ThreshHold = Me.m_Profile.DocProcOptions.BlankPageThreshold
+            oBlankBackProcessor.Threshold = Me.m_Profile.DocProcOptions.BlankPageThreshold
         Else
             ' With IgnoreBlankBacks off, the blank-back processor gets threshold 0.
-            oBlankBackProcessor.ThreshHold = 0
+            oBlankBackProcessor.Threshold = 0
         End If
 
     End Sub

@@ -103,10 +103,10 @@ public class RecognitionTests
     [Fact]
     public void PreProcessorDropsOnlyBlankBacks()
     {
-        PreProcessor backs = new PreProcessor { ThreshHold = 30000 };
+        PreProcessor backs = new PreProcessor { Threshold = 30000 };
         Bitmap empty = Pages.Blank(), written = Pages.Written();
         Bitmap[] scanned = { empty, empty, written, written, written, empty };
-        Assert.Equal(new[] { false, true, false, false, false, true }, scanned.Select(p => backs.evaluate(ref p)));
+        Assert.Equal(new[] { false, true, false, false, false, true }, scanned.Select(p => backs.Evaluate(ref p)));
     }
 
     [Fact]
