@@ -17,7 +17,7 @@ Public Class frmScan2
     ''' These delegates carry scanner callbacks over to the UI thread through BeginInvoke.
     ''' </summary>
     Private Delegate Sub GetImageDelegate(hbitmap As IntPtr)
-    Private Delegate Sub GetImagefromBitmapDelegate(hbitmap As System.Drawing.Bitmap)
+    Private Delegate Sub GetImagefromBitmapDelegate(img As System.Drawing.Bitmap)
 
     Private sPath As String
     Private AXTransferMan As BatchManagement.TransferManagerAXWeb
@@ -993,18 +993,17 @@ Public Class frmScan2
             ImageQueueCount = System.Threading.Interlocked.Decrement(ImageQueueCount)
         End If
     End Sub
-    Private Sub GetImagefromBitmap(ByVal hbitmap As System.Drawing.Bitmap) Handles ScanForm1.bitmapReady
+    Private Sub GetImagefromBitmap(ByVal img As System.Drawing.Bitmap) Handles ScanForm1.bitmapReady
         If Me.InvokeRequired Then
             ImageQueueCount = System.Threading.Interlocked.Increment(ImageQueueCount)
             Dim da As New GetImagefromBitmapDelegate(AddressOf GetImagefromBitmap)
-            Me.BeginInvoke(da, hbitmap)
+            Me.BeginInvoke(da, img)
         Else
             If ImageQueueCount < 2 And tvDocuments.Profile.ScanningOptions.ViewGreyscaleWhileScanning Then
                 Panel1.picturebox1.ScaleToGrey = True
             Else
                 Panel1.picturebox1.ScaleToGrey = False
             End If
-            Dim img As Bitmap = hbitmap
             ShowImage(img)
 
             Refresh()
